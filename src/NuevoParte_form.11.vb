@@ -1,0 +1,246 @@
+Imports MySqlConnector
+Imports System.ComponentModel
+Partial Public Class NuevoParte_form
+    Inherits System.Windows.Forms.Form
+
+    ' Private : Variables
+
+    'Nuevo Modulo Multiemple
+    Private Sub bloquearTiposHoras(id_centro_trabajo As String, tipos_horas_asunto() As String, festivo As Integer)
+        Dim db As New BBDD
+        ' Stays "0" when the query fails or finds no row, so the subject's own list then decides
+        ' which fields are enabled.
+        Dim permitido As String = "0"
+        Try
+            If Not db.isOpen Then db.abrirConexion()
+            ' An empty or non-numeric centre id is replaced by 0, so the WHERE clause always gets
+            ' a numeric literal.
+            Dim sql As String = "SELECT 
+                                        ct.permitir_todas_horas
+                                FROM centros_trabajo AS ct 
+                                WHERE ct.id_centro_trabajo = " & (IIf(id_centro_trabajo = "" Or id_centro_trabajo = Nothing Or Not IsNumeric(id_centro_trabajo), "0", id_centro_trabajo))
+            Dim dr As MySqlDataReader = db.consulta(sql)
+            While dr.Read
+                permitido = dr.Item("permitir_todas_horas")
+            End While
+            dr.Close()
+            db.cerrarConexion()
+        Catch mysql As MySqlException
+            err.getError(_auth_id,, "MySqlException", mysql.Message, "Permite Horas",,, mysql.Number)
+        Catch ex As Exception
+            err.getError(_auth_id,, "Exception", ex.Message, "Permite Horas",,, 0)
+        End Try
+
+        Dim enumerator As IDictionaryEnumerator = camposHoras.GetEnumerator()
+        Do While enumerator.MoveNext()
+            Dim entry = CType(enumerator.Current, DictionaryEntry)
+            ' Late-bound bitwise And on the converted values. With both at 1, every hour field is
+            ' enabled and the subject and group rules below are skipped.
+            If permitido And festivo Then
+                entry.Value("campo").Enabled = True
+            Else
+
+                'No se puede realizar si no esta cargado un tipo de hora permitido
+                If tipos_horas_asunto.Count > 0 Then
+                    If Not tipos_horas_asunto.Contains(entry.Key) Then
+                        ' A list holding a single empty string means the subject sets no
+                        ' restriction, so every field stays enabled.
+                        If tipos_horas_asunto.Count = 1 And tipos_horas_asunto(0) = "" Then
+                            entry.Value("campo").Enabled = True
+                        Else
+                            entry.Value("campo").Enabled = False
+                            entry.Value("campo").Text = ""
+                        End If
+                    Else
+                        entry.Value("campo").Enabled = True
+                    End If
+                    'Si se ejecuta como alerta no se pueden usar los de grupo 1-2-4
+                    If _miCnf("A")("id_estado_alerta") <> 1 Then
+                        If festivo Then
+                            If entry.Value("id_grupo") = 1 Or entry.Value("id_grupo") = 2 Or entry.Value("id_grupo") = 4 Then
+                                entry.Value("campo").Enabled = False
+                                entry.Value("campo").Text = ""
+                            End If
+                        Else
+                            If entry.Value("id_grupo") = 5 Or entry.Value("id_grupo") = 6 Then
+                                entry.Value("campo").Enabled = False
+                                entry.Value("campo").Text = ""
+                            End If
+                        End If
+                    End If
+
+                    ' The user is asked only when existing records are being edited and a field
+                    ' that is now disabled still holds hours. Answering No restores the previous
+                    ' subject and date instead of clearing.
+                    If Not entry.Value("campo").Enabled Then
+                        If _idsModificar.Count > 0 Then
+                            If entry.Value("campo").Text <> "" Then
+                                If (MsgBox("Tienes horas cargadas en tipos de horas no permitidas. Si continuas se borraran. ¿Quieres continuar?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
+                                    entry.Value("campo").Text = ""
+                                Else
+                                    ' Handlers are detached while old values are restored, so the
+                                    ' restore does not re-run the change handlers and reach this
+                                    ' check again.
+                                    RemoveHandler asunto.TextChanged, AddressOf asunto_TextChanged
+                                    asunto.Text = asunto_old
+                                    AddHandler asunto.TextChanged, AddressOf asunto_TextChanged
+
+                                    RemoveHandler dia.ValueChanged, AddressOf dia_ValueChanged
+                                    RemoveHandler mes.ValueChanged, AddressOf mes_ValueChanged
+                                    RemoveHandler ano.ValueChanged, AddressOf ano_ValueChanged
+                                    ' fecha_old is split on "-" as year, month, day (indexes 0, 1,
+                                    ' 2).
+                                    dia.Text = fecha_old.Split("-")(2)
+                                    mes.Text = fecha_old.Split("-")(1)
+                                    ano.Text = fecha_old.Split("-")(0)
+                                    AddHandler dia.ValueChanged, AddressOf dia_ValueChanged
+                                    AddHandler mes.ValueChanged, AddressOf mes_ValueChanged
+                                    AddHandler ano.ValueChanged, AddressOf ano_ValueChanged
+                                End If
+                            End If
+                        End If
+                    End If
+                Else
+                    ' An empty subject list enables every field.
+                    entry.Value("campo").Enabled = True
+                End If
+            End If
+        Loop
+
+
+    End Sub
+    Private Sub limpiar_empleados_Click(sender As Object, e As EventArgs) Handles limpiar_empleados.Click ' Boton -> Vacia los empleados seleccionados
+        emple_select.Items.Clear()
+        For i As Integer = 0 To (listado_empleados.Items.Count - 1) Step 1
+            listado_empleados.SetItemCheckState(i, CheckState.Unchecked)
+        Next
+        ' Resetting to "0" fires total_empleados_TextChanged, which re-enables the single-employee
+        ' box.
+        total_empleados.Text = "0"
+
+    End Sub
+    Private Sub calendario_MouseClick(sender As Object, e As MouseEventArgs) Handles calendario.MouseClick
+
+        'INICIO DC-115.v3.10.0
+        Dim selectCount As Integer = 0
+        'FIN DC-115.v3.10.0
+
+        'Si es click izquierdo
+        If e.Button = MouseButtons.Left Then
+            ' This is the span in days, so the loop is inclusive. Selecting three days gives 2 and
+            ' visits offsets 0, 1 and 2.
+            selectCount = (calendario.SelectionEnd - calendario.SelectionStart).TotalDays
+            For i As Integer = 0 To selectCount Step 1
+                ' A click toggles each day: days already listed are removed and unbolded, and the
+                ' others are added and bolded.
+                If listado_fechas.FindString(calendario.SelectionStart.AddDays(i).ToShortDateString()) = -1 Then
+                    calendario.BoldedDates.Add(DateTime.Parse(calendario.SelectionStart.AddDays(i).ToShortDateString()))
+                    listado_fechas.Items.Add(calendario.SelectionStart.AddDays(i).ToShortDateString())
+                Else
+                    calendario.BoldedDates.Remove(DateTime.Parse(calendario.SelectionStart.AddDays(i).ToShortDateString()))
+                    listado_fechas.Items.Remove(calendario.SelectionStart.AddDays(i).ToShortDateString())
+                End If
+            Next
+            ' Clearing the selection lets the next click start a fresh range.
+            calendario.SelectionRanges.Clear()
+            ' Setting this text fires total_fechas_TextChanged, which locks or unlocks the
+            ' single-date inputs.
+            total_fechas.Text = listado_fechas.Items.Count
+        End If
+    End Sub
+    Private Sub total_empleados_TextChanged(sender As Object, e As EventArgs) Handles total_empleados.TextChanged ' Transforma la cantidad de empleados seleccionados en texto
+
+        ' Any non-zero count disables the single-employee box, so the list and the box are never
+        ' used together.
+        If total_empleados.Text <> "" And total_empleados.Text <> "0" Then
+            Dim tot_emp As String = "(" & total_empleados.Text & " items seleccionados)"
+            info_empleados.Text = tot_emp
+            empleados.Text = ""
+            empleados.Enabled = False
+            lock_empleado.Visible = False
+        Else
+            info_empleados.Text = ""
+            empleados.Text = ""
+            empleados.Enabled = True
+            lock_empleado.Visible = True
+        End If
+
+
+    End Sub
+    Private Sub total_fechas_TextChanged(sender As Object, e As EventArgs) Handles total_fechas.TextChanged ' Transforma la cantidad de fechas seleccionadas en texto
+        'Hay algun dia seleccionado
+        If total_fechas.Text <> "" And total_fechas.Text <> "0" Then
+            dia.Text = ""
+            dia.Enabled = False
+            lock_day.Visible = False
+            mes.Text = ""
+            mes.Enabled = False
+            lock_month.Visible = False
+            ano.Text = ""
+            ano.Enabled = False
+            lock_year.Visible = False
+            Dim sub_cad As String = "(" & total_fechas.Text & " items seleccionados)"
+            info_fechas.Text = sub_cad
+        Else
+            ' With no calendar dates only the day is editable; month and year stay disabled.
+            inicializarFecha()
+            dia.Enabled = True
+            lock_day.Visible = True
+            mes.Enabled = False
+            lock_month.Visible = True
+            ano.Enabled = False
+            lock_year.Visible = True
+            info_fechas.Text = ""
+        End If
+    End Sub
+    Private Sub tipos_horas_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles tipos_horas_worker.DoWork
+        Try
+            Dim db As New BBDD
+            If Not db.isOpen Then db.abrirConexion()
+            Dim sql As String = "SELECT
+                                th.id_tipo_hora,
+                                th.id_agrupacion_tipo_hora AS id_grupo,
+                                th.campo_vista
+                             FROM tipos_horas AS th"
+            Dim dr As MySqlDataReader = db.consulta(sql)
+            While dr.Read
+                Dim _aux As New Hashtable
+                ' "campo" holds the NumericUpDown named by campo_vista, or Nothing if no control
+                ' has that name.
+                _aux.Add("campo", CType(Me.Controls.Find(dr.Item("campo_vista"), True).FirstOrDefault, NumericUpDown))
+                _aux.Add("id_grupo", dr.Item("id_grupo"))
+                ' Hashtable.Add throws on a repeated id_tipo_hora; the general handler then
+                ' reports the error and closes the form.
+                camposHoras.Add(dr.Item("id_tipo_hora"), _aux)
+            End While
+            dr.Close()
+            db.cerrarConexion()
+        Catch mysql As MySqlException
+            err.getError(_auth_id,, "MySqlException", mysql.Message, "Carga Tipos Horas",,, mysql.Number)
+            MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical)
+            Me.Close()
+        Catch ex As Exception
+            err.getError(_auth_id,, "Exception", ex.Message, "Carga Tipos Horas",,, 0)
+            MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical)
+            Me.Close()
+        End Try
+
+    End Sub
+    Private Sub tipos_horas_worker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles tipos_horas_worker.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            Return
+        Else
+            ' Every loaded hour field starts blank.
+            Dim enumerator As IDictionaryEnumerator = camposHoras.GetEnumerator()
+            Do While enumerator.MoveNext()
+                Dim entry = CType(enumerator.Current, DictionaryEntry)
+                entry.Value("campo").Text = ""
+            Loop
+        End If
+    End Sub
+    Private Sub campo_MouseClick(sender As Object, e As MouseEventArgs) Handles notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
+        ' Any click on one of these controls makes it editable.
+        sender.ReadOnly = False
+    End Sub
+
+End Class

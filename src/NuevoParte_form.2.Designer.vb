@@ -1,0 +1,52 @@
+Partial Class NuevoParte_form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPicaje As TabControl
+    Friend WithEvents TabPage_datos As TabPage
+    Friend WithEvents TabPage_multiple As TabPage
+    Friend WithEvents cancelar As Button
+    Friend WithEvents guardar As Button
+    Friend WithEvents Label18 As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents notas As RichTextBox
+    Friend WithEvents Label19 As Label
+    Friend WithEvents cc As TextBox
+    Friend WithEvents retribucion As TextBox
+    Friend WithEvents new_subasunto As Button
+    Friend WithEvents ultimo_picaje_worker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents lock_year As Button
+    Friend WithEvents lock_month As Button
+    Friend WithEvents lock_day As Button
+    Friend WithEvents h_normales As NumericUpDown
+    Friend WithEvents h_extras As NumericUpDown
+    Friend WithEvents h_permNoRet As NumericUpDown
+    Friend WithEvents h_permRet As NumericUpDown
+    Friend WithEvents h_sindicales As NumericUpDown
+    Friend WithEvents h_faltaInjust As NumericUpDown
+    Friend WithEvents h_altaPrev As NumericUpDown
+    Friend WithEvents h_medico As NumericUpDown
+    Friend WithEvents h_compensado As NumericUpDown
+    Friend WithEvents h_vacaciones As NumericUpDown
+    Friend WithEvents h_incapac As NumericUpDown
+    Friend WithEvents h_noct As NumericUpDown
+    Friend WithEvents h_festivos As NumericUpDown
+    Friend WithEvents lock_empleado As Button
+    Friend WithEvents empleados As TextBox
+End Class

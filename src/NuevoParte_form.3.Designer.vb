@@ -1,0 +1,57 @@
+Partial Class NuevoParte_form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lista_autocomplete As System.Windows.Forms.ListBox
+    Friend WithEvents dia As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ano As System.Windows.Forms.NumericUpDown
+    Friend WithEvents mes As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ver_total As System.Windows.Forms.Button
+    Friend WithEvents h_extras_nocturnas As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_extras_mantenimiento As System.Windows.Forms.NumericUpDown
+    Friend WithEvents l As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents d_i As System.Windows.Forms.TextBox
+    Friend WithEvents asunto As System.Windows.Forms.TextBox
+    Friend WithEvents lista_asuntos As System.Windows.Forms.ListBox
+    Friend WithEvents h_extra_fest_mant As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents lock_asunto As System.Windows.Forms.Button
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents listado_fechas As System.Windows.Forms.ListBox
+    Friend WithEvents listado_empleados As System.Windows.Forms.CheckedListBox
+    Friend WithEvents lista_centros As System.Windows.Forms.ListBox
+    Friend WithEvents centro As System.Windows.Forms.TextBox
+    Friend WithEvents total_fechas As System.Windows.Forms.TextBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents total_empleados As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents cancel_mult As System.Windows.Forms.Button
+    Friend WithEvents guardar_mult As System.Windows.Forms.Button
+    Friend WithEvents limpiar_horas As System.Windows.Forms.Button
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents grid_picaje_dia As System.Windows.Forms.DataGridView
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents emple_select As System.Windows.Forms.ListBox
+    Friend WithEvents cod_RRHH As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents pendiente_rev As System.Windows.Forms.CheckBox
+    Friend WithEvents empleado_mult As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+    Friend WithEvents grupo_informacion As System.Windows.Forms.GroupBox
+    Friend WithEvents tlf_responsable As System.Windows.Forms.Label
+    Friend WithEvents responsable_asunto As System.Windows.Forms.Label
+    Friend WithEvents nombre_asunto As System.Windows.Forms.Label
+    Friend WithEvents tlf_empleado As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents grid_ult_picaje As System.Windows.Forms.DataGridView
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents limpiar_empleados As System.Windows.Forms.Button
+    Friend WithEvents calendario As CustomControls.MonthCalendar
+    Friend WithEvents info_fechas As System.Windows.Forms.Label
+    Friend WithEvents info_empleados As System.Windows.Forms.Label
+    Friend WithEvents email_responsable As System.Windows.Forms.Label
+End Class
