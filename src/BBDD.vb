@@ -11,21 +11,21 @@ Public Class BBDD
     Public Sub New()
         Me.conexion = New MySqlConnection
         If Entorno_form.entorno = 0 Then
-            Me.conexion.ConnectionString = "server=203.0.113.10;" &
-                                           "port=23306;" &
-                                           "user id=<db_user>;" &
-                                           "password=<db_password>;" &
+            Me.conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";" &
+                                           "port=" & My.Settings.PuertoBD & ";" &
+                                           "user id=" & My.Settings.UsuarioBD & ";" &
+                                           "password=" & My.Settings.PasswordBD & ";" &
                                            "database=intranet;" &
                                            "SslMode=none;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"
             db = "intranet"
         Else
-            Me.conexion.ConnectionString = "server=203.0.113.10;" &
-                                           "port=43306;" &
-                                           "user id=<db_user>;" &
-                                           "password=<db_password>;" &
-                                           "database=intranet;" &
+            Me.conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";" &
+                                           "port=" & My.Settings.PuertoBD & ";" &
+                                           "user id=" & My.Settings.UsuarioBD & ";" &
+                                           "password=" & My.Settings.PasswordBD & ";" &
+                                           "database=Preproduccion;" &
                                            "SslMode=none;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"

@@ -10,7 +10,7 @@ Public Class ControlErrores
         Me.tool = New Tools
     End Sub
 
-    Public Function getError(auth_id As String, usuario As String, tipoExcepcion As String, mensaje As String, zona As String, accion As String, data As ArrayList, ErrorCode As Integer) As String
+    Public Function getError(Optional auth_id As String = Nothing, Optional usuario As String = Nothing, Optional tipoExcepcion As String = Nothing, Optional mensaje As String = Nothing, Optional zona As String = Nothing, Optional accion As String = Nothing, Optional data As ArrayList = Nothing, Optional ErrorCode As Integer = 0) As String
         Dim m_out As String = ""
         Dim guardarError As Boolean = False
 
@@ -24,8 +24,8 @@ Public Class ControlErrores
                 ' the message and marks the error for queueing. Logging happens only when all
                 ' pass.
                 If My.Computer.Network.IsAvailable() = True Then ' Compruebo que haya internet
-                    If My.Computer.Network.Ping("8.8.8.8") Then ' Compruebo que haya internet
-                        If My.Computer.Network.Ping("203.0.113.10") Then ' Compruebo que haya conectividad a nuestra red local
+                    If My.Computer.Network.Ping(My.Settings.PingInternet) Then ' Compruebo que haya internet
+                        If My.Computer.Network.Ping(My.Settings.PingServidor) Then ' Compruebo que haya conectividad a nuestra red local
                             Select Case tipoExcepcion
                                 Case "SqlException", "MySqlException"
                                     m_out = "Error " & ErrorCode & " de BBDD (" & zona & "): " & mensaje

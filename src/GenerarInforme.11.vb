@@ -176,7 +176,7 @@ Partial Public Class GenerarInforme
                     ' The buffer holds 500001 rows of a single group and is reused from index 0
                     ' for each group. A group with more rows than that would run past its bounds.
                     ReDim array_principal_centro(500000, tabla.Columns.Count - 1)
-                    For Each data In tabla.Rows
+                    For Each data As DataRow In tabla.Rows
                         ' The sheet key is "centro_cotizacion#centro_trabajo", or "" when the
                         ' contribution centre is null. The starting value "0" means no sheet has
                         ' been written yet, and it can never equal a real key because real keys

@@ -159,9 +159,9 @@ Partial Public Class NuevoParte_form
                 If ano.Text <> "" And mes.Text <> "" And dia.Text <> "" Then
                     Dim connectionString As String
                     If Entorno_form.entorno = 0 Then
-                        connectionString = "server=203.0.113.10;port=23306;user id=app_user;password=YOUR_PASSWORD;database=intranet;SslMode=none"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=none"
                     Else
-                        connectionString = "server=203.0.113.10;port=63306;user id=root;password=YOUR_PASSWORD;database=Preproduccion;SslMode=none"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=none"
                     End If
 
                     Dim dbConnection As New MySqlConnection(connectionString)

@@ -173,9 +173,9 @@ Partial Public Class NuevoParte_form
                         Dim query As String
                         Dim conectionString As String
                         If Entorno_form.entorno = 0 Then
-                            conectionString = "server=203.0.113.10;port=23306;user id=<db_user>;password=<db_password>;database=intranet;SslMode=none"
+                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=none"
                         Else
-                            conectionString = "server=203.0.113.10;port=63306;user id=root;password=<db_password>;database=Preproduccion;SslMode=none"
+                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=none"
                         End If
 
 

@@ -177,10 +177,10 @@ Public Class Tools
             If My.Computer.Network.IsAvailable Then
 
                 'ping primera ip
-                If My.Computer.Network.Ping("8.8.8.8") Then
+                If My.Computer.Network.Ping(My.Settings.PingInternet) Then
 
                     'ping servidor de backup
-                    If My.Computer.Network.Ping("203.0.113.10") Then
+                    If My.Computer.Network.Ping(My.Settings.PingServidor) Then
                         resultado = True
                     End If
 
@@ -308,9 +308,9 @@ Public Class Tools
             Dim conexion As New MySqlConnection
 
             If Entorno_form.entorno = Entorno.Desarrollo Then
-                conexion.ConnectionString = "server=203.0.113.10;port=23306;user id=usuario_app;password=<PASSWORD>;database=intranet;SslMode=none"
+                conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=none"
             Else
-                conexion.ConnectionString = "server=203.0.113.10;port=63306;user id=root;password=<PASSWORD>;database=Preproduccion;SslMode=none"
+                conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=none"
             End If
 
             Try

@@ -67,9 +67,9 @@ Public Class VentanaExportar
         pdoc.Open()
         ''''''''''''''''''''''''''Define font''''''''''''''''
 
-        Dim font As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 12, iTextSharp.text.Font.BOLD Or iTextSharp.text.Font.ITALIC Or iTextSharp.text.Font.UNDERLINE, BaseColor.LIGHT_GRAY)
-        Dim font2 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 7, iTextSharp.text.Font.BOLD, BaseColor.BLACK) '' for table Header
-        Dim font21 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 6, iTextSharp.text.Font.NORMAL, BaseColor.BLACK) '' for table Cell
+        Dim font As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 12, iTextSharp.text.Font.BOLD Or iTextSharp.text.Font.ITALIC Or iTextSharp.text.Font.UNDERLINE, BaseColor.LightGray)
+        Dim font2 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7, iTextSharp.text.Font.BOLD, BaseColor.BLACK) '' for table Header
+        Dim font21 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 6, iTextSharp.text.Font.NORMAL, BaseColor.BLACK) '' for table Cell
 
 
         Dim m_text As New Phrase

@@ -32,7 +32,7 @@ Public Class autenticarLDAP
                 bbdd.abrirConexion()
             End If
 
-            Dim nativeObject As Object = ldapConnection.NativeObject
+            ldapConnection.RefreshCache()
             Me.validado = True
 
             Dim reader As MySqlConnector.MySqlDataReader = bbdd.consulta("SELECT cod_empleado, IFNULL(is_activo_doraemon, 0) AS is_activo_doraemon FROM empleados WHERE email = '" & MySqlConnector.MySqlHelper.EscapeString(uid_user & "@" & dominio_email) & "'")

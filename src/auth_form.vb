@@ -12,7 +12,7 @@ Public Class auth_form
         If (Me.email.Text <> Nothing And Me.password.Text <> Nothing) Then
             Dim vl As New autenticarLDAP()
             If vl.autenticarUsuarioLDAP("LDAP://",
-                                        "ldap.empresa.example",
+                                        My.Settings.ServidorLDAP,
                                         Me.email.Text,
                                         Me.password.Text) Then
                 tools.cargarTempo()

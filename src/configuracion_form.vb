@@ -55,7 +55,7 @@ Public Class configuracion_form
         ' Each value in _miCnf is itself looked up by field name. Keys containing "empresa" hold a
         ' company, and every other key holds one alert setting, so an alert key must never contain
         ' that word.
-        For Each data In _miCnf
+        For Each data As DictionaryEntry In _miCnf
             If Not CType(data, DictionaryEntry).Key.ToString.Contains("empresa") Then
                 Dim NewRow1 As DataRow = alertasConfTable.NewRow()
                 'id	cod_alerta	alerta	cnfActual  id_estado_alerta

@@ -1,0 +1,24 @@
+Public Enum Entorno
+    Desarrollo = 0
+    Preproduccion = 1
+End Enum
+
+Public Class Entorno_form
+    'Entorno elegido para toda la aplicación (0 = Produccion, base de datos intranet)
+    Public Shared entorno As Integer = Global.ControlDeHoras.Entorno.Desarrollo
+    Public Shared _auth As String
+
+    Private Sub Entorno_form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        rb_produccion.Checked = (entorno = Global.ControlDeHoras.Entorno.Desarrollo)
+        rb_preproduccion.Checked = (entorno = Global.ControlDeHoras.Entorno.Preproduccion)
+    End Sub
+
+    Private Sub aceptar_Click(sender As Object, e As EventArgs) Handles aceptar.Click
+        If rb_preproduccion.Checked Then
+            entorno = Global.ControlDeHoras.Entorno.Preproduccion
+        Else
+            entorno = Global.ControlDeHoras.Entorno.Desarrollo
+        End If
+        Me.Close()
+    End Sub
+End Class
