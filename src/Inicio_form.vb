@@ -28,9 +28,9 @@ Public Class Inicio_form
         Dim cnf As New Hashtable
         Try
             bbdd.abrirConexion()
-            Dim cmd As New MySqlCommand("INSERT INTO empleados_estados_alertas_picajes (id_empleado, cod_alerta, id_estado_alerta) " &
+            Dim cmd As New MySqlCommand("INSERT INTO empleados_estados_alertas_picajes (cod_empleado, cod_alerta, id_estado_alerta) " &
                                         "SELECT @id, a.cod_alerta, 3 FROM alertas_picajes a WHERE NOT EXISTS " &
-                                        "(SELECT 1 FROM empleados_estados_alertas_picajes e WHERE e.id_empleado = @id AND e.cod_alerta = a.cod_alerta)", bbdd.conexion)
+                                        "(SELECT 1 FROM empleados_estados_alertas_picajes e WHERE e.cod_empleado = @id AND e.cod_alerta = a.cod_alerta)", bbdd.conexion)
             cmd.Parameters.AddWithValue("@id", _auth_id)
             cmd.ExecuteNonQuery()
 
@@ -38,7 +38,7 @@ Public Class Inicio_form
                                    "FROM empleados_estados_alertas_picajes e " &
                                    "JOIN alertas_picajes a ON a.cod_alerta = e.cod_alerta " &
                                    "JOIN estados_picajes p ON p.id_estado_picaje = e.id_estado_alerta " &
-                                   "WHERE e.id_empleado = @id", bbdd.conexion)
+                                   "WHERE e.cod_empleado = @id", bbdd.conexion)
             cmd.Parameters.AddWithValue("@id", _auth_id)
             Dim reader As MySqlDataReader = cmd.ExecuteReader
             While reader.Read

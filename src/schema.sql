@@ -46,6 +46,7 @@ CREATE TABLE IF NOT EXISTS delegaciones (
 CREATE TABLE IF NOT EXISTS relacion_empleado_delegacion (
     cod_empleado INT NOT NULL,
     id_delegacion INT NOT NULL,
+    is_predeterminada TINYINT NOT NULL DEFAULT 0,
     PRIMARY KEY (cod_empleado, id_delegacion)
 );
 
