@@ -400,4 +400,22 @@ Partial Public Class NuevoParte_form
         End Try
     End Sub
 
+    'CONTRATO DEL EMPLEADO VIGENTE EN LA FECHA, 0 SI NO TIENE
+    Private Function getContrato(fecha As String, cod_empleado As Object) As Integer
+        Dim id_contrato As Integer = 0
+        Dim bd As New BBDD
+        If Not bd.isOpen Then bd.abrirConexion()
+        Using cmd As New MySqlConnector.MySqlCommand("SELECT hc.id_historico_contrato FROM historico_contratos AS hc WHERE hc.cod_empleado = @cod_empleado AND hc.f_alta <= @fecha AND (hc.f_baja IS NULL OR @fecha <= hc.f_baja) ORDER BY hc.f_alta DESC LIMIT 1", bd.conexion)
+            cmd.Parameters.AddWithValue("@cod_empleado", cod_empleado)
+            cmd.Parameters.AddWithValue("@fecha", fecha)
+            Using r = cmd.ExecuteReader()
+                While r.Read
+                    id_contrato = r.Item("id_historico_contrato")
+                End While
+            End Using
+        End Using
+        bd.cerrarConexion()
+        Return id_contrato
+    End Function
+
 End Class

@@ -109,6 +109,23 @@ Partial Public Class NuevoParte_form
 
 
     End Sub
+    Private Sub desbloquear_horas_Click(sender As Object, e As EventArgs) Handles desbloquear_horas.Click
+        For Each entry As DictionaryEntry In camposHoras
+            entry.Value("campo").Enabled = True
+        Next
+    End Sub
+
+    Private Sub TabPicaje_Selected(sender As Object, e As TabControlEventArgs) Handles TabPicaje.Selected
+        If e.TabPage Is TabPage_multiple Then
+            calendario.Show()
+            listado_fechas.Show()
+            total_fechas.Show()
+            limpiar_horas.Show()
+            Label25.Show()
+            cargarCalendarioFechasNacionales()
+        End If
+    End Sub
+
     Private Sub limpiar_empleados_Click(sender As Object, e As EventArgs) Handles limpiar_empleados.Click ' Boton -> Vacia los empleados seleccionados
         emple_select.Items.Clear()
         For i As Integer = 0 To (listado_empleados.Items.Count - 1) Step 1
@@ -238,9 +255,14 @@ Partial Public Class NuevoParte_form
             Loop
         End If
     End Sub
-    Private Sub campo_MouseClick(sender As Object, e As MouseEventArgs) Handles notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
-        ' Any click on one of these controls makes it editable.
+    Private Sub campo_MouseClick(sender As Object, e As EventArgs) Handles empleados.Click, asunto.Click, notas.Enter, notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
+        ' Any click on one of these controls, or entering the notes, makes it editable.
         sender.ReadOnly = False
+    End Sub
+
+    Private Sub seleccion_Enter(sender As Object, e As EventArgs) Handles empleados.Enter, responsable.Enter, asunto.Enter
+        ' Con el valor elegido seleccionado, lo que se escriba encima lo sustituye (KeyUp).
+        sender.SelectAll()
     End Sub
 
 End Class

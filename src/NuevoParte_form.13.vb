@@ -382,7 +382,7 @@ Partial Public Class NuevoParte_form
         AddHandler btn_borrar_subasunto.Click, AddressOf btn_borrar_subasunto_Click
     End Sub
 
-    Private Sub subasunto_Click(sender As Object, e As EventArgs) Handles subasunto.Click
+    Private Sub subasunto_Click(sender As Object, e As EventArgs) Handles subasunto.Click, subasunto.KeyUp
         subasunto.ReadOnly = False
         lista_subasuntos.Show()
     End Sub
@@ -396,6 +396,24 @@ Partial Public Class NuevoParte_form
         subasunto.Text = lista_subasuntos.SelectedItem.ToString
         ' The delete button reads the sub-item id through this key.
         AsuntoSel = asunto.Text & "-" & lista_subasuntos.SelectedItem.ToString
+    End Sub
+
+    Private Sub lista_subasuntos_KeyUp(sender As Object, e As KeyEventArgs) Handles lista_subasuntos.KeyUp
+        If e.KeyCode = Keys.Enter Then
+            lista_subasuntos_Click(sender, e)
+        End If
+    End Sub
+
+    'AL SALIR DEL SUBASUNTO SE ELIGE EL ESCRITO SI ESTA EN EL LISTADO
+    Private Sub subasunto_Leave(sender As Object, e As EventArgs) Handles subasunto.Leave
+        If Not lista_subasuntos.Focused Then
+            lista_subasuntos.SelectedIndex = lista_subasuntos.Items.IndexOf(subasunto.Text)
+            If lista_subasuntos.SelectedIndex >= 0 Then
+                lista_subasuntos_Click(lista_subasuntos, e)
+            Else
+                lista_subasuntos.Hide()
+            End If
+        End If
     End Sub
 
 End Class

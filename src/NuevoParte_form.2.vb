@@ -151,7 +151,7 @@ Partial Public Class NuevoParte_form
         cts = Nothing
     End Sub
 
-    Private Sub estadoArrayError()
+    Private Sub estadoArrayError() Handles BackgroundWorkerCola.DoWork
         ' If the count cannot be read, the label falls back to "Pendientes: 0" instead of failing.
         If Not IsNothing(pdteError) Then
             Try
@@ -160,6 +160,17 @@ Partial Public Class NuevoParte_form
                 pdteError.Text = "Pendientes: 0"
             End Try
         End If
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        If Not BackgroundWorkerCola.IsBusy Then
+            BackgroundWorkerCola.RunWorkerAsync()
+        End If
+    End Sub
+
+    Private Sub NuevoParte_form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        Timer1.Stop()
+        tempo.Dispose()
     End Sub
 
     Private Sub cargainicial_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles cargaInicial_worker.DoWork

@@ -507,6 +507,53 @@ Partial Public Class NuevoParte_form
 
     End Sub
 
+    'PICAJES DEL EMPLEADO EN LA FECHA SELECCIONADA, UNA FILA POR TIPO DE HORA, Y SUS TOTALES
+    Private Sub calcularHorasDia(cod_empleado As Object, ByRef e As System.ComponentModel.DoWorkEventArgs)
+        Dim conex As New BBDD
+        Dim sqlQuery As String = "SELECT
+                                        h.id_hist_picaje,
+                                        CONCAT(a.asunto, IF(s.siglas_prev <> '' OR s.subasunto <> 0 OR s.siglas_post <> '', CONCAT('-', s.siglas_prev, IF(s.subasunto <> 0, s.subasunto, ''), s.siglas_post), '')) AS asunto,
+                                        th.descripcion AS tipo_hora,
+                                        d.horas,
+                                        UPPER(CONCAT(u.apellidos, ', ', u.nombre)) AS usuario,
+                                        IFNULL(h.fh_mod, h.fh_creacion_picaje) AS fecha,
+                                        ag.tipo_agrupacion
+                                    FROM historico_picajes AS h
+                                    LEFT JOIN historico_contratos AS hc ON hc.id_historico_contrato = h.id_historico_contrato
+                                    INNER JOIN desglose_picaje AS d ON d.id_historico_picaje = h.id_hist_picaje
+                                    LEFT JOIN tipos_horas AS th ON th.id_tipo_hora = d.id_tipo_hora
+                                    LEFT JOIN agrupacion_tipos_horas AS ag ON ag.id_agrupacion_horas = th.id_agrupacion_tipo_hora
+                                    LEFT JOIN subasuntos AS s ON s.id_subasunto = h.id_subasunto
+                                    LEFT JOIN asuntos AS a ON a.id_asunto = s.id_asunto
+                                    LEFT JOIN empleados AS u ON u.cod_empleado = IFNULL(h.id_empleado_mod, h.id_empleado_creacion)
+                                    WHERE IFNULL(hc.cod_empleado, h.id_empleado) = @cod_empleado AND h.f_picaje = @fecha
+                                    ORDER BY h.id_hist_picaje, th.id_tipo_hora"
+
+        Dim DBdataAdapter As New MySqlConnector.MySqlDataAdapter(sqlQuery, conex.conectionString)
+        DBdataAdapter.SelectCommand.Parameters.AddWithValue("@cod_empleado", cod_empleado)
+        DBdataAdapter.SelectCommand.Parameters.AddWithValue("@fecha", fechaSelect)
+
+        Dim dt As New DataTable
+        dt.Locale = System.Globalization.CultureInfo.InvariantCulture
+        DBdataAdapter.Fill(dt)
+
+        Dim convencionales As Double = 0
+        Dim otras As Double = 0
+        For Each row As DataRow In dt.Rows
+            If row("tipo_agrupacion") & "" = "Convencionales" Then
+                convencionales += row("horas")
+            Else
+                otras += row("horas")
+            End If
+        Next
+        total_convencionales.Text = convencionales
+        total_otras.Text = otras
+
+        Dim BSdataSource As New BindingSource
+        BSdataSource.DataSource = dt
+        e.Result = BSdataSource
+    End Sub
+
     Private Sub eleccion_empleado_worker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles eleccion_empleado_worker.RunWorkerCompleted
 
         ' The button column is added on each completion, so clearing first keeps a single "Editar"

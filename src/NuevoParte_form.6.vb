@@ -195,6 +195,26 @@ Partial Public Class NuevoParte_form
 
     End Sub
 
+    Private Sub lanzarAyuda()
+        Dim ventana As New VentanaAyuda()
+        ventana.indice = indiceAyuda
+        ventana.ShowDialog()
+    End Sub
+
+    Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
+        NuevoParte_form_KeyUp(sender, New KeyEventArgs(Keys.F1))
+    End Sub
+
+    Private Sub cancelar_Click(sender As Object, e As EventArgs) Handles cancelar.Click
+        NuevoParte_form_KeyUp(sender, New KeyEventArgs(Keys.Escape))
+    End Sub
+
+    Private Sub NuevoParte_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
+        If Asc(e.KeyChar) = 13 Then
+            e.Handled = True
+        End If
+    End Sub
+
     ''' <summary>
     ''' Saves one entry per employee and date pair, each in its own transaction, so 3 employees and
     ''' 4 dates give 12 entries. With segundoPlano set, no form control is touched and the fields

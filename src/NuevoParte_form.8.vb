@@ -328,6 +328,45 @@ Partial Public Class NuevoParte_form
         End If
     End Sub
 
+    'DATOS DEL ASUNTO ELEGIDO: ESTADO, INFORMACION, LISTADO DE SUS SUBASUNTOS Y TIPOS DE HORAS PERMITIDOS
+    Private Sub cargarInformacionExtra(id_subasunto As String, cod_subasunto As String)
+        Dim asunto_padre As String = asuntos_ids(cod_subasunto)("asunto_padre")
+        estado_asunto.Text = asuntos_ids(cod_subasunto)("estado_asunto_libro")
+        tipos_horas_asunto = asuntos_ids(cod_subasunto)("ids_tipos_horas_permitidos").Split(",")
+
+        lista_subasuntos.Items.Clear()
+        For Each cod As String In todosAsuntos
+            If asuntos_ids(cod)("asunto_padre") = asunto_padre Then
+                lista_subasuntos.Items.Add(IIf(cod.Contains("-"), cod.Substring(cod.IndexOf("-") + 1), "0"))
+            End If
+        Next
+        subasunto.Enabled = True
+
+        Dim bd As New BBDD
+        If Not bd.isOpen Then bd.abrirConexion()
+        Using cmd As New MySqlCommand("SELECT s.nombre_subasunto, d.division FROM subasuntos AS s LEFT JOIN asuntos AS a ON a.id_asunto = s.id_asunto LEFT JOIN divisiones AS d ON d.id_division = a.id_division WHERE s.id_subasunto = @id_subasunto", bd.conexion)
+            cmd.Parameters.AddWithValue("@id_subasunto", id_subasunto)
+            Using r = cmd.ExecuteReader()
+                While r.Read
+                    nombre_asunto.Text = r.Item("nombre_subasunto") & ""
+                    tipo_asunto_label.Text = r.Item("division") & ""
+                End While
+            End Using
+        End Using
+        bd.cerrarConexion()
+
+        'LOS TIPOS DE HORAS SE BLOQUEAN AL TERMINAR LA COMPROBACION DEL FESTIVO
+        If festivo_worker.IsBusy Then
+            festivo_worker.CancelAsync()
+            While festivo_worker.IsBusy
+                Application.DoEvents()
+            End While
+            festivo_worker.RunWorkerAsync()
+        Else
+            festivo_worker.RunWorkerAsync()
+        End If
+    End Sub
+
     Private Sub lista_asuntos_KeyUp(sender As Object, e As KeyEventArgs) Handles lista_asuntos.KeyUp
         If e.KeyCode = Keys.Enter Then
             If lista_asuntos.SelectedItem = Nothing Then

@@ -62,6 +62,22 @@ Partial Public Class NuevoParte_form
 
     End Sub
 
+    'VACIA LOS CAMPOS QUE DEPENDEN DEL ASUNTO ELEGIDO
+    Private Sub limpiarCamposAsuntosRelacionados()
+        AsuntoSel = ""
+        asunto.ReadOnly = False
+        lista_asuntos.Items.Clear()
+        lista_asuntos.Hide()
+        subasunto.Enabled = False
+        estado_asunto.Text = ""
+        nombre_asunto.Text = "-"
+        responsable_asunto.Text = "-"
+        tlf_responsable.Text = "-"
+        email_responsable.Text = "-"
+        tipo_asunto_label.Text = "-"
+        tipos_horas_asunto = {}
+    End Sub
+
     Private Sub new_subasunto_Click(sender As Object, e As EventArgs) Handles new_subasunto.Click
         If asunto.Text <> "" And asunto.Text <> Nothing Then
             Dim nuevoSubasunto = New NuevoSubasunto_form
