@@ -118,8 +118,8 @@ Partial Public Class NuevoParte_form
             asunto.ReadOnly = True
             subasunto.ReadOnly = True
             If Not IsNothing(asuntos_ids) Then
-                Dim id_subasunto As String = asuntos_ids(asunto_old & "-" & subasunto_old_letra & subasunto_old_num)("id_subasunto")
-                Dim cod_subasunto As String = asunto_old & "-" & subasunto_old_letra & subasunto_old_num & subasunto_old_letra_post
+                Dim cod_subasunto As String = asunto_old & IIf(subasunto_old_letra <> "" Or subasunto_old_num <> "0" Or subasunto_old_letra_post <> "", "-" & subasunto_old_letra & IIf(subasunto_old_num <> "0", subasunto_old_num, "") & subasunto_old_letra_post, "")
+                Dim id_subasunto As String = asuntos_ids(cod_subasunto)("id_subasunto")
                 cargarInformacionExtra(id_subasunto, cod_subasunto)
             End If
             For Each campo As DictionaryEntry In camposHoras

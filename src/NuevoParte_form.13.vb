@@ -394,8 +394,9 @@ Partial Public Class NuevoParte_form
             lista_subasuntos.SelectedIndex = 0
         End If
         subasunto.Text = lista_subasuntos.SelectedItem.ToString
-        ' The delete button reads the sub-item id through this key.
-        AsuntoSel = asunto.Text & "-" & lista_subasuntos.SelectedItem.ToString
+        ' The delete button reads the sub-item id through this key. The base sub-item "0" is
+        ' keyed by the item alone.
+        AsuntoSel = asunto.Text & IIf(lista_subasuntos.SelectedItem.ToString = "0", "", "-" & lista_subasuntos.SelectedItem.ToString)
     End Sub
 
     Private Sub lista_subasuntos_KeyUp(sender As Object, e As KeyEventArgs) Handles lista_subasuntos.KeyUp

@@ -283,7 +283,7 @@ Partial Public Class NuevoParte_form
                 If cv <> "" Then
                     ' Every word typed must appear inside the entry, in any order. Each word
                     ' narrows the previous result.
-                    lista = lista.Where(Function(s) s.Contains(cv)).Select(Function(s) s).Distinct.ToArray
+                    lista = lista.Where(Function(s) s.ToLower.Contains(cv)).Select(Function(s) s).Distinct.ToArray
                 End If
             Next
 

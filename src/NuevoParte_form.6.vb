@@ -331,7 +331,7 @@ Partial Public Class NuevoParte_form
 
                 Using cmd As New MySqlCommand(consulta, BBDD.conexion, BBDD.myTrans)
                     cmd.Parameters.AddWithValue("@responsable", responsableSelect)
-                    cmd.Parameters.AddWithValue("@fecha", fecha_old)
+                    cmd.Parameters.AddWithValue("@fecha", f)
                     Using r = cmd.ExecuteReader()
                         ' If several reports match, the last row read wins. No rows leave 0, which
                         ' creates a new report below.

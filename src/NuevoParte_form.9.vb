@@ -116,7 +116,7 @@ Partial Public Class NuevoParte_form
             AsuntoSel = asunto.Text + "-" & sender._creado
         Else
             subasunto.Text = "0"
-            AsuntoSel = asunto.Text + "-0"
+            AsuntoSel = asunto.Text
         End If
 
         lista_subasuntos.Hide()
