@@ -106,7 +106,7 @@ Partial Public Class NuevoParte_form
                     id_empleado = IIf(reader.Item("cod_empleado") & "" = "", 0, Long.Parse(reader.Item("cod_empleado")))
                     nombre_empleado = IIf(reader.Item("empleado_picaje") & "" = "", "N/A", "(" & reader.Item("cod_RRHH") & ") " & reader.Item("empleado_picaje"))
                     id_empleado_old = IIf(reader.Item("empleado_old") & "" = "", "Null", reader.Item("empleado_old") & "")
-                    f_picaje_old = reader.Item("f_picaje_old") & ""
+                    f_picaje_old = Format(reader.Item("f_picaje_old"), "dd/MM/yyyy")
 
                     Dim f_picaje_array_old() As String = f_picaje_old.Split("/")
 

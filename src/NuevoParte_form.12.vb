@@ -59,7 +59,7 @@ Partial Public Class NuevoParte_form
                 cod_empleado = IIf(dr("cod_empleado") & "" = "", 0, Long.Parse(dr("cod_empleado")))
                 empleado_picaje = IIf(dr("empleado_picaje") & "" = "", "N/A", "(" & dr("cod_RRHH") & ") " & dr("empleado_picaje"))
                 empleado_old = IIf(dr("empleado_old") & "" = "", "Null", dr("empleado_old") & "")
-                fecha = dr("f_picaje_old") & ""
+                fecha = Format(dr("f_picaje_old"), "dd/MM/yyyy")
                 fecha = fecha.Split("/")(2) + "-" + fecha.Split("/")(1) + "-" + fecha.Split("/")(0)
                 fecha_old = fecha
                 id_historico_contrato_old = IIf(dr("id_historico_contrato_old") & "" = "", "Null", dr("id_historico_contrato_old") & "")

@@ -166,7 +166,7 @@ Partial Public Class NuevoParte_form
             If res.Item("fecha").ToString().Contains("0000-00-00") Then
                 fecha = Date.Now.Date.Year & "-" & Date.Now.Date.Month & Date.Now.Date.Day
             Else
-                fecha = CStr(res.Item("fecha") & "")
+                fecha = Format(res.Item("fecha"), "dd/MM/yyyy")
             End If
         End While
         res.Close()
@@ -202,7 +202,7 @@ Partial Public Class NuevoParte_form
         Dim fecha_ As New List(Of String)
         abrirAsincrona()
 
-        Dim fecha_select As String = ano.Value & "-" & mes.Value & "-" & dia.Value
+        Dim fecha_select As String = ano.Text & "-" & mes.Text & "-" & dia.Text
         fecha_.Add(fecha_select)
         If festivo_worker.CancellationPending Then
             e.Cancel = True
