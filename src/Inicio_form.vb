@@ -76,6 +76,14 @@ Public Class Inicio_form
         If empresa_sel = Nothing Then empresa_sel = "1"
     End Sub
 
+    Private Sub bt_picaje_Click(sender As Object, e As EventArgs) Handles bt_picaje.Click
+        Dim form As New NuevoParte_form
+        form._auth_id = _auth_id
+        form._miCnf = _miCnf
+        form._id_empresa = empresa_sel
+        form.Show()
+    End Sub
+
     Private Sub Inicio_form_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
             Dim nuevo As New VentanaAyuda
