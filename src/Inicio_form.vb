@@ -84,6 +84,24 @@ Public Class Inicio_form
         End If
     End Sub
 
+    Private Sub bt_configuracion_Click(sender As Object, e As EventArgs) Handles bt_configuracion.Click
+        Dim loader As New ventanaLoad
+        loader.Show()
+        Dim frm As New configuracion_form
+        frm._auth_id = _auth_id
+        frm._miCnf = _miCnf
+        frm._parent = Me
+        frm._id_empresa = empresa_sel
+        frm.Show()
+    End Sub
+
+    Private Sub bt_calendarios_Click(sender As Object, e As EventArgs) Handles bt_calendarios.Click
+        Dim frm As New ReformaCalendario_form
+        frm._auth_id = _auth_id
+        frm._id_empresa = empresa_sel
+        frm.ShowDialog()
+    End Sub
+
     Private Sub Inicio_form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Application.Exit()
     End Sub
