@@ -313,7 +313,7 @@ Public Class ReformaCalendarioDetalles
         cargarAlertasCalCentro()
     End Sub
 
-    Private Sub cargarHorario()
+    Private Sub cargarHorario(Optional porDefecto As Boolean = True)
         Dim bbk As New BBDD
 
         grid_horario.DataSource = Nothing
@@ -372,7 +372,7 @@ Public Class ReformaCalendarioDetalles
             grid_horario.Columns(5).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             grid_horario.Columns(6).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             bbk.cerrarConexion()
-            If dt.Rows.Count = 0 Then cargarHorarioPorDef()
+            If dt.Rows.Count = 0 And porDefecto Then cargarHorarioPorDef()
         Catch ex As MySqlException
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga Horas Calendario", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
@@ -432,7 +432,7 @@ Public Class ReformaCalendarioDetalles
             dr.Close()
             bbk1.cerrarConexion()
             bbk2.cerrarConexion()
-            cargarHorario()
+            cargarHorario(False)
         Catch ex As MySqlException
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Insertar horario por defecto.", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
