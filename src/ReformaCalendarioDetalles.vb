@@ -821,11 +821,12 @@ Public Class ReformaCalendarioDetalles
 
 
     Private Sub BackgroundWorker2_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        getDatosCalendario()
+        ' The grids and combos belong to the UI thread, so both workers fill them there.
+        EndInvoke(BeginInvoke(New MethodInvoker(AddressOf getDatosCalendario)))
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        cargarCombos()
+        EndInvoke(BeginInvoke(New MethodInvoker(AddressOf cargarCombos)))
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted

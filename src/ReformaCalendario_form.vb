@@ -29,8 +29,8 @@ Public Class ReformaCalendario_form
     Private Sub ReformaCalendario_form_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim tools As New Tools
         tools.CenterForm(Me, Me.ParentForm)
-        ' The year list is filled on the worker, and the first selection is made in
-        ' RunWorkerCompleted. That selection is what triggers the first grid load.
+        ' The worker hands the filling of the year list to the UI thread, and the first selection
+        ' is made in RunWorkerCompleted. That selection is what triggers the first grid load.
         BackgroundWorker2.RunWorkerAsync()
     End Sub
 
@@ -659,7 +659,8 @@ Public Class ReformaCalendario_form
     End Sub
 
     Private Sub BackgroundWorker2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        cargarComboAños()
+        ' The combo belongs to the UI thread, so it is filled there.
+        EndInvoke(BeginInvoke(New MethodInvoker(AddressOf cargarComboAños)))
     End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
