@@ -87,4 +87,12 @@ Public Class Inicio_form
     Private Sub Inicio_form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Application.Exit()
     End Sub
+
+    Private Sub bt_subcontratas_Click(sender As Object, e As EventArgs) Handles bt_subcontratas.Click
+        Dim frm As New Subcontratas_form
+        frm._auth_id = _auth_id
+        frm._miCnf = _miCnf
+        frm._id_empresa = empresa_sel
+        frm.Show()
+    End Sub
 End Class
