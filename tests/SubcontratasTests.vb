@@ -77,4 +77,16 @@ Public Class SubcontratasTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SinEttNoGuardaElContrato()
+        prepararDatos()
+        Using dialogos As New Dialogos
+            Dim frm As Subcontratas_form = abrirVentana()
+            frm.bt_nuevo_contrato.PerformClick()
+            Assert.Equal({"Elija la ETT del contrato"}, dialogos.Textos.ToArray)
+            Assert.Equal(1L, Bd.Valor("SELECT COUNT(*) FROM etts_contrato_pedido WHERE id_centro_cotizacion = 9220"))
+            frm.Close()
+        End Using
+    End Sub
+
 End Class
