@@ -44,6 +44,7 @@ Partial Public Class Subcontratas_form
     Dim modificar_documento As Integer = 0
     Dim ruta_archivos As String = ""
     Dim err As ControlErrores = New ControlErrores
+    Dim tool As Tools = New Tools
 
     Public Sub New()
         InitializeComponent()
@@ -65,6 +66,7 @@ Partial Public Class Subcontratas_form
     End Sub
 
     Private Sub Subcontratas_form_Load(sender As Object, e As EventArgs) Handles Me.Load
+        tool.CenterForm(Me, Me.ParentForm)
         subcontratas = New Subcontratas(_id_empresa, CStr(_auth_id))
 
         ' The user's companies are the _miCnf entries whose key contains "empresa", as in the
@@ -134,6 +136,12 @@ Partial Public Class Subcontratas_form
         Next
         lista.Items.Clear()
         lista.Items.AddRange(datsource)
+        ' As in the program's other searches, a letter that leaves no match is taken back; the
+        ' shorter text runs this search again.
+        If datsource.Count = 0 And campo.Text <> "" Then
+            campo.Text = campo.Text.Remove(campo.Text.Length - 1)
+            campo.Select(campo.Text.Length, 0)
+        End If
         Return datsource.Count
     End Function
 
@@ -151,6 +159,7 @@ Partial Public Class Subcontratas_form
             ' Detached while the chosen name is written, so the search does not run on it.
             RemoveHandler Etts.TextChanged, AddressOf Etts_TextChanged
             Etts.Text = EttsSelect
+            Etts.Select(Etts.Text.Length, 0)
             AddHandler Etts.TextChanged, AddressOf Etts_TextChanged
             ' getEtts gives the IdProveedor of the ETT, and getEtts_centro_cotiz its centre under
             ' that IdProveedor.
@@ -190,6 +199,7 @@ Partial Public Class Subcontratas_form
             Dim centro As String = Lista_centrocotizacion.SelectedItem.ToString
             RemoveHandler centro_cotizacion.TextChanged, AddressOf centro_cotizacion_TextChanged
             centro_cotizacion.Text = centro
+            centro_cotizacion.Select(centro_cotizacion.Text.Length, 0)
             AddHandler centro_cotizacion.TextChanged, AddressOf centro_cotizacion_TextChanged
             centroscotizacionSelect = Centroscotizacion_ids(centro)("id_centro_cotizacion").ToString
             ccc.Text = Centroscotizacion_ids(centro)("cuenta_cotizacion") & ""
@@ -249,6 +259,7 @@ Partial Public Class Subcontratas_form
         If Lista_pedido.SelectedIndex >= 0 Then
             RemoveHandler pedido.TextChanged, AddressOf pedido_TextChanged
             pedido.Text = Lista_pedido.SelectedItem.ToString
+            pedido.Select(pedido.Text.Length, 0)
             AddHandler pedido.TextChanged, AddressOf pedido_TextChanged
             pedidosSelect = pedidos_ids(pedido.Text)("id_pedido").ToString
         End If
@@ -269,6 +280,7 @@ Partial Public Class Subcontratas_form
         If Lista_pedidos_empleados.SelectedIndex >= 0 Then
             RemoveHandler Pedido_empleados.TextChanged, AddressOf Pedido_empleados_TextChanged
             Pedido_empleados.Text = Lista_pedidos_empleados.SelectedItem.ToString
+            Pedido_empleados.Select(Pedido_empleados.Text.Length, 0)
             AddHandler Pedido_empleados.TextChanged, AddressOf Pedido_empleados_TextChanged
             Dim contrato As DataRow = pedidos_empleados_ids(Pedido_empleados.Text)
             pedidos_empleadosSelect = contrato("id_contrato_ett").ToString
@@ -295,6 +307,7 @@ Partial Public Class Subcontratas_form
         If Lista_empleados.SelectedIndex >= 0 Then
             RemoveHandler Empleado.TextChanged, AddressOf Empleado_TextChanged
             Empleado.Text = Lista_empleados.SelectedItem.ToString
+            Empleado.Select(Empleado.Text.Length, 0)
             AddHandler Empleado.TextChanged, AddressOf Empleado_TextChanged
             empleadosSelect = Empleados_ids(Empleado.Text)("cod_empleado").ToString
         End If

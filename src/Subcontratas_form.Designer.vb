@@ -203,7 +203,7 @@ Partial Class Subcontratas_form
         Me.TabControl1.Location = New System.Drawing.Point(0, 0)
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
-        Me.TabControl1.Size = New System.Drawing.Size(1270, 780)
+        Me.TabControl1.Size = New System.Drawing.Size(1060, 760)
         Me.TabControl1.TabIndex = 0
         '
         'TabPage_subcontratas
@@ -215,7 +215,7 @@ Partial Class Subcontratas_form
         Me.TabPage_subcontratas.Location = New System.Drawing.Point(4, 22)
         Me.TabPage_subcontratas.Name = "TabPage_subcontratas"
         Me.TabPage_subcontratas.Padding = New System.Windows.Forms.Padding(3)
-        Me.TabPage_subcontratas.Size = New System.Drawing.Size(1262, 754)
+        Me.TabPage_subcontratas.Size = New System.Drawing.Size(1052, 734)
         Me.TabPage_subcontratas.TabIndex = 0
         Me.TabPage_subcontratas.Text = "ETTs y contratos"
         Me.TabPage_subcontratas.UseVisualStyleBackColor = True
@@ -229,7 +229,7 @@ Partial Class Subcontratas_form
         Me.TabPage_empl_subc.Location = New System.Drawing.Point(4, 22)
         Me.TabPage_empl_subc.Name = "TabPage_empl_subc"
         Me.TabPage_empl_subc.Padding = New System.Windows.Forms.Padding(3)
-        Me.TabPage_empl_subc.Size = New System.Drawing.Size(1262, 754)
+        Me.TabPage_empl_subc.Size = New System.Drawing.Size(1052, 734)
         Me.TabPage_empl_subc.TabIndex = 1
         Me.TabPage_empl_subc.Text = "Empleados ETT"
         Me.TabPage_empl_subc.UseVisualStyleBackColor = True
@@ -240,7 +240,7 @@ Partial Class Subcontratas_form
         Me.TabPage_certificar.Location = New System.Drawing.Point(4, 22)
         Me.TabPage_certificar.Name = "TabPage_certificar"
         Me.TabPage_certificar.Padding = New System.Windows.Forms.Padding(3)
-        Me.TabPage_certificar.Size = New System.Drawing.Size(1262, 754)
+        Me.TabPage_certificar.Size = New System.Drawing.Size(1052, 734)
         Me.TabPage_certificar.TabIndex = 2
         Me.TabPage_certificar.Text = "Certificar"
         Me.TabPage_certificar.UseVisualStyleBackColor = True
@@ -282,7 +282,7 @@ Partial Class Subcontratas_form
         Me.Panel1.Controls.Add(Me.lista_subcontratas)
         Me.Panel1.Location = New System.Drawing.Point(6, 6)
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(1246, 500)
+        Me.Panel1.Size = New System.Drawing.Size(1040, 500)
         Me.Panel1.TabIndex = 0
         '
         'Label23
@@ -512,7 +512,7 @@ Partial Class Subcontratas_form
         'Label29
         '
         Me.Label29.AutoSize = True
-        Me.Label29.Location = New System.Drawing.Point(520, 10)
+        Me.Label29.Location = New System.Drawing.Point(510, 10)
         Me.Label29.Name = "Label29"
         Me.Label29.Size = New System.Drawing.Size(108, 13)
         Me.Label29.TabIndex = 26
@@ -522,16 +522,16 @@ Partial Class Subcontratas_form
         '
         Me.grid_contratos_ett.AllowUserToAddRows = False
         Me.grid_contratos_ett.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.grid_contratos_ett.Location = New System.Drawing.Point(520, 28)
+        Me.grid_contratos_ett.Location = New System.Drawing.Point(510, 28)
         Me.grid_contratos_ett.Name = "grid_contratos_ett"
         Me.grid_contratos_ett.ReadOnly = True
-        Me.grid_contratos_ett.Size = New System.Drawing.Size(716, 230)
+        Me.grid_contratos_ett.Size = New System.Drawing.Size(520, 230)
         Me.grid_contratos_ett.TabIndex = 27
         '
         'Label12
         '
         Me.Label12.AutoSize = True
-        Me.Label12.Location = New System.Drawing.Point(520, 268)
+        Me.Label12.Location = New System.Drawing.Point(510, 268)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(48, 13)
         Me.Label12.TabIndex = 28
@@ -540,15 +540,15 @@ Partial Class Subcontratas_form
         'dtg_pedidos_cybenor
         '
         Me.dtg_pedidos_cybenor.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dtg_pedidos_cybenor.Location = New System.Drawing.Point(520, 286)
+        Me.dtg_pedidos_cybenor.Location = New System.Drawing.Point(510, 286)
         Me.dtg_pedidos_cybenor.Name = "dtg_pedidos_cybenor"
-        Me.dtg_pedidos_cybenor.Size = New System.Drawing.Size(350, 200)
+        Me.dtg_pedidos_cybenor.Size = New System.Drawing.Size(255, 200)
         Me.dtg_pedidos_cybenor.TabIndex = 29
         '
         'Label1
         '
         Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(880, 268)
+        Me.Label1.Location = New System.Drawing.Point(775, 268)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(73, 13)
         Me.Label1.TabIndex = 30
@@ -557,9 +557,9 @@ Partial Class Subcontratas_form
         'lista_subcontratas
         '
         Me.lista_subcontratas.FormattingEnabled = True
-        Me.lista_subcontratas.Location = New System.Drawing.Point(880, 286)
+        Me.lista_subcontratas.Location = New System.Drawing.Point(775, 286)
         Me.lista_subcontratas.Name = "lista_subcontratas"
-        Me.lista_subcontratas.Size = New System.Drawing.Size(356, 199)
+        Me.lista_subcontratas.Size = New System.Drawing.Size(255, 199)
         Me.lista_subcontratas.TabIndex = 31
         '
         'Panel5
@@ -687,7 +687,7 @@ Partial Class Subcontratas_form
         Me.Panel6.Controls.Add(Me.Button5)
         Me.Panel6.Location = New System.Drawing.Point(302, 512)
         Me.Panel6.Name = "Panel6"
-        Me.Panel6.Size = New System.Drawing.Size(560, 215)
+        Me.Panel6.Size = New System.Drawing.Size(460, 215)
         Me.Panel6.TabIndex = 2
         '
         'Label25
@@ -712,7 +712,7 @@ Partial Class Subcontratas_form
         '
         Me.tb_categorias_portugal.Location = New System.Drawing.Point(90, 31)
         Me.tb_categorias_portugal.Name = "tb_categorias_portugal"
-        Me.tb_categorias_portugal.Size = New System.Drawing.Size(200, 20)
+        Me.tb_categorias_portugal.Size = New System.Drawing.Size(150, 20)
         Me.tb_categorias_portugal.TabIndex = 2
         '
         'Lista_categorias_portugal
@@ -720,13 +720,13 @@ Partial Class Subcontratas_form
         Me.Lista_categorias_portugal.FormattingEnabled = True
         Me.Lista_categorias_portugal.Location = New System.Drawing.Point(90, 55)
         Me.Lista_categorias_portugal.Name = "Lista_categorias_portugal"
-        Me.Lista_categorias_portugal.Size = New System.Drawing.Size(200, 147)
+        Me.Lista_categorias_portugal.Size = New System.Drawing.Size(150, 147)
         Me.Lista_categorias_portugal.TabIndex = 3
         '
         'Label36
         '
         Me.Label36.AutoSize = True
-        Me.Label36.Location = New System.Drawing.Point(300, 34)
+        Me.Label36.Location = New System.Drawing.Point(250, 34)
         Me.Label36.Name = "Label36"
         Me.Label36.Size = New System.Drawing.Size(97, 13)
         Me.Label36.TabIndex = 4
@@ -734,7 +734,7 @@ Partial Class Subcontratas_form
         '
         'tb_coste_h_normal
         '
-        Me.tb_coste_h_normal.Location = New System.Drawing.Point(450, 31)
+        Me.tb_coste_h_normal.Location = New System.Drawing.Point(370, 31)
         Me.tb_coste_h_normal.Name = "tb_coste_h_normal"
         Me.tb_coste_h_normal.Size = New System.Drawing.Size(80, 20)
         Me.tb_coste_h_normal.TabIndex = 5
@@ -742,7 +742,7 @@ Partial Class Subcontratas_form
         'Label37
         '
         Me.Label37.AutoSize = True
-        Me.Label37.Location = New System.Drawing.Point(300, 58)
+        Me.Label37.Location = New System.Drawing.Point(250, 58)
         Me.Label37.Name = "Label37"
         Me.Label37.Size = New System.Drawing.Size(73, 13)
         Me.Label37.TabIndex = 6
@@ -750,7 +750,7 @@ Partial Class Subcontratas_form
         '
         'tb_hora_hasta14
         '
-        Me.tb_hora_hasta14.Location = New System.Drawing.Point(450, 55)
+        Me.tb_hora_hasta14.Location = New System.Drawing.Point(370, 55)
         Me.tb_hora_hasta14.Name = "tb_hora_hasta14"
         Me.tb_hora_hasta14.Size = New System.Drawing.Size(80, 20)
         Me.tb_hora_hasta14.TabIndex = 7
@@ -758,7 +758,7 @@ Partial Class Subcontratas_form
         'Label38
         '
         Me.Label38.AutoSize = True
-        Me.Label38.Location = New System.Drawing.Point(300, 82)
+        Me.Label38.Location = New System.Drawing.Point(250, 82)
         Me.Label38.Name = "Label38"
         Me.Label38.Size = New System.Drawing.Size(83, 13)
         Me.Label38.TabIndex = 8
@@ -766,7 +766,7 @@ Partial Class Subcontratas_form
         '
         'tb_hora_mas14
         '
-        Me.tb_hora_mas14.Location = New System.Drawing.Point(450, 79)
+        Me.tb_hora_mas14.Location = New System.Drawing.Point(370, 79)
         Me.tb_hora_mas14.Name = "tb_hora_mas14"
         Me.tb_hora_mas14.Size = New System.Drawing.Size(80, 20)
         Me.tb_hora_mas14.TabIndex = 9
@@ -774,7 +774,7 @@ Partial Class Subcontratas_form
         'Label43
         '
         Me.Label43.AutoSize = True
-        Me.Label43.Location = New System.Drawing.Point(300, 106)
+        Me.Label43.Location = New System.Drawing.Point(250, 106)
         Me.Label43.Name = "Label43"
         Me.Label43.Size = New System.Drawing.Size(71, 13)
         Me.Label43.TabIndex = 10
@@ -782,7 +782,7 @@ Partial Class Subcontratas_form
         '
         'tb_porc_incidencia
         '
-        Me.tb_porc_incidencia.Location = New System.Drawing.Point(450, 103)
+        Me.tb_porc_incidencia.Location = New System.Drawing.Point(370, 103)
         Me.tb_porc_incidencia.Name = "tb_porc_incidencia"
         Me.tb_porc_incidencia.Size = New System.Drawing.Size(80, 20)
         Me.tb_porc_incidencia.TabIndex = 11
@@ -790,7 +790,7 @@ Partial Class Subcontratas_form
         'Label40
         '
         Me.Label40.AutoSize = True
-        Me.Label40.Location = New System.Drawing.Point(300, 130)
+        Me.Label40.Location = New System.Drawing.Point(250, 130)
         Me.Label40.Name = "Label40"
         Me.Label40.Size = New System.Drawing.Size(45, 13)
         Me.Label40.TabIndex = 12
@@ -798,7 +798,7 @@ Partial Class Subcontratas_form
         '
         'tb_porc_dieta
         '
-        Me.tb_porc_dieta.Location = New System.Drawing.Point(450, 127)
+        Me.tb_porc_dieta.Location = New System.Drawing.Point(370, 127)
         Me.tb_porc_dieta.Name = "tb_porc_dieta"
         Me.tb_porc_dieta.Size = New System.Drawing.Size(80, 20)
         Me.tb_porc_dieta.TabIndex = 13
@@ -806,7 +806,7 @@ Partial Class Subcontratas_form
         'Label39
         '
         Me.Label39.AutoSize = True
-        Me.Label39.Location = New System.Drawing.Point(300, 154)
+        Me.Label39.Location = New System.Drawing.Point(250, 154)
         Me.Label39.Name = "Label39"
         Me.Label39.Size = New System.Drawing.Size(96, 13)
         Me.Label39.TabIndex = 14
@@ -814,14 +814,14 @@ Partial Class Subcontratas_form
         '
         'tb_porc_desplazamiento
         '
-        Me.tb_porc_desplazamiento.Location = New System.Drawing.Point(450, 151)
+        Me.tb_porc_desplazamiento.Location = New System.Drawing.Point(370, 151)
         Me.tb_porc_desplazamiento.Name = "tb_porc_desplazamiento"
         Me.tb_porc_desplazamiento.Size = New System.Drawing.Size(80, 20)
         Me.tb_porc_desplazamiento.TabIndex = 15
         '
         'Button5
         '
-        Me.Button5.Location = New System.Drawing.Point(450, 180)
+        Me.Button5.Location = New System.Drawing.Point(370, 180)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(80, 25)
         Me.Button5.TabIndex = 16
@@ -846,9 +846,9 @@ Partial Class Subcontratas_form
         Me.Panel_Documentos_Ett.Controls.Add(Me.Button8)
         Me.Panel_Documentos_Ett.Controls.Add(Me.Button3)
         Me.Panel_Documentos_Ett.Controls.Add(Me.Button11)
-        Me.Panel_Documentos_Ett.Location = New System.Drawing.Point(868, 512)
+        Me.Panel_Documentos_Ett.Location = New System.Drawing.Point(768, 512)
         Me.Panel_Documentos_Ett.Name = "Panel_Documentos_Ett"
-        Me.Panel_Documentos_Ett.Size = New System.Drawing.Size(378, 215)
+        Me.Panel_Documentos_Ett.Size = New System.Drawing.Size(278, 215)
         Me.Panel_Documentos_Ett.TabIndex = 3
         '
         'Label11
@@ -862,15 +862,15 @@ Partial Class Subcontratas_form
         '
         'Numero_document
         '
-        Me.Numero_document.Location = New System.Drawing.Point(110, 6)
+        Me.Numero_document.Location = New System.Drawing.Point(90, 6)
         Me.Numero_document.Name = "Numero_document"
-        Me.Numero_document.Size = New System.Drawing.Size(150, 20)
+        Me.Numero_document.Size = New System.Drawing.Size(180, 20)
         Me.Numero_document.TabIndex = 1
         '
         'ChB_Document
         '
         Me.ChB_Document.AutoSize = True
-        Me.ChB_Document.Location = New System.Drawing.Point(270, 8)
+        Me.ChB_Document.Location = New System.Drawing.Point(6, 32)
         Me.ChB_Document.Name = "ChB_Document"
         Me.ChB_Document.Size = New System.Drawing.Size(80, 17)
         Me.ChB_Document.TabIndex = 2
@@ -880,39 +880,39 @@ Partial Class Subcontratas_form
         'DateTimePicker_inicio
         '
         Me.DateTimePicker_inicio.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker_inicio.Location = New System.Drawing.Point(110, 32)
+        Me.DateTimePicker_inicio.Location = New System.Drawing.Point(6, 56)
         Me.DateTimePicker_inicio.Name = "DateTimePicker_inicio"
-        Me.DateTimePicker_inicio.Size = New System.Drawing.Size(120, 20)
+        Me.DateTimePicker_inicio.Size = New System.Drawing.Size(130, 20)
         Me.DateTimePicker_inicio.TabIndex = 3
         '
         'DateTimePicker_fin
         '
         Me.DateTimePicker_fin.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker_fin.Location = New System.Drawing.Point(240, 32)
+        Me.DateTimePicker_fin.Location = New System.Drawing.Point(140, 56)
         Me.DateTimePicker_fin.Name = "DateTimePicker_fin"
-        Me.DateTimePicker_fin.Size = New System.Drawing.Size(120, 20)
+        Me.DateTimePicker_fin.Size = New System.Drawing.Size(130, 20)
         Me.DateTimePicker_fin.TabIndex = 4
         '
         'DateTimePicker3
         '
         Me.DateTimePicker3.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker3.Location = New System.Drawing.Point(110, 58)
+        Me.DateTimePicker3.Location = New System.Drawing.Point(6, 80)
         Me.DateTimePicker3.Name = "DateTimePicker3"
-        Me.DateTimePicker3.Size = New System.Drawing.Size(120, 20)
+        Me.DateTimePicker3.Size = New System.Drawing.Size(130, 20)
         Me.DateTimePicker3.TabIndex = 5
         '
         'DateTimePicker5
         '
         Me.DateTimePicker5.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker5.Location = New System.Drawing.Point(240, 58)
+        Me.DateTimePicker5.Location = New System.Drawing.Point(140, 80)
         Me.DateTimePicker5.Name = "DateTimePicker5"
-        Me.DateTimePicker5.Size = New System.Drawing.Size(120, 20)
+        Me.DateTimePicker5.Size = New System.Drawing.Size(130, 20)
         Me.DateTimePicker5.TabIndex = 6
         '
         'CheckBox5
         '
         Me.CheckBox5.AutoSize = True
-        Me.CheckBox5.Location = New System.Drawing.Point(6, 86)
+        Me.CheckBox5.Location = New System.Drawing.Point(140, 32)
         Me.CheckBox5.Name = "CheckBox5"
         Me.CheckBox5.Size = New System.Drawing.Size(81, 17)
         Me.CheckBox5.TabIndex = 7
@@ -921,61 +921,61 @@ Partial Class Subcontratas_form
         '
         'TextBox21
         '
-        Me.TextBox21.Location = New System.Drawing.Point(110, 84)
+        Me.TextBox21.Location = New System.Drawing.Point(6, 104)
         Me.TextBox21.Name = "TextBox21"
-        Me.TextBox21.Size = New System.Drawing.Size(250, 20)
+        Me.TextBox21.Size = New System.Drawing.Size(264, 20)
         Me.TextBox21.TabIndex = 8
         '
         'Importar
         '
-        Me.Importar.Location = New System.Drawing.Point(6, 112)
+        Me.Importar.Location = New System.Drawing.Point(6, 130)
         Me.Importar.Name = "Importar"
-        Me.Importar.Size = New System.Drawing.Size(110, 25)
+        Me.Importar.Size = New System.Drawing.Size(85, 25)
         Me.Importar.TabIndex = 9
         Me.Importar.Text = "Importar"
         Me.Importar.UseVisualStyleBackColor = True
         '
         'Button_Anadir
         '
-        Me.Button_Anadir.Location = New System.Drawing.Point(122, 112)
+        Me.Button_Anadir.Location = New System.Drawing.Point(96, 130)
         Me.Button_Anadir.Name = "Button_Anadir"
-        Me.Button_Anadir.Size = New System.Drawing.Size(110, 25)
+        Me.Button_Anadir.Size = New System.Drawing.Size(85, 25)
         Me.Button_Anadir.TabIndex = 10
         Me.Button_Anadir.Text = "Añadir"
         Me.Button_Anadir.UseVisualStyleBackColor = True
         '
         'Button_Modificar
         '
-        Me.Button_Modificar.Location = New System.Drawing.Point(238, 112)
+        Me.Button_Modificar.Location = New System.Drawing.Point(186, 130)
         Me.Button_Modificar.Name = "Button_Modificar"
-        Me.Button_Modificar.Size = New System.Drawing.Size(110, 25)
+        Me.Button_Modificar.Size = New System.Drawing.Size(85, 25)
         Me.Button_Modificar.TabIndex = 11
         Me.Button_Modificar.Text = "Modificar"
         Me.Button_Modificar.UseVisualStyleBackColor = True
         '
         'Button8
         '
-        Me.Button8.Location = New System.Drawing.Point(6, 142)
+        Me.Button8.Location = New System.Drawing.Point(6, 160)
         Me.Button8.Name = "Button8"
-        Me.Button8.Size = New System.Drawing.Size(110, 25)
+        Me.Button8.Size = New System.Drawing.Size(85, 25)
         Me.Button8.TabIndex = 12
         Me.Button8.Text = "Button8"
         Me.Button8.UseVisualStyleBackColor = True
         '
         'Button3
         '
-        Me.Button3.Location = New System.Drawing.Point(122, 142)
+        Me.Button3.Location = New System.Drawing.Point(96, 160)
         Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(110, 25)
+        Me.Button3.Size = New System.Drawing.Size(85, 25)
         Me.Button3.TabIndex = 13
         Me.Button3.Text = "Button3"
         Me.Button3.UseVisualStyleBackColor = True
         '
         'Button11
         '
-        Me.Button11.Location = New System.Drawing.Point(238, 142)
+        Me.Button11.Location = New System.Drawing.Point(186, 160)
         Me.Button11.Name = "Button11"
-        Me.Button11.Size = New System.Drawing.Size(110, 25)
+        Me.Button11.Size = New System.Drawing.Size(85, 25)
         Me.Button11.TabIndex = 14
         Me.Button11.Text = "Button11"
         Me.Button11.UseVisualStyleBackColor = True
@@ -1025,7 +1025,7 @@ Partial Class Subcontratas_form
         Me.Panel3.Controls.Add(Me.Button2)
         Me.Panel3.Location = New System.Drawing.Point(6, 6)
         Me.Panel3.Name = "Panel3"
-        Me.Panel3.Size = New System.Drawing.Size(620, 720)
+        Me.Panel3.Size = New System.Drawing.Size(500, 720)
         Me.Panel3.TabIndex = 0
         '
         'Label26
@@ -1047,7 +1047,7 @@ Partial Class Subcontratas_form
         'info_empleados
         '
         Me.info_empleados.AutoSize = True
-        Me.info_empleados.Location = New System.Drawing.Point(480, 13)
+        Me.info_empleados.Location = New System.Drawing.Point(10, 36)
         Me.info_empleados.Name = "info_empleados"
         Me.info_empleados.Size = New System.Drawing.Size(0, 13)
         Me.info_empleados.TabIndex = 2
@@ -1380,9 +1380,9 @@ Partial Class Subcontratas_form
         Me.Panel2.Controls.Add(Me.CheckBox3)
         Me.Panel2.Controls.Add(Me.CheckBox4)
         Me.Panel2.Controls.Add(Me.Button1)
-        Me.Panel2.Location = New System.Drawing.Point(632, 6)
+        Me.Panel2.Location = New System.Drawing.Point(512, 6)
         Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(300, 330)
+        Me.Panel2.Size = New System.Drawing.Size(260, 330)
         Me.Panel2.TabIndex = 1
         '
         'Label48
@@ -1398,7 +1398,7 @@ Partial Class Subcontratas_form
         '
         Me.TextBox2.Location = New System.Drawing.Point(110, 6)
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(180, 20)
+        Me.TextBox2.Size = New System.Drawing.Size(140, 20)
         Me.TextBox2.TabIndex = 1
         '
         'Label49
@@ -1414,7 +1414,7 @@ Partial Class Subcontratas_form
         '
         Me.TextBox3.Location = New System.Drawing.Point(110, 32)
         Me.TextBox3.Name = "TextBox3"
-        Me.TextBox3.Size = New System.Drawing.Size(180, 20)
+        Me.TextBox3.Size = New System.Drawing.Size(140, 20)
         Me.TextBox3.TabIndex = 3
         '
         'Label50
@@ -1430,7 +1430,7 @@ Partial Class Subcontratas_form
         '
         Me.TextBox18.Location = New System.Drawing.Point(110, 58)
         Me.TextBox18.Name = "TextBox18"
-        Me.TextBox18.Size = New System.Drawing.Size(180, 20)
+        Me.TextBox18.Size = New System.Drawing.Size(140, 20)
         Me.TextBox18.TabIndex = 5
         '
         'Label51
@@ -1446,7 +1446,7 @@ Partial Class Subcontratas_form
         '
         Me.TextBox19.Location = New System.Drawing.Point(110, 84)
         Me.TextBox19.Name = "TextBox19"
-        Me.TextBox19.Size = New System.Drawing.Size(180, 20)
+        Me.TextBox19.Size = New System.Drawing.Size(140, 20)
         Me.TextBox19.TabIndex = 7
         '
         'Label52
@@ -1462,7 +1462,7 @@ Partial Class Subcontratas_form
         '
         Me.TextBox20.Location = New System.Drawing.Point(110, 110)
         Me.TextBox20.Name = "TextBox20"
-        Me.TextBox20.Size = New System.Drawing.Size(180, 20)
+        Me.TextBox20.Size = New System.Drawing.Size(140, 20)
         Me.TextBox20.TabIndex = 9
         '
         'Label15
@@ -1503,7 +1503,7 @@ Partial Class Subcontratas_form
         'CheckBox2
         '
         Me.CheckBox2.AutoSize = True
-        Me.CheckBox2.Location = New System.Drawing.Point(150, 188)
+        Me.CheckBox2.Location = New System.Drawing.Point(130, 188)
         Me.CheckBox2.Name = "CheckBox2"
         Me.CheckBox2.Size = New System.Drawing.Size(81, 17)
         Me.CheckBox2.TabIndex = 14
@@ -1523,7 +1523,7 @@ Partial Class Subcontratas_form
         'CheckBox4
         '
         Me.CheckBox4.AutoSize = True
-        Me.CheckBox4.Location = New System.Drawing.Point(150, 211)
+        Me.CheckBox4.Location = New System.Drawing.Point(130, 211)
         Me.CheckBox4.Name = "CheckBox4"
         Me.CheckBox4.Size = New System.Drawing.Size(81, 17)
         Me.CheckBox4.TabIndex = 16
@@ -1544,9 +1544,9 @@ Partial Class Subcontratas_form
         Me.Panel4.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel4.Controls.Add(Me.DataGridView2)
         Me.Panel4.Controls.Add(Me.Button6)
-        Me.Panel4.Location = New System.Drawing.Point(938, 6)
+        Me.Panel4.Location = New System.Drawing.Point(778, 6)
         Me.Panel4.Name = "Panel4"
-        Me.Panel4.Size = New System.Drawing.Size(310, 330)
+        Me.Panel4.Size = New System.Drawing.Size(270, 330)
         Me.Panel4.TabIndex = 2
         '
         'DataGridView2
@@ -1554,7 +1554,7 @@ Partial Class Subcontratas_form
         Me.DataGridView2.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGridView2.Location = New System.Drawing.Point(6, 6)
         Me.DataGridView2.Name = "DataGridView2"
-        Me.DataGridView2.Size = New System.Drawing.Size(296, 280)
+        Me.DataGridView2.Size = New System.Drawing.Size(256, 280)
         Me.DataGridView2.TabIndex = 0
         '
         'Button6
@@ -1586,9 +1586,9 @@ Partial Class Subcontratas_form
         Me.Panel9.Controls.Add(Me.Label27)
         Me.Panel9.Controls.Add(Me.Label45)
         Me.Panel9.Controls.Add(Me.Label46)
-        Me.Panel9.Location = New System.Drawing.Point(632, 342)
+        Me.Panel9.Location = New System.Drawing.Point(512, 342)
         Me.Panel9.Name = "Panel9"
-        Me.Panel9.Size = New System.Drawing.Size(616, 136)
+        Me.Panel9.Size = New System.Drawing.Size(536, 136)
         Me.Panel9.TabIndex = 3
         '
         'Panel7
@@ -1597,7 +1597,7 @@ Partial Class Subcontratas_form
         Me.Panel7.Controls.Add(Me.bt_preciohora_personal)
         Me.Panel7.Location = New System.Drawing.Point(6, 6)
         Me.Panel7.Name = "Panel7"
-        Me.Panel7.Size = New System.Drawing.Size(300, 60)
+        Me.Panel7.Size = New System.Drawing.Size(260, 60)
         Me.Panel7.TabIndex = 0
         '
         'bt_preciohora_personal
@@ -1613,9 +1613,9 @@ Partial Class Subcontratas_form
         '
         Me.Panel8.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel8.Controls.Add(Me.bt_incidencias_personal)
-        Me.Panel8.Location = New System.Drawing.Point(312, 6)
+        Me.Panel8.Location = New System.Drawing.Point(272, 6)
         Me.Panel8.Name = "Panel8"
-        Me.Panel8.Size = New System.Drawing.Size(298, 60)
+        Me.Panel8.Size = New System.Drawing.Size(258, 60)
         Me.Panel8.TabIndex = 1
         '
         'bt_incidencias_personal
@@ -1638,15 +1638,15 @@ Partial Class Subcontratas_form
         '
         'TextBox9
         '
-        Me.TextBox9.Location = New System.Drawing.Point(64, 72)
+        Me.TextBox9.Location = New System.Drawing.Point(52, 72)
         Me.TextBox9.Name = "TextBox9"
-        Me.TextBox9.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox9.Size = New System.Drawing.Size(115, 20)
         Me.TextBox9.TabIndex = 3
         '
         'Label34
         '
         Me.Label34.AutoSize = True
-        Me.Label34.Location = New System.Drawing.Point(206, 75)
+        Me.Label34.Location = New System.Drawing.Point(181, 75)
         Me.Label34.Name = "Label34"
         Me.Label34.Size = New System.Drawing.Size(45, 13)
         Me.Label34.TabIndex = 4
@@ -1654,15 +1654,15 @@ Partial Class Subcontratas_form
         '
         'TextBox10
         '
-        Me.TextBox10.Location = New System.Drawing.Point(264, 72)
+        Me.TextBox10.Location = New System.Drawing.Point(227, 72)
         Me.TextBox10.Name = "TextBox10"
-        Me.TextBox10.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox10.Size = New System.Drawing.Size(115, 20)
         Me.TextBox10.TabIndex = 5
         '
         'Label35
         '
         Me.Label35.AutoSize = True
-        Me.Label35.Location = New System.Drawing.Point(406, 75)
+        Me.Label35.Location = New System.Drawing.Point(356, 75)
         Me.Label35.Name = "Label35"
         Me.Label35.Size = New System.Drawing.Size(45, 13)
         Me.Label35.TabIndex = 6
@@ -1670,9 +1670,9 @@ Partial Class Subcontratas_form
         '
         'TextBox11
         '
-        Me.TextBox11.Location = New System.Drawing.Point(464, 72)
+        Me.TextBox11.Location = New System.Drawing.Point(402, 72)
         Me.TextBox11.Name = "TextBox11"
-        Me.TextBox11.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox11.Size = New System.Drawing.Size(115, 20)
         Me.TextBox11.TabIndex = 7
         '
         'Label4
@@ -1687,7 +1687,7 @@ Partial Class Subcontratas_form
         'Label5
         '
         Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(72, 108)
+        Me.Label5.Location = New System.Drawing.Point(64, 108)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(45, 13)
         Me.Label5.TabIndex = 9
@@ -1696,7 +1696,7 @@ Partial Class Subcontratas_form
         'Label6
         '
         Me.Label6.AutoSize = True
-        Me.Label6.Location = New System.Drawing.Point(138, 108)
+        Me.Label6.Location = New System.Drawing.Point(122, 108)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(45, 13)
         Me.Label6.TabIndex = 10
@@ -1705,7 +1705,7 @@ Partial Class Subcontratas_form
         'Label8
         '
         Me.Label8.AutoSize = True
-        Me.Label8.Location = New System.Drawing.Point(204, 108)
+        Me.Label8.Location = New System.Drawing.Point(180, 108)
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(45, 13)
         Me.Label8.TabIndex = 11
@@ -1714,7 +1714,7 @@ Partial Class Subcontratas_form
         'Label22
         '
         Me.Label22.AutoSize = True
-        Me.Label22.Location = New System.Drawing.Point(270, 108)
+        Me.Label22.Location = New System.Drawing.Point(238, 108)
         Me.Label22.Name = "Label22"
         Me.Label22.Size = New System.Drawing.Size(45, 13)
         Me.Label22.TabIndex = 12
@@ -1723,7 +1723,7 @@ Partial Class Subcontratas_form
         'Label24
         '
         Me.Label24.AutoSize = True
-        Me.Label24.Location = New System.Drawing.Point(336, 108)
+        Me.Label24.Location = New System.Drawing.Point(296, 108)
         Me.Label24.Name = "Label24"
         Me.Label24.Size = New System.Drawing.Size(45, 13)
         Me.Label24.TabIndex = 13
@@ -1732,7 +1732,7 @@ Partial Class Subcontratas_form
         'Label27
         '
         Me.Label27.AutoSize = True
-        Me.Label27.Location = New System.Drawing.Point(402, 108)
+        Me.Label27.Location = New System.Drawing.Point(354, 108)
         Me.Label27.Name = "Label27"
         Me.Label27.Size = New System.Drawing.Size(45, 13)
         Me.Label27.TabIndex = 14
@@ -1741,7 +1741,7 @@ Partial Class Subcontratas_form
         'Label45
         '
         Me.Label45.AutoSize = True
-        Me.Label45.Location = New System.Drawing.Point(468, 108)
+        Me.Label45.Location = New System.Drawing.Point(412, 108)
         Me.Label45.Name = "Label45"
         Me.Label45.Size = New System.Drawing.Size(45, 13)
         Me.Label45.TabIndex = 15
@@ -1750,7 +1750,7 @@ Partial Class Subcontratas_form
         'Label46
         '
         Me.Label46.AutoSize = True
-        Me.Label46.Location = New System.Drawing.Point(534, 108)
+        Me.Label46.Location = New System.Drawing.Point(470, 108)
         Me.Label46.Name = "Label46"
         Me.Label46.Size = New System.Drawing.Size(45, 13)
         Me.Label46.TabIndex = 16
@@ -1767,7 +1767,7 @@ Partial Class Subcontratas_form
         Me.tlp_certificar.RowCount = 2
         Me.tlp_certificar.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.tlp_certificar.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.tlp_certificar.Size = New System.Drawing.Size(1256, 748)
+        Me.tlp_certificar.Size = New System.Drawing.Size(1046, 728)
         Me.tlp_certificar.TabIndex = 0
         '
         'BackgroundWorker_cargarDatos
@@ -1781,7 +1781,7 @@ Partial Class Subcontratas_form
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1270, 780)
+        Me.ClientSize = New System.Drawing.Size(1060, 760)
         Me.Controls.Add(Me.TabControl1)
         Me.Name = "Subcontratas_form"
         Me.Text = "Subcontratas"
