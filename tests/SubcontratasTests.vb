@@ -1,20 +1,24 @@
 Imports ControlDeHoras
 
+''' <summary>
+''' Subcontratas (J22) sobre filas propias: empresa 9220 (Murano 9922) con una cuenta ETT y su centro,
+''' el proveedor PJ22 en Murano con un pedido abierto y un contrato ya hecho, un empleado y una
+''' categoría. Se borran antes y después de cada prueba.
+''' </summary>
 Public Class SubcontratasTests
+    Implements IDisposable
 
-    ''' <summary>
-    ''' Filas propias: empresa 9220 (Murano 9922) con una cuenta ETT y su centro, el proveedor PJ22
-    ''' en Murano con un pedido abierto y un contrato ya hecho, un empleado y una categoría.
-    ''' </summary>
-    Private Sub prepararDatos()
-        Bd.Ejecutar("DELETE FROM etts_contrato_pedido WHERE id_centro_cotizacion = 9220;
+    Private Const borrarDatos As String = "DELETE FROM etts_contrato_pedido WHERE id_centro_cotizacion = 9220;
                      DELETE FROM centros_cotizacion WHERE id_centro_cotizacion = 9220;
                      DELETE FROM cuentas_cotizacion WHERE id_cuenta_cotizacion = 9220;
                      DELETE FROM empresas WHERE id_empresa = 9220;
                      DELETE FROM empleados WHERE cod_empleado = 9220;
                      DELETE FROM fr_puestos WHERE id_puesto = 9220;
                      DELETE FROM murano.murano_Proveedores WHERE CodigoProveedor = 'PJ22';
-                     DELETE FROM murano.murano_CabeceraPedidoProveedor WHERE IdPedidoPro = 'PEDJ22';")
+                     DELETE FROM murano.murano_CabeceraPedidoProveedor WHERE IdPedidoPro = 'PEDJ22';"
+
+    Public Sub New()
+        Bd.Ejecutar(borrarDatos)
         Bd.Ejecutar("INSERT INTO empresas (id_empresa, empresa, cod_empresa, cod_empresa_murano) VALUES (9220, 'Empresa J22', 'J22', 9922);
                      INSERT INTO cuentas_cotizacion (id_cuenta_cotizacion, cuenta_cotizacion, id_empresa, tipo_cc) VALUES (9220, 'CCC J22', 9220, 'ETT');
                      INSERT INTO centros_cotizacion (id_centro_cotizacion, centro_cotizacion, cod_empresa, id_cuenta_cotizacion, murano_CodigoEmpresa, murano_CodigoProveedor)
@@ -29,10 +33,15 @@ Public Class SubcontratasTests
                      INSERT INTO fr_puestos (id_puesto, puesto_pt) VALUES (9220, 'Categoria J22');")
     End Sub
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Bd.Ejecutar(borrarDatos)
+    End Sub
+
+    ''' <summary>Abre la ventana como lo hace la ventana principal y espera a que carguen las listas.</summary>
     Private Function abrirVentana() As Subcontratas_form
         Dim empresa As New Hashtable From {{"id_empresa", "9220"}, {"empresa", "Empresa J22"}, {"is_predeterminada", "1"}}
         Dim frm As New Subcontratas_form
-        frm._auth_id = 5
+        frm._auth_id = 9220
         frm._id_empresa = "9220"
         frm._miCnf = New Hashtable From {{"empresa9220", empresa}}
         frm.Show()
@@ -45,7 +54,6 @@ Public Class SubcontratasTests
 
     <Fact>
     Public Sub GuardaUnContratoDeLaEttElegida()
-        prepararDatos()
         Using dialogos As New Dialogos
             Dim frm As Subcontratas_form = abrirVentana()
 
@@ -79,7 +87,6 @@ Public Class SubcontratasTests
 
     <Fact>
     Public Sub SinEttNoGuardaElContrato()
-        prepararDatos()
         Using dialogos As New Dialogos
             Dim frm As Subcontratas_form = abrirVentana()
             frm.bt_nuevo_contrato.PerformClick()
