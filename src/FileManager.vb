@@ -1,21 +1,23 @@
 Public Class FileManager
 
-    Private path As String = "\\fileserver.example\Datos\04. Cybenor\Informes Autogenerados"
+    Private path As String = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, My.Settings.CarpetaInformes)
     Private path2 As String = ""
     Private tool As New Tools
 
     Private Sub FileManager_Load(sender As Object, e As EventArgs) Handles Me.Load
         tool.CenterForm(Me, ParentForm)
+        ' The reports create the folder when they save; before the first one it may not exist yet.
+        If Not IO.Directory.Exists(path) Then IO.Directory.CreateDirectory(path)
 
         For Each file_report As String In My.Computer.FileSystem.GetFiles(path)
             ' Count - 2 is index 0, the excel.png icon, only while ImageList1 holds exactly its
             ' two images in that order.
-            ListView1.Items.Add(file_report.Substring(file_report.LastIndexOf("\") + 1), ImageList1.Images.Count - 2)
+            ListView1.Items.Add(IO.Path.GetFileName(file_report), ImageList1.Images.Count - 2)
         Next
 
         For Each folder_report As String In My.Computer.FileSystem.GetDirectories(path)
             ' Count - 1 is index 1, the folder.png icon.
-            ListView1.Items.Add(folder_report.Substring(folder_report.LastIndexOf("\") + 1), ImageList1.Images.Count - 1)
+            ListView1.Items.Add(IO.Path.GetFileName(folder_report), ImageList1.Images.Count - 1)
         Next
 
         BringToFront()
@@ -40,11 +42,11 @@ Public Class FileManager
             ListView1.Clear()
 
             For Each file_report As String In My.Computer.FileSystem.GetFiles(path) 'Recorro los archivos
-                ListView1.Items.Add(file_report.Substring(file_report.LastIndexOf("\") + 1), ImageList1.Images.Count - 2) 'Recupero solo el nombre del archivo (sin la ruta)
+                ListView1.Items.Add(IO.Path.GetFileName(file_report), ImageList1.Images.Count - 2) 'Recupero solo el nombre del archivo (sin la ruta)
             Next
 
             For Each folder_report As String In My.Computer.FileSystem.GetDirectories(path) 'Recorro las carpetas
-                ListView1.Items.Add(folder_report.Substring(folder_report.LastIndexOf("\") + 1), ImageList1.Images.Count - 1) 'Recupero solo el nombre de la carpeta (sin la ruta)
+                ListView1.Items.Add(IO.Path.GetFileName(folder_report), ImageList1.Images.Count - 1) 'Recupero solo el nombre de la carpeta (sin la ruta)
             Next
 
         ElseIf My.Computer.FileSystem.FileExists(path2) Then 'Compruebo si es archivo

@@ -144,7 +144,7 @@ Partial Public Class GenerarInforme
                     oLibro.Worksheets("Hoja1").Range("a1").Select()
                     oLibro.SaveAs(dir & "\" & name & ".xlsx")
 
-                    System.Diagnostics.Process.Start(dir)
+                    abrirCarpeta(dir)
                     tool.log(_auth_id, "", "Info", "El informe " & name & " se ha generado correctamente", "", True)
                     ' Turned off so closing the unsaved-changes workbook does not prompt.
                     APP.DisplayAlerts = False

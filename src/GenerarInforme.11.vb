@@ -254,7 +254,7 @@ Partial Public Class GenerarInforme
                     wb.Worksheets(ultima_hoja).select()
                     wb.Worksheets(ultima_hoja).Range("a1").Select()
                     wb.SaveAs(ruta & "\" & nombre & ".xlsx")
-                    Process.Start(ruta)
+                    abrirCarpeta(ruta)
                     tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
 
 

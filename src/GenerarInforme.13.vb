@@ -182,7 +182,7 @@ Partial Public Class GenerarInforme
 
                     libro.SaveAs((carpeta + "\" & nombre & ".xlsx"))
 
-                    Process.Start(carpeta)
+                    abrirCarpeta(carpeta)
                     tool.log(Me._auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
 
                     appxls.DisplayAlerts = False

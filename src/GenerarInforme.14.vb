@@ -198,7 +198,7 @@ Partial Public Class GenerarInforme
                     xlsWorkBook.Worksheets("Hoja1").Range("a1").Select
 
                     xlsWorkBook.SaveAs(path & "\" & fichero & ".xlsx")
-                    Process.Start(path)
+                    abrirCarpeta(path)
                     tool.log(_auth_id, "", "Info", "El informe " & fichero & " se ha generado correctamente", "", True)
 
                     xlsApp.DisplayAlerts = False

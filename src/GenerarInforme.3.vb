@@ -5,6 +5,150 @@ Partial Public Class GenerarInforme
     Private fecha_fin As String
 
     ''' <summary>
+    ''' "Total horas operarios por centro": each employee's hours by hour type for every fase
+    ''' (subasunto) in the range, grouped by the work centre of the contract. With option F each
+    ''' centre gets its own sheet. Returns "0" once done, with or without data, "" when the name
+    ''' prompt is cancelled, and the error text on failure.
+    ''' </summary>
+    Public Function Generar_operariosCentro() As String
+        Dim res As String = ""
+        Dim carpeta As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Cybenor\Informes"
+        If Not IO.Directory.Exists(carpeta) Then IO.Directory.CreateDirectory(carpeta)
+        Dim nombre As String = comprobarNombre(carpeta, nombreFichero, "Nombre del fichero")
+        While nombre = ""
+            nombre = comprobarNombre(carpeta, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
+        End While
+        If nombre <> "-1" Then
+            Try
+                loader.loader.Style = ProgressBarStyle.Blocks
+                loader.loader.Text = "Preparando..."
+                loader.Show()
+
+                Dim oExcel As New Microsoft.Office.Interop.Excel.Application
+                oExcel.ScreenUpdating = False
+                Dim oLibro As Microsoft.Office.Interop.Excel.Workbook = oExcel.Workbooks.Add()
+
+                Dim con As New BBDD
+                If Not con.isOpen Then
+                    con.abrirConexion()
+                End If
+                Dim cmd As New MySqlConnector.MySqlCommand("", con.conexion)
+                cmd.Parameters.AddWithValue("@f_ini", fecha_inicio)
+                cmd.Parameters.AddWithValue("@f_fin", fecha_fin)
+                cmd.Parameters.AddWithValue("@id_empresa", _id_empresa)
+                cmd.Parameters.AddWithValue("@auth_id", _auth_id)
+                ' Each chosen list adds "column IN (@p0,@p1,...)"; an empty list adds no filter.
+                Dim filtros As String = ""
+                Dim listas As Object(,) = {{"ct.id_centro_trabajo", centros_id}, {"cc.id_cuenta_cotizacion", cc_id},
+                                           {"IFNULL(hc.cod_empleado, hp.id_empleado)", empleados_id}, {"hp.id_subasunto", asuntos_id}}
+                For l As Integer = 0 To 3
+                    Dim nombresParam As New List(Of String)
+                    For Each id As Object In listas(l, 1)
+                        nombresParam.Add("@l" & l & "_" & nombresParam.Count)
+                        cmd.Parameters.AddWithValue(nombresParam(nombresParam.Count - 1), id)
+                    Next
+                    If nombresParam.Count > 0 Then
+                        filtros &= " AND " & listas(l, 0) & " IN (" & String.Join(",", nombresParam) & ")"
+                    End If
+                Next
+                ' The first column is the centre, which names each block; the rest is written per row.
+                cmd.CommandText = "SELECT IFNULL(ct.centro_trabajo, '') AS centro,
+                        e.cod_RRHH,
+                        CONCAT(e.apellidos, ', ', e.nombre) AS Empleado,
+                        CONCAT(a.asunto, IF(su.siglas_prev <> '' OR su.subasunto <> 0 OR su.siglas_post <> '',
+                            CONCAT('-', su.siglas_prev, IF(su.subasunto <> 0, su.subasunto, ''), su.siglas_post), '')) AS Fase,
+                        SUM(IF(dp.id_tipo_hora = 1, dp.horas, 0)) AS `H.Normales`,
+                        SUM(IF(dp.id_tipo_hora = 2, dp.horas, 0)) AS `H.Extras`,
+                        SUM(IF(dp.id_tipo_hora = 3, dp.horas, 0)) AS `H.Festivos`,
+                        SUM(IF(dp.id_tipo_hora = 4, dp.horas, 0)) AS `H.Extras Mantenimiento`,
+                        SUM(IF(dp.id_tipo_hora = 5, dp.horas, 0)) AS `H.Extras Nocturnas`,
+                        SUM(IF(dp.id_tipo_hora = 6, dp.horas, 0)) AS `H.Nocturnas`,
+                        SUM(IF(dp.id_tipo_hora = 7, dp.horas, 0)) AS `H.Incapacidad Temporal`,
+                        SUM(IF(dp.id_tipo_hora = 8, dp.horas, 0)) AS `H.Vacaciones`,
+                        SUM(IF(dp.id_tipo_hora = 9, dp.horas, 0)) AS `H.Descanso Compensado`,
+                        SUM(IF(dp.id_tipo_hora = 10, dp.horas, 0)) AS `H.Consulta Medica`,
+                        SUM(IF(dp.id_tipo_hora = 11, dp.horas, 0)) AS `H.Alta Previa`,
+                        SUM(IF(dp.id_tipo_hora = 12, dp.horas, 0)) AS `H.Falta Injustificada`,
+                        SUM(IF(dp.id_tipo_hora = 13, dp.horas, 0)) AS `H.Sindicales`,
+                        SUM(IF(dp.id_tipo_hora = 14, dp.horas, 0)) AS `H.Permiso Retribuido`,
+                        SUM(IF(dp.id_tipo_hora = 15, dp.horas, 0)) AS `H.Permiso No Retribuido`,
+                        SUM(IF(dp.id_tipo_hora = 16, dp.horas, 0)) AS `H.Extras Festivos Mantenimiento`,
+                        SUM(IF(dp.id_tipo_hora = 17, dp.horas, 0)) AS `H.Extras Nocturnas Mantenimiento`,
+                        SUM(IF(dp.id_tipo_hora = 18, dp.horas, 0)) AS `H.Huelga`,
+                        SUM(IF(dp.id_tipo_hora = 19, dp.horas, 0)) AS `H.Sanciones`,
+                        SUM(IFNULL(dp.horas, 0)) AS `Total`
+                    FROM historico_picajes AS hp
+                    LEFT JOIN desglose_picaje AS dp ON dp.id_historico_picaje = hp.id_hist_picaje
+                    LEFT JOIN historico_contratos AS hc ON hc.id_historico_contrato = hp.id_historico_contrato
+                    LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion
+                    LEFT JOIN cuentas_cotizacion AS ccc ON ccc.id_cuenta_cotizacion = cc.id_cuenta_cotizacion
+                    LEFT JOIN contratos_centros_trabajo AS cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= hp.f_picaje AND (hp.f_picaje <= cct.f_fin OR cct.f_fin IS NULL)
+                    LEFT JOIN centros_trabajo AS ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
+                    LEFT JOIN empleados AS e ON e.cod_empleado = IFNULL(hc.cod_empleado, hp.id_empleado)
+                    LEFT JOIN subasuntos AS su ON su.id_subasunto = hp.id_subasunto
+                    LEFT JOIN asuntos AS a ON a.id_asunto = su.id_asunto
+                    LEFT JOIN delegaciones AS dlg ON dlg.id_delegacion = a.id_delegacion_libro_asuntos
+                    WHERE hp.f_picaje >= @f_ini AND hp.f_picaje <= @f_fin
+                    AND (dlg.id_empresa IN (SELECT id_empresa FROM empresas WHERE id_empresa = @id_empresa OR id_empresa_padre = @id_empresa) OR dlg.id_empresa IS NULL)
+                    AND (ccc.id_delegacion IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = @auth_id) OR ccc.id_delegacion IS NULL)" & filtros & "
+                    GROUP BY ct.id_centro_trabajo, e.cod_empleado, hp.id_subasunto
+                    ORDER BY centro, Empleado, Fase"
+                Dim dr As MySqlConnector.MySqlDataReader = cmd.ExecuteReader
+                Dim dt As New System.Data.DataTable
+                dt.Load(dr)
+                dr.Close()
+                Dim total As Integer = dt.Rows.Count
+                loader.loader.Text = "Generando..."
+                If total > 0 Then
+                    Dim fases As String = String.Join(", ", (From r As DataRow In dt.Rows Select CStr(r("Fase") & "")).Distinct())
+                    Dim centro As String = Nothing
+                    Dim hoja As String = ""
+                    Dim primeraHoja As String = ""
+                    Dim fila As Long = 0
+                    Dim n As Integer = 0
+                    For Each row As DataRow In dt.Rows
+                        If hoja = "" OrElse row("centro") <> centro Then
+                            hoja = insertar_centro_operariosCentro(oLibro, dt, "Fases: " & fases, row("centro"), opciones.Contains("F"), fila)
+                            If primeraHoja = "" Then primeraHoja = hoja
+                            centro = row("centro")
+                        End If
+                        insertar_empleado_operariosCentro(oLibro, row, fila, hoja)
+                        fila += 1
+                        n += 1
+                        loader.loader.Value = CInt(100 * n / total)
+                        loader.loader.Text = loader.loader.Value & "%"
+                    Next
+                    ' The report sheets exist now, so the blank first sheet can go.
+                    oLibro.Worksheets("Hoja1").Delete()
+                    oLibro.Worksheets(primeraHoja).Select()
+                    oLibro.Worksheets(primeraHoja).Range("a1").Select()
+                    oLibro.SaveAs(carpeta & "\" & nombre & ".xlsx")
+                    abrirCarpeta(carpeta)
+                    tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
+                Else
+                    MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
+                End If
+                oExcel.DisplayAlerts = False
+                oLibro.Close()
+                oExcel.Quit()
+                con.cerrarConexion()
+                loader.loader.Text = "Completado."
+                loader.Close()
+                res = "0"
+            Catch ex As MySqlConnector.MySqlException
+                loader.Close()
+                MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Operarios por Centro", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                res = ex.Message
+            Catch ex As Exception
+                loader.Close()
+                MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Operarios por Centro", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+                res = ex.Message
+            End Try
+        End If
+        Return res
+    End Function
+
+    ''' <summary>
     ''' Writes the sheet title block and the column header row for one contract, and returns the
     ''' sheet name. On return, fila is the first row for employee data.
     ''' </summary>

@@ -181,7 +181,7 @@ Partial Public Class GenerarInforme
                     oLibro.Worksheets("Hoja1").Range("a1").Select()
                     oLibro.SaveAs(rutaDesktop & "\" & nombreAux & ".xlsx")
 
-                    Process.Start(rutaDesktop)
+                    abrirCarpeta(rutaDesktop)
                     tool.log(_auth_id, "", "Info", "El informe " & nombreAux & " se ha generado correctamente", "", True)
 
                     oExcel.DisplayAlerts = False

@@ -220,7 +220,7 @@ Partial Public Class GenerarInforme
                     oLibro.Worksheets(sheetPrincipal).select()
                     oLibro.Worksheets(sheetPrincipal).Range("a1").Select()
                     oLibro.SaveAs(ruta_directorio_documentos & "\" & res & ".xlsx")
-                    Process.Start(ruta_directorio_documentos)
+                    abrirCarpeta(ruta_directorio_documentos)
 
                     tool.log(_auth_id, "", "Info", "El informe " & res & " se ha generado correctamente", "", True)
                     ' Alerts are off so Close does not ask to save the workbook.

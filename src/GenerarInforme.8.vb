@@ -310,8 +310,8 @@ Partial Public Class GenerarInforme
                     libros_trabajo.Worksheets("Hoja1").Range("a1").Select()
 
                     libros_trabajo.SaveAs(ruta & "\" & nombre & ".xlsx")
-                    Process.Start(ruta)
-                    log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
+                    abrirCarpeta(ruta)
+                    tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
 
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()

@@ -204,7 +204,7 @@ Partial Public Class GenerarInforme
                     obook.Worksheets("Hoja1").select()
                     obook.Worksheets("Hoja1").Range("a1").Select
                     obook.SaveAs(carpetaInformes & "\" & fichero & ".xlsx")
-                    System.Diagnostics.Process.Start(carpetaInformes)
+                    abrirCarpeta(carpetaInformes)
 
                     tool.log(_auth_id, "", "Info", "El informe " + fichero + " se ha generado correctamente", "", True)
                     ' Alerts are turned off so that closing does not ask to save.

@@ -666,9 +666,9 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         wkb_xls.Worksheets(nombre_hoja_centro_act).Range("a1").Select
 
                         wkb_xls.SaveAs(folder & "\" & nombre_fichero & ".xlsx")
-                        Process.Start(folder)
+                        abrirCarpeta(folder)
 
-                        log(_auth_id, "", "Info", "El informe " & nombre_fichero & " se ha generado correctamente", "", True)
+                        tool.log(_auth_id, "", "Info", "El informe " & nombre_fichero & " se ha generado correctamente", "", True)
                         ' With alerts off, Close does not prompt. In the no-data branch the
                         ' unsaved workbook is discarded.
                         apl_xls.DisplayAlerts = False
@@ -728,12 +728,12 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
             Catch ex As MySqlConnector.MySqlException
                 ' MySqlException derives from Exception, so this handler must stay first.
-                MsgBox(getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Nóminas", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Nóminas", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
                 loader.Close()
                 final = ex.Message
             Catch ex As Exception
                 loader.Close()
-                MsgBox(getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Nóminas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+                MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Nóminas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 final = ex.Message
             End Try
         Else
