@@ -17,6 +17,16 @@ Public Class Inicio_form
         getAlertas()
     End Sub
 
+    Private Sub bt_informes_Click(sender As Object, e As EventArgs) Handles bt_informes.Click
+        Dim informes As New Informes_form With {._auth_id = _auth_id, ._id_empresa = empresa_sel}
+        informes.Show()
+    End Sub
+
+    Private Sub bt_informes_generados_Click(sender As Object, e As EventArgs) Handles bt_informes_generados.Click
+        Dim generados As New FileManager
+        generados.Show()
+    End Sub
+
     ''' <summary>
     ''' Carga en _miCnf una entrada por letra de alerta (id, cod_alerta, alerta, estado_picaje,
     ''' id_estado_alerta) y una entrada "empresaN" por cada empresa del usuario (id_empresa, empresa,
