@@ -165,7 +165,7 @@ Partial Public Class GenerarInforme
     ''' </summary>
     Private Sub abrirCarpeta(ruta As String)
         Try
-            abrirCarpeta(ruta)
+            Process.Start(ruta)
         Catch ex As System.ComponentModel.Win32Exception
         End Try
     End Sub
