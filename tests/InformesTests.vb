@@ -39,8 +39,8 @@ Public Class InformesTests
     End Sub
 
     ''' <summary>
-    ''' Runs a report on the window's selections for the employee's centre, answering the name prompt
-    ''' with the name offered, and returns the saved workbook's path.
+    ''' Genera un informe con lo que marcaría la ventana (cuenta, centro, empleado y asunto propios),
+    ''' acepta el nombre que ofrece la pregunta del fichero y devuelve la ruta del libro guardado.
     ''' </summary>
     Private Function Generar(nombre As String, ejecutar As Func(Of GenerarInforme, String), Optional opciones As String = "",
                              Optional hasta As String = "2019-03-05", Optional carpeta As String = "Cybenor") As String
@@ -94,7 +94,7 @@ Public Class InformesTests
 
     <Fact>
     Public Sub PartesConAlertas()
-        ' The Wednesday has no entries: a working day without hours.
+        ' El miércoles no tiene picajes: día laborable sin horas.
         Dim ruta = Generar("alertas", Function(i) i.Generar_alertas(), hasta:="2019-03-06")
         Assert.Equal("G", Celda(ruta, "Hoja1", "A5"))
         Assert.Equal("Pruebas Informe, Ana", Celda(ruta, "Hoja1", "K5"))
@@ -150,7 +150,7 @@ Public Class InformesTests
     End Sub
 
     ''' <summary>
-    ''' Accepts the file name a report offers in its name prompt.
+    ''' Acepta el nombre de fichero que el informe ofrece al preguntarlo.
     ''' </summary>
     Private Class AceptarNombre
         Implements IDisposable
