@@ -10,6 +10,12 @@ Public Class VentanaExportar
     Public grid As DataGridView
     Public f_ini As String
     Public f_fin As String
+    ''' <summary>
+    ''' Report and filters of the Excel export (GenerarInforme.exportarTablaResumen).
+    ''' </summary>
+    Public informe As GenerarInforme
+    Public filtros1 As String
+    Public filtros2 As String
 
 
     Private Sub pdf_export_Click(sender As Object, e As EventArgs) Handles pdf_export.Click
@@ -21,6 +27,7 @@ Public Class VentanaExportar
 
     Private Sub excel_export_Click(sender As Object, e As EventArgs) Handles excel_export.Click
 
+        informe.exportarTablaResumen(filtros1, filtros2)
         Me.Close()
     End Sub
 
