@@ -17,6 +17,16 @@ Public Class Inicio_form
         getAlertas()
     End Sub
 
+    Private Sub bt_informes_Click(sender As Object, e As EventArgs) Handles bt_informes.Click
+        Dim informes As New Informes_form With {._auth_id = _auth_id, ._id_empresa = empresa_sel}
+        informes.Show()
+    End Sub
+
+    Private Sub bt_informes_generados_Click(sender As Object, e As EventArgs) Handles bt_informes_generados.Click
+        Dim generados As New FileManager
+        generados.Show()
+    End Sub
+
     ''' <summary>
     ''' Carga en _miCnf una entrada por letra de alerta (id, cod_alerta, alerta, estado_picaje,
     ''' id_estado_alerta) y una entrada "empresaN" por cada empresa del usuario (id_empresa, empresa,
@@ -28,9 +38,9 @@ Public Class Inicio_form
         Dim cnf As New Hashtable
         Try
             bbdd.abrirConexion()
-            Dim cmd As New MySqlCommand("INSERT INTO empleados_estados_alertas_picajes (id_empleado, cod_alerta, id_estado_alerta) " &
+            Dim cmd As New MySqlCommand("INSERT INTO empleados_estados_alertas_picajes (cod_empleado, cod_alerta, id_estado_alerta) " &
                                         "SELECT @id, a.cod_alerta, 3 FROM alertas_picajes a WHERE NOT EXISTS " &
-                                        "(SELECT 1 FROM empleados_estados_alertas_picajes e WHERE e.id_empleado = @id AND e.cod_alerta = a.cod_alerta)", bbdd.conexion)
+                                        "(SELECT 1 FROM empleados_estados_alertas_picajes e WHERE e.cod_empleado = @id AND e.cod_alerta = a.cod_alerta)", bbdd.conexion)
             cmd.Parameters.AddWithValue("@id", _auth_id)
             cmd.ExecuteNonQuery()
 
@@ -38,7 +48,7 @@ Public Class Inicio_form
                                    "FROM empleados_estados_alertas_picajes e " &
                                    "JOIN alertas_picajes a ON a.cod_alerta = e.cod_alerta " &
                                    "JOIN estados_picajes p ON p.id_estado_picaje = e.id_estado_alerta " &
-                                   "WHERE e.id_empleado = @id", bbdd.conexion)
+                                   "WHERE e.cod_empleado = @id", bbdd.conexion)
             cmd.Parameters.AddWithValue("@id", _auth_id)
             Dim reader As MySqlDataReader = cmd.ExecuteReader
             While reader.Read
@@ -86,5 +96,13 @@ Public Class Inicio_form
 
     Private Sub Inicio_form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Application.Exit()
+    End Sub
+
+    Private Sub bt_subcontratas_Click(sender As Object, e As EventArgs) Handles bt_subcontratas.Click
+        Dim frm As New Subcontratas_form
+        frm._auth_id = _auth_id
+        frm._miCnf = _miCnf
+        frm._id_empresa = empresa_sel
+        frm.Show()
     End Sub
 End Class
