@@ -197,8 +197,8 @@ Public Class ResumenMensual_form
         Dim campos As String = "revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora"
         Dim sentencia As String = "INSERT INTO historico_picajes_borrados (id_hist_picaje, " & campos & ", id_empleado_borra, fh_borrado)
                 SELECT id_hist_picaje, " & campos & ", @auth, NOW() FROM historico_picajes WHERE id_hist_picaje = @id;
-            INSERT INTO desglose_picaje_borrado (id_historico_picaje, id_tipo_hora, horas)
-                SELECT id_historico_picaje, id_tipo_hora, horas FROM desglose_picaje WHERE id_historico_picaje = @id;
+            INSERT INTO desglose_picaje_borrado (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas)
+                SELECT id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas FROM desglose_picaje WHERE id_historico_picaje = @id;
             INSERT INTO historico_picajes_versiones_old_borradas (id_hist_picaje_versiones_old, id_hist_picaje, " & campos & ")
                 SELECT id_hist_picaje_versiones_old, id_hist_picaje, " & campos & " FROM historico_picajes_versiones_old WHERE id_hist_picaje = @id;
             INSERT INTO desglose_picaje_versiones_old_borradas (id_historico_picaje_versiones_old, id_tipo_hora, horas)
