@@ -140,6 +140,11 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub resumen_worker_DoWork(sender As Object, e As DoWorkEventArgs) Handles resumen_worker.DoWork
+        ' The summary and the windows it opens are made on this window's thread.
+        Me.Invoke(New MethodInvoker(AddressOf abrirResumen))
+    End Sub
+
+    Private Sub abrirResumen()
         Dim obj = New ResumenMensual_form
         obj.miCnf = Me._miCnf
         obj._id_empresa = Me._id_empresa

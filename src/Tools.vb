@@ -256,6 +256,9 @@ Public Class Tools
         For Each q As Object In Application.OpenForms
             If q.Name.Equals("ventanaLoad") Then
                 Try
+                    ' A modal loader waiting under another modal window ignores Close; its
+                    ' DialogResult ends it once that window is gone.
+                    q.DialogResult = DialogResult.Cancel
                     q.close()
                 Catch ex As Exception
                 End Try
