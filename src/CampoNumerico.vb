@@ -1,0 +1,20 @@
+''' <summary>
+''' NumericUpDown that keeps an empty text until its value changes, as the Windows control does:
+''' the date fields of the entry window are left empty to mean "any".
+''' </summary>
+Public Class CampoNumerico
+    Inherits NumericUpDown
+
+    Private valorCambiado As Boolean
+
+    Protected Overrides Sub OnValueChanged(e As EventArgs)
+        valorCambiado = True
+        MyBase.OnValueChanged(e)
+    End Sub
+
+    Protected Overrides Sub UpdateEditText()
+        If Text = "" And Not valorCambiado Then Return
+        valorCambiado = False
+        MyBase.UpdateEditText()
+    End Sub
+End Class
