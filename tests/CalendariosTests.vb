@@ -22,7 +22,7 @@ Public Class CalendariosTests
             REPLACE INTO empleados (cod_empleado, nombre, apellidos, nombre_completo) VALUES (@p0, 'Carmen', 'Calendarios', 'CALENDARIOS, CARMEN');", Usuario)
     End Sub
 
-    ''' <summary>Runs accion on the dialog of type T once the code under test shows it.</summary>
+    ''' <summary>Ejecuta accion en el diálogo de tipo T en cuanto el código bajo prueba lo muestra.</summary>
     Private Sub AlAbrir(Of T As Form)(accion As Action(Of T))
         Dim temporizador As New Timer With {.Interval = 50}
         AddHandler temporizador.Tick,
@@ -70,7 +70,7 @@ Public Class CalendariosTests
         Return grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(columna).Value.ToString() = valor.ToString()).Index
     End Function
 
-    ''' <summary>Opens the calendars window from the main window and runs accion in it.</summary>
+    ''' <summary>Abre la ventana de calendarios desde la ventana principal y ejecuta accion en ella.</summary>
     Private Sub EnCalendarios(accion As Action(Of ReformaCalendario_form))
         Dim inicio As New Inicio_form With {._auth_id = Usuario, .empresa_sel = "77"}
         AlAbrir(Of ReformaCalendario_form)(
@@ -146,7 +146,7 @@ Public Class CalendariosTests
                     Dim g = f.grid_calendarios_centros
                     Assert.Equal("...", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)
                     f.comprobarAlertas.PerformClick()
-                    ' No base calendar (1), none of the five kinds of hours (5), days with no schedule (1).
+                    ' Sin calendario base (1), sin ninguno de los cinco tipos de horas (5), días sin horario (1).
                     Assert.Equal("7", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)
                     Invocar(g, "OnCellContentClick", New DataGridViewCellEventArgs(12, Fila(g, 0, 7701)))
                     Assert.Equal("CALENDARIOS, CARMEN", g.Rows(Fila(g, 0, 7701)).Cells(9).Value)
