@@ -74,7 +74,7 @@ Partial Public Class NuevoParte_form
                     ' subject and date instead of clearing.
                     If Not entry.Value("campo").Enabled Then
                         If _idsModificar.Count > 0 Then
-                            If entry.Value("campo").Value <> 0 Then
+                            If entry.Value("campo").Text <> "" Then
                                 If (MsgBox("Tienes horas cargadas en tipos de horas no permitidas. Si continuas se borraran. ¿Quieres continuar?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                                     entry.Value("campo").Text = ""
                                 Else

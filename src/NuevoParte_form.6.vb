@@ -434,9 +434,6 @@ Partial Public Class NuevoParte_form
 
     Private Sub limpiarCampos()
         For Each dictEntry As DictionaryEntry In camposHoras
-            ' With Mono a box whose Value was set (arrows, Ctrl+Up) goes back to that Value when
-            ' its Text is emptied, so the Value is cleared first.
-            dictEntry.Value.Item("campo").Value = 0
             dictEntry.Value.Item("campo").Text = ""
         Next
 
