@@ -1,0 +1,246 @@
+Imports System.Reflection
+
+''' <summary>
+''' Picaje individual (J5), picajes del día, último picaje y edición (J7) y cola sin conexión (J23)
+''' en NuevoParte_form, con empleados, contratos, centro y asunto propios (códigos 96xx).
+''' </summary>
+Public Class NuevoParteTests
+
+    Private Const Datos As String =
+        "INSERT IGNORE INTO centros_cotizacion (id_centro_cotizacion, centro_cotizacion, cod_empresa) VALUES (9601, 'CC pruebas picaje', '1');
+         INSERT IGNORE INTO centros_trabajo (id_centro_trabajo, centro_trabajo, cod_ct_asesoria, cod_empresa, id_delegacion) VALUES (9601, 'Centro pruebas picaje', 'CPP', '1', 1);
+         INSERT IGNORE INTO empleados (cod_empleado, nombre, apellidos, email, cod_RRHH, tlf_empleado) VALUES
+            (9601, 'Ana', 'Prueba Uno', 'ana.p@empresa.example', 'R9601', '600000961'),
+            (9602, 'Luis', 'Prueba Dos', 'luis.p@empresa.example', 'R9602', '600000962'),
+            (9603, 'Eva', 'Prueba Jefa', 'eva.p@empresa.example', 'R9603', '600000963');
+         INSERT IGNORE INTO historico_contratos (id_historico_contrato, cod_empleado, f_alta, porcentaje_jornada, id_centro_cotizacion, id_contrato, d_i) VALUES
+            (9601, 9601, '2020-01-01', 100, 9601, '100', 'D'), (9602, 9602, '2020-01-01', 100, 9601, '100', 'D'), (9603, 9603, '2020-01-01', 100, 9601, '100', 'I');
+         INSERT IGNORE INTO contratos_centros_trabajo (id_historico_contrato, id_centro_trabajo, f_inicio) VALUES (9601, 9601, '2020-01-01'), (9602, 9601, '2020-01-01'), (9603, 9601, '2020-01-01');
+         INSERT IGNORE INTO asuntos (id_asunto, asunto, estado_asunto_libro, is_permitido_picar_horas, id_delegacion_libro_asuntos) VALUES (9601, 'PT9601', 'Picaje de Horas', 1, 1);
+         INSERT IGNORE INTO subasuntos (id_subasunto, id_asunto, subasunto, nombre_subasunto) VALUES (9601, 9601, 0, 'Base'), (9602, 9601, 1, 'Fase uno');"
+
+    Private ReadOnly auth As Long
+
+    Public Sub New()
+        Bd.Ejecutar(Datos)
+        Bd.Ejecutar("DELETE d FROM desglose_picaje d JOIN historico_picajes h ON h.id_hist_picaje = d.id_historico_picaje WHERE h.id_historico_contrato IN (9601, 9602, 9603);
+                     DELETE FROM historico_picajes WHERE id_historico_contrato IN (9601, 9602, 9603);
+                     DELETE FROM partes_horas WHERE id_empleado_parte = 9603;
+                     DELETE d FROM desglose_picaje_versiones_old d JOIN historico_picajes_versiones_old v ON v.id_hist_picaje_versiones_old = d.id_historico_picaje_versiones_old WHERE v.id_historico_contrato IN (9601, 9602, 9603);
+                     DELETE FROM historico_picajes_versiones_old WHERE id_historico_contrato IN (9601, 9602, 9603);")
+        auth = CLng(Bd.Valor("SELECT cod_empleado FROM empleados WHERE email = 'desarrollo@empresa-ejemplo.example'"))
+    End Sub
+
+    ''' <summary>Configuración de alertas con todas en el mismo estado (1 = nada).</summary>
+    Private Shared Function Alertas(estado As String) As Hashtable
+        Dim cnf As New Hashtable
+        For Each letra As Char In "ABCDEFGHIJ"
+            cnf(letra.ToString) = New Hashtable From {{"id_estado_alerta", estado}, {"alerta", "Alerta " & letra}}
+        Next
+        Return cnf
+    End Function
+
+    ''' <summary>Deja que terminen los trabajos en segundo plano de la ventana y sus avisos.</summary>
+    Private Shared Sub Esperar(form As NuevoParte_form)
+        Dim trabajos = {form.cargaInicial_worker, form.cargaDatos_worker, form.tipos_horas_worker, form.festivo_worker, form.ultimo_picaje_worker,
+                        form.partes_worker, form.eleccion_empleado_worker, form.recalcularEmpleados_worker, form.cargarPicaje_work}
+        Dim quieto As Integer = 0
+        For i As Integer = 1 To 1000
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+            quieto = If(trabajos.Any(Function(t) t.IsBusy), 0, quieto + 1)
+            If quieto > 30 Then Exit For
+        Next
+    End Sub
+
+    Private Function Abrir(Optional ids As List(Of String) = Nothing) As NuevoParte_form
+        ' Como en el programa, los trabajos en segundo plano terminan en el hilo de la ventana.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        Dim form As New NuevoParte_form
+        form._auth_id = auth
+        form._miCnf = Alertas("1")
+        form._id_empresa = "1"
+        If ids IsNot Nothing Then form._idsModificar = ids
+        form.Show()
+        Esperar(form)
+        Return form
+    End Function
+
+    Private Shared Sub Escribir(form As NuevoParte_form, campo As Control, texto As String)
+        campo.Text = texto
+        Esperar(form)
+    End Sub
+
+    Private Shared Sub Pulsar(control As Control, tecla As Keys)
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyEventArgs(tecla)})
+    End Sub
+
+    ''' <summary>Escribe la fecha como el usuario: el texto de cada casilla y luego su valor.</summary>
+    Private Shared Sub Fecha(form As NuevoParte_form, f As Date)
+        For Each c In {New With {.campo = form.ano, .v = f.Year}, New With {.campo = form.mes, .v = f.Month}, New With {.campo = form.dia, .v = f.Day}}
+            c.campo.Text = c.v.ToString
+            c.campo.Value = c.v
+            Esperar(form)
+        Next
+    End Sub
+
+    ''' <summary>Elige responsable, empleado y asunto escribiendo en sus buscadores, como el usuario.</summary>
+    Private Shared Sub Rellenar(form As NuevoParte_form, dia As Date, empleado As String, asunto As String)
+        Fecha(form, dia)
+        Escribir(form, form.responsable, "prueba jefa")
+        Escribir(form, form.empleados, empleado)
+        Escribir(form, form.asunto, asunto)
+    End Sub
+
+    Private Shared Function Picajes(cod_empleado As Integer, dia As String) As DataTable
+        Dim t As New DataTable
+        Using c = Bd.Conexion(), cmd As New MySqlConnector.MySqlCommand(
+            "SELECT h.id_hist_picaje, h.id_subasunto, h.revision, ph.id_empleado_parte, ph.fh_parte_hora, d.id_tipo_hora, d.horas
+             FROM historico_picajes h JOIN historico_contratos hc ON hc.id_historico_contrato = h.id_historico_contrato
+             LEFT JOIN partes_horas ph ON ph.id_parte_hora = h.id_parte_hora
+             LEFT JOIN desglose_picaje d ON d.id_historico_picaje = h.id_hist_picaje
+             WHERE hc.cod_empleado = @p0 AND h.f_picaje = @p1", c)
+            cmd.Parameters.AddWithValue("@p0", cod_empleado)
+            cmd.Parameters.AddWithValue("@p1", dia)
+            t.Load(cmd.ExecuteReader())
+        End Using
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub GuardarPicajesDeDosEmpleadosEnDosFechas()
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Rellenar(form, New Date(2026, 3, 2), "r9601", "pt9601-1")
+            ' Se cambia al subasunto base desde su listado.
+            form.lista_subasuntos.SelectedItem = "0"
+            Pulsar(form.lista_subasuntos, Keys.Enter)
+            form.h_normales.Value = 8
+            Pulsar(form, Keys.F12)
+            Esperar(form)
+            ' Guardado, la ventana queda lista para el siguiente picaje.
+            Assert.Equal({"", "", ""}, {form.empleados.Text, form.asunto.Text, form.h_normales.Text})
+            Rellenar(form, New Date(2026, 3, 3), "r9602", "pt9601-1")
+            form.h_extras.Value = 2
+            form.guardar.PerformClick()
+            Esperar(form)
+            form.Close()
+            Assert.Empty(d.Textos)
+        End Using
+
+        Dim ana = Picajes(9601, "2026-03-02")
+        Assert.Equal(1, ana.Rows.Count)
+        Assert.Equal(9601, CInt(ana.Rows(0)("id_subasunto")))
+        Assert.Equal(1, CInt(ana.Rows(0)("id_tipo_hora")))
+        Assert.Equal(8D, CDec(ana.Rows(0)("horas")))
+        Assert.Equal(9603, CInt(ana.Rows(0)("id_empleado_parte")))
+        Dim luis = Picajes(9602, "2026-03-03")
+        Assert.Equal(1, luis.Rows.Count)
+        Assert.Equal(9602, CInt(luis.Rows(0)("id_subasunto")))
+        Assert.Equal(2, CInt(luis.Rows(0)("id_tipo_hora")))
+        Assert.Equal(2D, CDec(luis.Rows(0)("horas")))
+    End Sub
+
+    <Fact>
+    Public Sub PicajesDelDiaUltimoPicajeYEdicionConVersionAnterior()
+        Dim id As String
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Rellenar(form, New Date(2026, 3, 4), "r9601", "pt9601-1")
+            form.h_normales.Value = 7
+            Pulsar(form, Keys.F12)
+            Esperar(form)
+            form.Close()
+
+            form = Abrir()
+            Fecha(form, New Date(2026, 3, 4))
+            Escribir(form, form.empleados, "r9601")
+            Assert.Equal(1, form.grid_picaje_dia.Rows.Count)
+            Dim dia = form.grid_picaje_dia.Rows(0)
+            Assert.Equal({"PT9601-1", "Normales", "7"}, {dia.Cells(1).Value, dia.Cells(2).Value, CDec(dia.Cells(3).Value).ToString("0")})
+            Assert.Equal("7", form.total_convencionales.Text)
+            Dim ultimo = form.grid_ult_picaje.Rows(0)
+            Assert.Equal({dia.Cells(0).Value.ToString, "PRUEBA UNO, ANA", "PT9601-1"}, {ultimo.Cells(0).Value.ToString, ultimo.Cells(2).Value, ultimo.Cells(3).Value})
+            id = dia.Cells(0).Value.ToString
+            form.Close()
+
+            Dim edicion = Abrir(New List(Of String) From {id})
+            Assert.Equal("(R9601) PRUEBA UNO, ANA", edicion.empleados.Text)
+            Assert.Equal(7D, edicion.h_normales.Value)
+            edicion.h_normales.Value = 5
+            Pulsar(edicion, Keys.F12)
+            Esperar(edicion)
+            Assert.False(edicion.Visible)
+            Assert.Empty(d.Textos)
+        End Using
+        Assert.Equal(2, CInt(Bd.Valor("SELECT revision FROM historico_picajes WHERE id_hist_picaje = @p0", id)))
+        Assert.Equal(5D, CDec(Bd.Valor("SELECT horas FROM desglose_picaje WHERE id_historico_picaje = @p0 AND id_tipo_hora = 1", id)))
+        Assert.Equal(7D, CDec(Bd.Valor("SELECT d.horas FROM historico_picajes_versiones_old v JOIN desglose_picaje_versiones_old d ON d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old
+                                        WHERE v.id_hist_picaje = @p0 AND v.revision = 1 AND v.f_picaje = '2026-03-04' AND d.id_tipo_hora = 1", id)))
+    End Sub
+
+    <Fact>
+    Public Sub SinHorasAvisaYNoGuarda()
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Rellenar(form, New Date(2026, 3, 6), "r9601", "pt9601-1")
+            Pulsar(form, Keys.F12)
+            Esperar(form)
+            form.Close()
+            Assert.Equal({"No hay horas imputadas"}, d.Textos)
+        End Using
+        Assert.Equal(0, Picajes(9601, "2026-03-06").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EmpleadoSinElegirAlCambiarLaFechaNoSeEncuentra()
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Fecha(form, New Date(2026, 3, 6))
+            ' Varios empleados coinciden y no se elige ninguno.
+            Escribir(form, form.empleados, "prueba")
+            Fecha(form, New Date(2026, 3, 9))
+            Assert.Equal({"Empleado no encontrado."}, d.Textos)
+            Assert.Equal("", form.empleados.Text)
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PicajeEnColaSinConexionSeGuardaAlVolverLaConexion()
+        Dim ajustes = Global.ControlDeHoras.My.MySettings.Default
+        Dim puerto = ajustes("PuertoBD"), servidor = ajustes("PingServidor")
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Rellenar(form, New Date(2026, 3, 5), "r9602", "pt9601-1")
+            form.h_normales.Value = 6
+            Try
+                ' Sin red: el servidor no se encuentra y la base de datos no acepta conexiones.
+                ajustes("PingServidor") = "servidor.invalid"
+                ajustes("PuertoBD") = "1"
+                Pulsar(form, Keys.F12)
+                Esperar(form)
+                Assert.Equal(1, CType(Tools.arrayErrores("insertar"), ArrayList).Count)
+            Finally
+                ajustes("PingServidor") = servidor
+                ajustes("PuertoBD") = puerto
+            End Try
+            form.Close()
+            Assert.Empty(d.Textos)
+        End Using
+        Assert.Equal(0, Picajes(9602, "2026-03-05").Rows.Count)
+
+        ' La cola se vacía cada 2 s cuando vuelve la conexión.
+        Call New Tools().cargarTempo()
+        Dim guardado = Picajes(9602, "2026-03-05")
+        For i As Integer = 1 To 100
+            If guardado.Rows.Count > 0 Then Exit For
+            Threading.Thread.Sleep(200)
+            guardado = Picajes(9602, "2026-03-05")
+        Next
+        Assert.Equal(1, guardado.Rows.Count)
+        Assert.Equal(6D, CDec(guardado.Rows(0)("horas")))
+        Assert.Equal(9603, CInt(guardado.Rows(0)("id_empleado_parte")))
+        Assert.False(Tools.arrayErrores.ContainsKey("insertar"))
+    End Sub
+End Class
