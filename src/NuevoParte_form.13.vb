@@ -353,7 +353,7 @@ Partial Public Class NuevoParte_form
 
                     ' Lookup keys have the form "item-subitem", the same as AsuntoSel.
                     todosAsuntos.RemoveAt(todosAsuntos.IndexOf(asuntos_ids(asunto.Text & "-" & subasunto.Text)("subasunto")))
-                    asuntos_ids.Remove(id_subasunto)
+                    asuntos_ids.Remove(AsuntoSel)
 
                     lista_asuntos.Items.Clear()
                     lista_asuntos.Items.AddRange(todosAsuntos.ToArray())
@@ -361,6 +361,7 @@ Partial Public Class NuevoParte_form
                     ' Reloads the item through its base sub-item, which is now also the one shown.
                     cargarInformacionExtra(asuntos_ids(asunto.Text)("id_subasunto"), asunto.Text)
                     subasunto.Text = "0"
+                    AsuntoSel = asunto.Text
                     MsgBox("Subasunto eliminado correctamente.")
                     tool.log(_auth_id, "", "Info", "Subasunto" & id_subasunto & " eliminado correctamente", "", True)
                 Catch ex As MySqlConnector.MySqlException

@@ -102,15 +102,15 @@ Partial Public Class NuevoParte_form
 
 
     Private Sub ChildFormClosed(sender As Object, e As EventArgs)
-        ' New entries are keyed as "subject-subsubject". Hashtable.Add throws if that key already
-        ' exists.
-        todosAsuntos.Add(asunto.Text + "-" & sender._creado)
-        asuntos_ids.Add(asunto.Text + "-" & sender._creado, sender._datos_creado)
-
-        lista_asuntos.Items.Clear()
-        lista_asuntos.Items.AddRange(todosAsuntos.ToArray)
-
+        ' New entries are keyed as "subject-subsubject"; nothing is added when the dialog is closed
+        ' without creating one.
         If Not IsNothing(sender._creado) Then
+            todosAsuntos.Add(asunto.Text + "-" & sender._creado)
+            asuntos_ids.Add(asunto.Text + "-" & sender._creado, sender._datos_creado)
+
+            lista_asuntos.Items.Clear()
+            lista_asuntos.Items.AddRange(todosAsuntos.ToArray)
+
             subasunto.Text = sender._creado
             lista_subasuntos.Items.Add(sender._creado)
             AsuntoSel = asunto.Text + "-" & sender._creado

@@ -86,7 +86,7 @@ Public Class NuevoSubasunto_form
                                                                 CONCAT('-', s.siglas_prev, IF(s.subasunto <> 0, s.subasunto, ''), s.siglas_post), '')) AS subasunto,
 		                                                a.estado_asunto_libro,
 		                                                a.id_division,
-		                                                IF(a.mtto_cybenor = 1,(SELECT
+		                                                IF(a.mtto_nobita = 1,(SELECT
 																					GROUP_CONCAT(id_tipo_hora ORDER BY id_tipo_hora ASC) AS ids_tipos_horas_permitidos
 																				FROM
 																					tipos_horas 

@@ -285,7 +285,6 @@ CREATE TABLE IF NOT EXISTS asuntos (
     estado_asunto_libro VARCHAR(50) NULL,
     id_division INT NULL,
     mtto_nobita TINYINT NOT NULL DEFAULT 0,
-    mtto_cybenor TINYINT NOT NULL DEFAULT 0,
     is_permitido_picar_horas TINYINT NOT NULL DEFAULT 0,
     id_asunto_equiv_borrar_sustituir INT NULL,
     id_delegacion_libro_asuntos INT NULL,
