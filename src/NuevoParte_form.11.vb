@@ -123,7 +123,123 @@ Partial Public Class NuevoParte_form
             limpiar_horas.Show()
             Label25.Show()
             cargarCalendarioFechasNacionales()
+            filtrarEmpleadosMult()
         End If
+    End Sub
+
+    'BUSCADOR DE CENTROS DEL PICAJE MULTIPLE, COMO EL DE RESPONSABLES
+    Private Sub centro_TextChanged(sender As Object, e As EventArgs) Handles centro.TextChanged
+        If centro.Text.Count > 1 Then
+            Dim lista = todosCentros.ToArray
+            For Each cv As String In centro.Text.ToLower.Split(" "c)
+                If cv <> "" Then
+                    lista = lista.Where(Function(s) s.ToLower.Contains(cv)).ToArray
+                End If
+            Next
+            lista_centros.Items.Clear()
+            If lista.Count = 1 Then
+                lista_centros.Items.AddRange(lista)
+                lista_centros.SetSelected(0, True)
+                elegirCentro()
+            ElseIf lista.Count = 0 Then
+                centro.Text = centro.Text.Remove(centro.Text.Length - 1)
+                centro.Select(centro.Text.Length, 0)
+            Else
+                lista_centros.Items.AddRange(lista)
+                lista_centros.Show()
+                lista_centros.BringToFront()
+            End If
+        ElseIf centro.Text.Count = 0 Then
+            lista_centros.Hide()
+            filtrarEmpleadosMult()
+        End If
+    End Sub
+
+    'EL CENTRO ELEGIDO SE ESCRIBE SIN SU CODIGO, "CENTRO (EMPRESA)", COMO LO LEEN centros_ids Y EL CALENDARIO
+    Private Sub elegirCentro()
+        If lista_centros.SelectedIndex >= 0 Then
+            Dim item As String = lista_centros.SelectedItem.ToString
+            RemoveHandler centro.TextChanged, AddressOf centro_TextChanged
+            centro.Text = item.Substring(item.IndexOf(" ") + 1)
+            centro.ReadOnly = True
+            centro.BackColor = Color.White
+            AddHandler centro.TextChanged, AddressOf centro_TextChanged
+            lista_centros.Items.Clear()
+            lista_centros.Hide()
+            filtrarEmpleadosMult()
+            cargarCalendarioFechasNacionales()
+        End If
+    End Sub
+
+    Private Sub lista_centros_Click(sender As Object, e As EventArgs) Handles lista_centros.Click
+        elegirCentro()
+    End Sub
+
+    Private Sub lista_centros_KeyUp(sender As Object, e As KeyEventArgs) Handles lista_centros.KeyUp
+        If e.KeyCode = Keys.Enter Then
+            elegirCentro()
+        End If
+    End Sub
+
+    Private Sub empleado_mult_TextChanged(sender As Object, e As EventArgs) Handles empleado_mult.TextChanged
+        filtrarEmpleadosMult()
+    End Sub
+
+    'LISTADO DEL PICAJE MULTIPLE: EMPLEADOS DEL CENTRO ELEGIDO QUE CONTIENEN LO ESCRITO, MARCADOS LOS YA SELECCIONADOS
+    Private Sub filtrarEmpleadosMult()
+        Dim lista = todosEmpleados.ToArray
+        If centros_ids IsNot Nothing AndAlso centros_ids.ContainsKey(centro.Text) Then
+            Dim id_centro As String = centros_ids(centro.Text) & ""
+            lista = lista.Where(Function(s) empleados_ids(s)("id_centro_trabajo") = id_centro).ToArray
+        End If
+        For Each cv As String In empleado_mult.Text.ToLower.Split(" "c)
+            If cv <> "" Then
+                lista = lista.Where(Function(s) s.ToLower.Contains(cv)).ToArray
+            End If
+        Next
+        listado_empleados.Items.Clear()
+        For Each s As String In lista
+            listado_empleados.Items.Add(s, emple_select.Items.Contains(s))
+        Next
+    End Sub
+
+    Private Sub listado_empleados_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles listado_empleados.ItemCheck
+        Dim item As String = listado_empleados.Items(e.Index)
+        If e.NewValue = CheckState.Checked Then
+            If Not emple_select.Items.Contains(item) Then emple_select.Items.Add(item)
+        Else
+            emple_select.Items.Remove(item)
+        End If
+        total_empleados.Text = emple_select.Items.Count
+    End Sub
+
+    'DOBLE CLICK QUITA EL EMPLEADO DE LOS SELECCIONADOS
+    Private Sub emple_select_DoubleClick(sender As Object, e As EventArgs) Handles emple_select.DoubleClick
+        If emple_select.SelectedIndex >= 0 Then
+            Dim item As String = emple_select.SelectedItem
+            emple_select.Items.Remove(item)
+            If listado_empleados.Items.Contains(item) Then
+                listado_empleados.SetItemChecked(listado_empleados.Items.IndexOf(item), False)
+            End If
+            total_empleados.Text = emple_select.Items.Count
+        End If
+    End Sub
+
+    'DOBLE CLICK QUITA LA FECHA DEL LISTADO Y SU NEGRITA DEL CALENDARIO
+    Private Sub listado_fechas_DoubleClick(sender As Object, e As EventArgs) Handles listado_fechas.DoubleClick
+        If listado_fechas.SelectedIndex >= 0 Then
+            calendario.BoldedDates.Remove(DateTime.Parse(listado_fechas.SelectedItem))
+            listado_fechas.Items.Remove(listado_fechas.SelectedItem)
+            total_fechas.Text = listado_fechas.Items.Count
+        End If
+    End Sub
+
+    Private Sub limpiar_horas_Click(sender As Object, e As EventArgs) Handles limpiar_horas.Click ' Boton -> Vacia las fechas seleccionadas
+        For Each f As String In listado_fechas.Items
+            calendario.BoldedDates.Remove(DateTime.Parse(f))
+        Next
+        listado_fechas.Items.Clear()
+        total_fechas.Text = "0"
     End Sub
 
     Private Sub limpiar_empleados_Click(sender As Object, e As EventArgs) Handles limpiar_empleados.Click ' Boton -> Vacia los empleados seleccionados
@@ -255,12 +371,12 @@ Partial Public Class NuevoParte_form
             Loop
         End If
     End Sub
-    Private Sub campo_MouseClick(sender As Object, e As EventArgs) Handles empleados.Click, asunto.Click, notas.Enter, notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
+    Private Sub campo_MouseClick(sender As Object, e As EventArgs) Handles empleados.Click, asunto.Click, empleado_mult.Click, notas.Enter, notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
         ' Any click on one of these controls, or entering the notes, makes it editable.
         sender.ReadOnly = False
     End Sub
 
-    Private Sub seleccion_Enter(sender As Object, e As EventArgs) Handles empleados.Enter, responsable.Enter, asunto.Enter
+    Private Sub seleccion_Enter(sender As Object, e As EventArgs) Handles empleados.Enter, responsable.Enter, asunto.Enter, centro.Enter, empleado_mult.Enter
         ' Con el valor elegido seleccionado, lo que se escriba encima lo sustituye (KeyUp).
         sender.SelectAll()
     End Sub

@@ -284,6 +284,8 @@ Partial Public Class NuevoParte_form
             empleados_ids = empl.getIds()
             todosAsuntos = asunt.getAsuntos(buscarAsuntosCerrados)
             asuntos_ids = asunt.getIds()
+            todosCentros = cent.getCentros()
+            centros_ids = cent.getCIds()
         Catch ex As MySqlException
             Call err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga datos Partes", Nothing, Nothing, ex.Number)
             MsgBox("No se pueden cargar datos", vbCritical)

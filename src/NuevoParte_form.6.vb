@@ -205,7 +205,7 @@ Partial Public Class NuevoParte_form
         NuevoParte_form_KeyUp(sender, New KeyEventArgs(Keys.F1))
     End Sub
 
-    Private Sub cancelar_Click(sender As Object, e As EventArgs) Handles cancelar.Click
+    Private Sub cancelar_Click(sender As Object, e As EventArgs) Handles cancelar.Click, cancel_mult.Click
         NuevoParte_form_KeyUp(sender, New KeyEventArgs(Keys.Escape))
     End Sub
 

@@ -1579,6 +1579,7 @@ Partial Class NuevoParte_form
         '
         Me.calendario.Location = New System.Drawing.Point(660, 40)
         Me.calendario.Name = "calendario"
+        Me.calendario.Size = New System.Drawing.Size(400, 330)
         Me.calendario.TabIndex = 4
         '
         'new_calendario
