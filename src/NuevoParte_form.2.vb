@@ -286,6 +286,7 @@ Partial Public Class NuevoParte_form
             asuntos_ids = asunt.getIds()
             todosCentros = cent.getCentros()
             centros_ids = cent.getCIds()
+            todosDelegaciones = deleg.getDelegaciones()
         Catch ex As MySqlException
             Call err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga datos Partes", Nothing, Nothing, ex.Number)
             MsgBox("No se pueden cargar datos", vbCritical)

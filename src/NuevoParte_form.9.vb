@@ -137,6 +137,152 @@ Partial Public Class NuevoParte_form
         End If
     End Sub
 
+    'ASUNTO NUEVO CON SU SUBASUNTO BASE, EN UNA DE LAS DELEGACIONES QUE PUEDEN CREAR ASUNTOS
+    Private Sub nuevo_asunto_Click(sender As Object, e As EventArgs) Handles nuevo_asunto.Click
+        Dim codigo As String = InputBox("Código del nuevo asunto:", "Nuevo asunto").Trim
+        If codigo = "" Then Exit Sub
+        Dim id_delegacion As String = elegirDelegacion("Delegación del asunto " & codigo & ":")
+        If id_delegacion = "" Then Exit Sub
+        Try
+            Dim bd As New BBDD
+            If Not bd.isOpen Then bd.abrirConexion()
+            Using cmd As New MySqlCommand("INSERT INTO asuntos (asunto, estado_asunto_libro, is_permitido_picar_horas, id_delegacion_libro_asuntos) VALUES (@asunto, 'Picaje de Horas', 1, @id_delegacion);
+                                           INSERT INTO subasuntos (id_asunto, subasunto) VALUES (LAST_INSERT_ID(), 0);", bd.conexion)
+                cmd.Parameters.AddWithValue("@asunto", codigo)
+                cmd.Parameters.AddWithValue("@id_delegacion", id_delegacion)
+                cmd.ExecuteNonQuery()
+            End Using
+            bd.cerrarConexion()
+            tool.log(_auth_id, "", "Info", "Creado asunto " & codigo, "", True)
+            todosAsuntos = asunt.getAsuntos(buscarAsuntosCerrados)
+            asuntos_ids = asunt.getIds()
+            MsgBox("Creado asunto " & codigo & " correctamente", MsgBoxStyle.Information)
+            asunto.Text = codigo
+        Catch ex As MySqlException
+            MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Nuevo Asunto", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+        Catch ex As Exception
+            MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Nuevo Asunto", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    'NUMERO DE LA DELEGACION ELEGIDA, VACIO SI SE CANCELA
+    Private Function elegirDelegacion(pregunta As String) As String
+        Using ventana As New ElegirDelegacion_form With {._pregunta = pregunta, ._delegaciones = todosDelegaciones}
+            If ventana.ShowDialog() = DialogResult.OK And ventana.delegacion.SelectedIndex >= 0 Then
+                Dim texto As String = ventana.delegacion.SelectedItem
+                Return texto.Substring(1, texto.IndexOf(")") - 1)
+            End If
+        End Using
+        Return ""
+    End Function
+
+    'NOMBRE DEL SUBASUNTO ELEGIDO
+    Private Sub bt_renombrar_subasunto_Click(sender As Object, e As EventArgs) Handles bt_renombrar_subasunto.Click
+        If AsuntoSel = "" Then
+            MsgBox("No has seleccionado el asunto", vbExclamation)
+            Exit Sub
+        End If
+        Dim nombre As String = InputBox("Nuevo nombre del subasunto " & AsuntoSel & ":", "Renombrar subasunto", nombre_asunto.Text).Trim
+        If nombre = "" Then Exit Sub
+        Try
+            Dim bd As New BBDD
+            If Not bd.isOpen Then bd.abrirConexion()
+            Using cmd As New MySqlCommand("UPDATE subasuntos SET nombre_subasunto = @nombre WHERE id_subasunto = @id_subasunto", bd.conexion)
+                cmd.Parameters.AddWithValue("@nombre", nombre)
+                cmd.Parameters.AddWithValue("@id_subasunto", asuntos_ids(AsuntoSel)("id_subasunto"))
+                cmd.ExecuteNonQuery()
+            End Using
+            bd.cerrarConexion()
+            nombre_asunto.Text = nombre
+            tool.log(_auth_id, "", "Info", "Renombrado subasunto " & AsuntoSel & " a " & nombre, "", True)
+        Catch ex As MySqlException
+            MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Renombrar Subasunto", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+        Catch ex As Exception
+            MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Renombrar Subasunto", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    'AUTORIZA A UNA DELEGACION PROXIMA A PICAR EN EL SUBASUNTO ELEGIDO (subasuntos.id_delegacion, QUE LEE Asuntos.getAsuntos)
+    Private Sub bt_asignar_delegacion_Click(sender As Object, e As EventArgs) Handles bt_asignar_delegacion.Click
+        If AsuntoSel = "" Then
+            MsgBox("No has seleccionado el asunto", vbExclamation)
+            Exit Sub
+        End If
+        Dim id_delegacion As String = elegirDelegacion("Delegación que podrá picar en el subasunto " & AsuntoSel & ":")
+        If id_delegacion = "" Then Exit Sub
+        Try
+            Dim bd As New BBDD
+            If Not bd.isOpen Then bd.abrirConexion()
+            Using cmd As New MySqlCommand("UPDATE subasuntos SET id_delegacion = @id_delegacion WHERE id_subasunto = @id_subasunto", bd.conexion)
+                cmd.Parameters.AddWithValue("@id_delegacion", id_delegacion)
+                cmd.Parameters.AddWithValue("@id_subasunto", asuntos_ids(AsuntoSel)("id_subasunto"))
+                cmd.ExecuteNonQuery()
+            End Using
+            bd.cerrarConexion()
+            tool.log(_auth_id, "", "Info", "Subasunto " & AsuntoSel & " autorizado a la delegación " & id_delegacion, "", True)
+            MsgBox("Subasunto " & AsuntoSel & " autorizado a la delegación " & id_delegacion, MsgBoxStyle.Information)
+        Catch ex As MySqlException
+            MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Asignar Delegacion", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+        Catch ex As Exception
+            MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Asignar Delegacion", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    'EMPLEADOS CON ALGUNO DE SUS 5 ULTIMOS PICAJES EN EL SUBASUNTO ELEGIDO (O EN CUALQUIER SUBASUNTO DE SU ASUNTO),
+    'A LOS SELECCIONADOS DEL PICAJE MULTIPLE
+    Private Sub cargar_emple_subasunto_Click(sender As Object, e As EventArgs) Handles cargar_emple_subasunto.Click, cargar_emple_todos_subasuntos.Click
+        If AsuntoSel = "" Then
+            MsgBox("No has seleccionado el asunto", vbExclamation)
+            Exit Sub
+        End If
+        Dim codigos As New List(Of String)
+        Try
+            Dim bd As New BBDD
+            If Not bd.isOpen Then bd.abrirConexion()
+            Using cmd As New MySqlCommand("SELECT DISTINCT u.cod_empleado
+                                            FROM (SELECT IFNULL(hc.cod_empleado, h.id_empleado) AS cod_empleado, h.id_subasunto,
+                                                    ROW_NUMBER() OVER (PARTITION BY IFNULL(hc.cod_empleado, h.id_empleado) ORDER BY h.f_picaje DESC, h.id_hist_picaje DESC) AS n
+                                                FROM historico_picajes AS h
+                                                LEFT JOIN historico_contratos AS hc ON hc.id_historico_contrato = h.id_historico_contrato) AS u
+                                            INNER JOIN subasuntos AS s ON s.id_subasunto = u.id_subasunto
+                                            WHERE u.n <= 5 AND (s.id_subasunto = @id_subasunto OR (@todos = 1 AND s.id_asunto = @id_asunto))", bd.conexion)
+                cmd.Parameters.AddWithValue("@id_subasunto", asuntos_ids(AsuntoSel)("id_subasunto"))
+                cmd.Parameters.AddWithValue("@id_asunto", asuntos_ids(AsuntoSel)("id_asunto_padre"))
+                cmd.Parameters.AddWithValue("@todos", IIf(sender Is cargar_emple_todos_subasuntos, 1, 0))
+                Using r = cmd.ExecuteReader()
+                    While r.Read
+                        codigos.Add(r.Item("cod_empleado") & "")
+                    End While
+                End Using
+            End Using
+            bd.cerrarConexion()
+        Catch ex As MySqlException
+            err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Cargar Empleados Subasunto", Nothing, Nothing, ex.Number)
+        Catch ex As Exception
+            err.getError(_auth_id, Nothing, "Exception", ex.Message, "Cargar Empleados Subasunto", Nothing, Nothing, 0)
+        End Try
+
+        For Each emple As String In todosEmpleados
+            If codigos.Contains(empleados_ids(emple)("cod_empleado")) And Not emple_select.Items.Contains(emple) Then
+                emple_select.Items.Add(emple)
+            End If
+        Next
+        total_empleados.Text = emple_select.Items.Count
+        TabPicaje.SelectedTab = TabPage_multiple
+    End Sub
+
+    Private Sub buscarCerrados_CheckedChanged(sender As Object, e As EventArgs) Handles buscarCerrados.CheckedChanged
+        Try
+            buscarAsuntosCerrados = buscarCerrados.Checked
+            todosAsuntos = asunt.getAsuntos(buscarAsuntosCerrados)
+            asuntos_ids = asunt.getIds()
+        Catch ex As MySqlException
+            err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Buscar Asuntos Cerrados", Nothing, Nothing, ex.Number)
+        Catch ex As Exception
+            err.getError(_auth_id, Nothing, "Exception", ex.Message, "Buscar Asuntos Cerrados", Nothing, Nothing, 0)
+        End Try
+    End Sub
+
     Private Sub ver_total_Click(sender As Object, e As EventArgs) Handles ver_total.Click
         ' A day without a month is rejected.
         If (dia.Text <> Nothing And mes.Text = Nothing And ano.Text = Nothing) Or (dia.Text <> Nothing And mes.Text = Nothing And ano.Text <> Nothing) Then
