@@ -168,7 +168,7 @@ Partial Public Class NuevoParte_form
     'NUMERO DE LA DELEGACION ELEGIDA, VACIO SI SE CANCELA
     Private Function elegirDelegacion(pregunta As String) As String
         Using ventana As New ElegirDelegacion_form With {._pregunta = pregunta, ._delegaciones = todosDelegaciones}
-            If ventana.ShowDialog() = DialogResult.OK And ventana.delegacion.SelectedIndex >= 0 Then
+            If ventana.ShowDialog(Me) = DialogResult.OK And ventana.delegacion.SelectedIndex >= 0 Then
                 Dim texto As String = ventana.delegacion.SelectedItem
                 Return texto.Substring(1, texto.IndexOf(")") - 1)
             End If
