@@ -32,7 +32,7 @@ Public Class NuevoParteTests
     End Sub
 
     ''' <summary>Configuración de alertas con todas en el mismo estado (1 = nada).</summary>
-    Private Shared Function Alertas(estado As String) As Hashtable
+    Friend Shared Function Alertas(estado As String) As Hashtable
         Dim cnf As New Hashtable
         For Each letra As Char In "ABCDEFGHIJ"
             cnf(letra.ToString) = New Hashtable From {{"id_estado_alerta", estado}, {"alerta", "Alerta " & letra}}
@@ -41,7 +41,7 @@ Public Class NuevoParteTests
     End Function
 
     ''' <summary>Deja que terminen los trabajos en segundo plano de la ventana y sus avisos.</summary>
-    Private Shared Sub Esperar(form As NuevoParte_form)
+    Friend Shared Sub Esperar(form As NuevoParte_form)
         Dim trabajos = {form.cargaInicial_worker, form.cargaDatos_worker, form.tipos_horas_worker, form.festivo_worker, form.ultimo_picaje_worker,
                         form.partes_worker, form.eleccion_empleado_worker, form.recalcularEmpleados_worker, form.cargarPicaje_work}
         Dim quieto As Integer = 0
@@ -66,17 +66,17 @@ Public Class NuevoParteTests
         Return form
     End Function
 
-    Private Shared Sub Escribir(form As NuevoParte_form, campo As Control, texto As String)
+    Friend Shared Sub Escribir(form As NuevoParte_form, campo As Control, texto As String)
         campo.Text = texto
         Esperar(form)
     End Sub
 
-    Private Shared Sub Pulsar(control As Control, tecla As Keys)
+    Friend Shared Sub Pulsar(control As Control, tecla As Keys)
         GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyEventArgs(tecla)})
     End Sub
 
     ''' <summary>Escribe la fecha como el usuario: el texto de cada casilla y luego su valor.</summary>
-    Private Shared Sub Fecha(form As NuevoParte_form, f As Date)
+    Friend Shared Sub Fecha(form As NuevoParte_form, f As Date)
         For Each c In {New With {.campo = form.ano, .v = f.Year}, New With {.campo = form.mes, .v = f.Month}, New With {.campo = form.dia, .v = f.Day}}
             c.campo.Text = c.v.ToString
             c.campo.Value = c.v
