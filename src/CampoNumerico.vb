@@ -1,6 +1,7 @@
 ''' <summary>
 ''' NumericUpDown that keeps an empty text until its value changes, as the Windows control does:
-''' the date fields of the entry window are left empty to mean "any".
+''' the date fields of the entry window are left empty to mean "any". A click on its text also
+''' raises its Click and MouseClick, as on Windows (the entry window unlocks a box on MouseClick).
 ''' </summary>
 Public Class CampoNumerico
     Inherits NumericUpDown
@@ -16,5 +17,11 @@ Public Class CampoNumerico
         If Text = "" And Not valorCambiado Then Return
         valorCambiado = False
         MyBase.UpdateEditText()
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(mevent As MouseEventArgs)
+        MyBase.OnMouseUp(mevent)
+        OnClick(mevent)
+        OnMouseClick(mevent)
     End Sub
 End Class

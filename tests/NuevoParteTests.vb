@@ -167,7 +167,12 @@ Public Class NuevoParteTests
             Dim edicion = Abrir(New List(Of String) From {id})
             Assert.Equal("(R9601) PRUEBA UNO, ANA", edicion.empleados.Text)
             Assert.Equal(7D, edicion.h_normales.Value)
-            edicion.h_normales.Value = 5
+            ' Las casillas cargadas quedan bloqueadas hasta que se pulsa en ellas.
+            Assert.True(edicion.h_normales.ReadOnly)
+            Dim texto = edicion.h_normales.Controls.OfType(Of TextBox).Single()
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(texto, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            Assert.False(edicion.h_normales.ReadOnly)
+            edicion.h_normales.Text = "5"
             Pulsar(edicion, Keys.F12)
             Esperar(edicion)
             Assert.False(edicion.Visible)
