@@ -1577,8 +1577,9 @@ Partial Class NuevoParte_form
         '
         'calendario
         '
-        Me.calendario.Location = New System.Drawing.Point(660, 40)
+        Me.calendario.Location = New System.Drawing.Point(650, 40)
         Me.calendario.Name = "calendario"
+        Me.calendario.Size = New System.Drawing.Size(410, 335)
         Me.calendario.TabIndex = 4
         '
         'new_calendario
@@ -1765,12 +1766,6 @@ Partial Class NuevoParte_form
         Me.ResumeLayout(False)
 
     End Sub
-
-
-
-
-
-
 
     Public _idsModificar As New List(Of String)
     Dim meses As New Hashtable
