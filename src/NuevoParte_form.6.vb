@@ -196,9 +196,13 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub lanzarAyuda()
-        Dim ventana As New VentanaAyuda()
-        ventana.indice = indiceAyuda
-        ventana.ShowDialog()
+        ' Con Mono las ventanas solo funcionan en el hilo de las demás, así que la ayuda se abre
+        ' desde el hilo de esta ventana, sin bloquearla.
+        Me.BeginInvoke(New MethodInvoker(Sub()
+                                             Dim ventana As New VentanaAyuda()
+                                             ventana.indice = indiceAyuda
+                                             ventana.Show()
+                                         End Sub))
     End Sub
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
