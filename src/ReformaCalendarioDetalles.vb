@@ -353,17 +353,19 @@ Public Class ReformaCalendarioDetalles
             grid_horario.DataSource = dt
             grid_horario.Columns(7).Visible = False
 
+            ' The buttons go before the hidden id column (now 9): Mono counts a hidden column's width when
+            ' a clicked cell is scrolled into view, so a hidden column between them moved the click.
             Dim iconColumnE As New DataGridViewImageColumn()
             iconColumnE.HeaderText = "Eliminar"
             iconColumnE.Image = My.Resources.trash
             iconColumnE.Name = "btne"
-            grid_horario.Columns.Insert(8, iconColumnE)
+            grid_horario.Columns.Insert(7, iconColumnE)
 
             Dim iconColumnF As New DataGridViewImageColumn()
             iconColumnF.HeaderText = "Finalizar"
             iconColumnF.Image = My.Resources.finalizarPeriodo
             iconColumnF.Name = "btnf"
-            grid_horario.Columns.Insert(9, iconColumnF)
+            grid_horario.Columns.Insert(8, iconColumnF)
 
 
             grid_horario.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -688,11 +690,11 @@ Public Class ReformaCalendarioDetalles
 
         If TypeOf MyGrid.Columns(e.ColumnIndex) Is DataGridViewImageColumn Then
             If Not bbk.isOpen Then bbk.abrirConexion()
-            If (e.ColumnIndex = 8) Then
+            If (e.ColumnIndex = 7) Then
                 Try
                     bbk.myTrans = bbk.conexion.BeginTransaction
-                    sql = "DELETE FROM horas_convenio WHERE id_hora_conv = " & grid_horario.Rows(e.RowIndex).Cells(7).Value
-                    sql2 = "DELETE FROM horas_convenio_dias WHERE id_hora_conv = " & grid_horario.Rows(e.RowIndex).Cells(7).Value
+                    sql = "DELETE FROM horas_convenio WHERE id_hora_conv = " & grid_horario.Rows(e.RowIndex).Cells(9).Value
+                    sql2 = "DELETE FROM horas_convenio_dias WHERE id_hora_conv = " & grid_horario.Rows(e.RowIndex).Cells(9).Value
                     bbk.manipuladorDatos(sql2)
                     bbk.manipuladorDatos(sql)
                     tool.log(_auth_id, "", "Info", "Borrado el periodo (" & grid_horario.Rows(e.RowIndex).Cells(0).Value & " - " & grid_horario.Rows(e.RowIndex).Cells(1).Value & ") para " & grid_horario.Rows(e.RowIndex).Cells(2).Value & " - " & grid_horario.Rows(e.RowIndex).Cells(4).Value & IIf(IsDBNull(grid_horario.Rows(e.RowIndex).Cells(3).Value), "", " para alos días " & grid_horario.Rows(e.RowIndex).Cells(3).Value) & " del centro " & _centro_sel_title & ".", "Modificación Calendario", True)
@@ -705,12 +707,12 @@ Public Class ReformaCalendarioDetalles
                 bbk.cerrarConexion()
                 cargarHorario()
                 cargarAlertasCalCentro()
-            ElseIf (e.ColumnIndex = 9) Then
+            ElseIf (e.ColumnIndex = 8) Then
 
 
                 Dim childForm As New ventanaFinalizarPeriodo()
                 childForm._auth_id = _auth_id
-                childForm._id_hora_conv = grid_horario.Rows(e.RowIndex).Cells(7).Value
+                childForm._id_hora_conv = grid_horario.Rows(e.RowIndex).Cells(9).Value
 
                 AddHandler childForm.FormClosed, AddressOf ChildFormClosedVentana
                 childForm.ShowDialog()

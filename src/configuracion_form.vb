@@ -270,14 +270,19 @@ Public Class configuracion_form
                 ' Cells left untouched hold Nothing and are skipped. Cell 5 is id_cnf_actual, so a
                 ' row is written only when the chosen state differs from the stored one.
                 If grid_alertas.Rows(x).Cells(3).Value <> Nothing Then
-                    If grid_alertas.Rows(x).Cells(3).Value.ToString <> "" And grid_alertas.Rows(x).Cells(5).Value.ToString <> grid_alertas.Rows(x).Cells(3).Value.ToString Then
+                    ' Under Mono the combo cell keeps the state's text, not its id: the text is turned back into the id.
+                    Dim idEstado As Object = grid_alertas.Rows(x).Cells(3).Value
+                    For Each estado As DataRow In CType(CType(grid_alertas.Rows(x).Cells(3), DataGridViewComboBoxCell).DataSource, DataTable).Rows
+                        If estado("estado_picaje").ToString = idEstado.ToString Then idEstado = estado("id_estado_picaje")
+                    Next
+                    If idEstado.ToString <> "" And grid_alertas.Rows(x).Cells(5).Value.ToString <> idEstado.ToString Then
                         huboCambios = True
                         ' Each changed row opens its own connection. The bbdd connection is not
                         ' used for the writes.
                         Using conexion As New MySqlConnection(bbdd.conectionString)
                             conexion.Open()
                             Using cmd As New MySqlCommand("UPDATE empleados_estados_alertas_picajes Set id_estado_alerta = @id_estado_alerta, id_empleado_mod = @auth_id, fh_mod = Now() WHERE id = @id", conexion)
-                                cmd.Parameters.AddWithValue("@id_estado_alerta", grid_alertas.Rows(x).Cells(3).Value)
+                                cmd.Parameters.AddWithValue("@id_estado_alerta", idEstado)
                                 cmd.Parameters.AddWithValue("@auth_id", _auth_id)
                                 cmd.Parameters.AddWithValue("@id", grid_alertas.Rows(x).Cells(0).Value)
                                 cmd.ExecuteNonQuery()
