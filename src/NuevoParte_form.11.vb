@@ -371,7 +371,7 @@ Partial Public Class NuevoParte_form
             Loop
         End If
     End Sub
-    Private Sub campo_MouseClick(sender As Object, e As EventArgs) Handles empleados.Click, asunto.Click, empleado_mult.Click, notas.Enter, notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
+    Private Sub campo_MouseClick(sender As Object, e As EventArgs) Handles empleados.Click, responsable.Click, asunto.Click, empleado_mult.Click, notas.Enter, notas.MouseClick, h_incapac.MouseClick, dia.MouseClick, mes.MouseClick, ano.MouseClick, h_normales.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_extras.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick, h_vacaciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick
         ' Any click on one of these controls, or entering the notes, makes it editable.
         sender.ReadOnly = False
     End Sub
