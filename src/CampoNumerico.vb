@@ -2,6 +2,8 @@
 ''' NumericUpDown that keeps an empty text until its value changes, as the Windows control does:
 ''' the date fields of the entry window are left empty to mean "any". A click on its text also
 ''' raises its Click and MouseClick, as on Windows (the entry window unlocks a box on MouseClick).
+''' When the base class writes back the same text, no TextChanged clears its ChangingText, and the
+''' next text typed by the user would not be parsed; it is cleared here.
 ''' </summary>
 Public Class CampoNumerico
     Inherits NumericUpDown
@@ -17,6 +19,7 @@ Public Class CampoNumerico
         If Text = "" And Not valorCambiado Then Return
         valorCambiado = False
         MyBase.UpdateEditText()
+        ChangingText = False
     End Sub
 
     Protected Overrides Sub OnMouseUp(mevent As MouseEventArgs)

@@ -91,6 +91,11 @@ Partial Public Class NuevoParte_form
                     ' A record is loaded only when exactly one id results; with several ids, none
                     ' is loaded.
                     If lista_modificar.Count = 1 Then
+                        ' The hour fields are blanked when tipos_horas_worker completes, so the
+                        ' record is loaded after that.
+                        Do While tipos_horas_worker.IsBusy
+                            Application.DoEvents()
+                        Loop
                         Me.cargarPicaje_work.RunWorkerAsync(id)
                     End If
 

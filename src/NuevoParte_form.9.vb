@@ -91,6 +91,7 @@ Partial Public Class NuevoParte_form
             AddHandler nuevoSubasunto.FormClosed, AddressOf ChildFormClosed
             ' ChildFormClosed runs when the dialog closes, before ShowDialog returns.
             nuevoSubasunto.ShowDialog()
+            nuevoSubasunto.Dispose()
             asunto.Select()
         Else
             MsgBox("No has seleccionado el asunto", vbExclamation)

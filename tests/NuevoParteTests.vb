@@ -53,7 +53,7 @@ Public Class NuevoParteTests
         Next
     End Sub
 
-    Private Function Abrir(Optional ids As List(Of String) = Nothing) As NuevoParte_form
+    Private Function Abrir(Optional ids As List(Of String) = Nothing, Optional preparar As Action(Of NuevoParte_form) = Nothing) As NuevoParte_form
         ' Como en el programa, los trabajos en segundo plano terminan en el hilo de la ventana.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Dim form As New NuevoParte_form
@@ -61,6 +61,7 @@ Public Class NuevoParteTests
         form._miCnf = Alertas("1")
         form._id_empresa = "1"
         If ids IsNot Nothing Then form._idsModificar = ids
+        If preparar IsNot Nothing Then preparar(form)
         form.Show()
         Esperar(form)
         Return form
@@ -75,11 +76,11 @@ Public Class NuevoParteTests
         GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyEventArgs(tecla)})
     End Sub
 
-    ''' <summary>Escribe la fecha como el usuario: el texto de cada casilla y luego su valor.</summary>
+    ''' <summary>Escribe la fecha como el usuario: teclea cada casilla y sale de ella.</summary>
     Friend Shared Sub Fecha(form As NuevoParte_form, f As Date)
         For Each c In {New With {.campo = form.ano, .v = f.Year}, New With {.campo = form.mes, .v = f.Month}, New With {.campo = form.dia, .v = f.Day}}
-            c.campo.Text = c.v.ToString
-            c.campo.Value = c.v
+            c.campo.Controls.OfType(Of TextBox).Single().Text = c.v.ToString
+            GetType(NumericUpDown).GetMethod("OnLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c.campo, {EventArgs.Empty})
             Esperar(form)
         Next
     End Sub
@@ -139,6 +140,8 @@ Public Class NuevoParteTests
         Assert.Equal(9602, CInt(luis.Rows(0)("id_subasunto")))
         Assert.Equal(2, CInt(luis.Rows(0)("id_tipo_hora")))
         Assert.Equal(2D, CDec(luis.Rows(0)("horas")))
+        ' Cada picaje va al parte del responsable de su propio día.
+        Assert.Equal({#2026-03-02#, #2026-03-03#}, {CDate(ana.Rows(0)("fh_parte_hora")), CDate(luis.Rows(0)("fh_parte_hora"))})
     End Sub
 
     <Fact>
@@ -164,9 +167,10 @@ Public Class NuevoParteTests
             id = dia.Cells(0).Value.ToString
             form.Close()
 
-            Dim edicion = Abrir(New List(Of String) From {id})
+            ' La carga de los tipos de horas acaba después que la del picaje, como cuando su consulta tarda.
+            Dim edicion = Abrir(New List(Of String) From {id}, Sub(f) AddHandler f.tipos_horas_worker.DoWork, Sub() Threading.Thread.Sleep(1500))
             Assert.Equal("(R9601) PRUEBA UNO, ANA", edicion.empleados.Text)
-            Assert.Equal(7D, edicion.h_normales.Value)
+            Assert.Equal(7D, CDec(edicion.h_normales.Text))
             ' Las casillas cargadas quedan bloqueadas hasta que se pulsa en ellas.
             Assert.True(edicion.h_normales.ReadOnly)
             Dim texto = edicion.h_normales.Controls.OfType(Of TextBox).Single()
