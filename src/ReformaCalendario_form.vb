@@ -224,7 +224,7 @@ Public Class ReformaCalendario_form
                                         LEFT JOIN delegaciones AS d ON d.id_delegacion = ct.id_delegacion
                                         LEFT JOIN festivos_convenio As fc On fc.id_centro_trabajo = ct.id_centro_trabajo AND YEAR(fc.fecha) = @anyo
                                         LEFT JOIN calendarios_base AS c On c.id_calendario_base = fc.id_calendario_base 
-                                        LEFT JOIN calendarios_validaciones AS v ON v.id_centro_trabajo = ct.id_centro_trabajo AND v.cod_empleado_desvalida IS NULL
+                                        LEFT JOIN calendarios_validaciones AS v ON v.id_centro_trabajo = ct.id_centro_trabajo AND v.anyo = @anyo AND v.cod_empleado_desvalida IS NULL
                                         LEFT JOIN empleados AS emp On emp.cod_empleado = v.cod_empleado_valida
                                         LEFT JOIN empresas AS e On e.id_empresa = c.id_empresa
                                         LEFT JOIN (

@@ -335,6 +335,10 @@ Partial Public Class Subcontratas_form
         ' orders.
         If cb_empresa.SelectedIndex >= 0 Then
             id_empresa_solvirel = cb_empresa.SelectedValue
+            ' No centre of the previous company stays chosen.
+            centroscotizacionSelect = ""
+            ccc.Text = ""
+            subcontrata.Text = ""
             todasCentrosCotizacion = subcontratas.getCentroCotizacion(id_empresa_solvirel)
             Centroscotizacion_ids = subcontratas.getIdsCentroCotizacion()
             filtrarLista(centro_cotizacion, Lista_centrocotizacion, todasCentrosCotizacion)

@@ -69,7 +69,9 @@ Public Class VentanaExportar
         Dim pdoc As iTextSharp.text.Document = New iTextSharp.text.Document(PageSize.A4.Rotate(), 5, 5, 5, 5)
         ' Fixed file name; FileMode.Create overwrites the previous export each time.
         Dim docName As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "ejemplo.pdf")
-        Dim pw As PdfWriter = PdfWriter.GetInstance(pdoc, New IO.FileStream(docName, FileMode.Create))
+        ' Closing the document does not close this stream, so it is closed after it.
+        Dim fichero As New IO.FileStream(docName, FileMode.Create)
+        Dim pw As PdfWriter = PdfWriter.GetInstance(pdoc, fichero)
 
         pdoc.Open()
         ''''''''''''''''''''''''''Define font''''''''''''''''
@@ -148,6 +150,7 @@ Public Class VentanaExportar
             pdoc.Add(pdfTable)
         End If
         pdoc.Close()
+        fichero.Close()
         MsgBox("PDF Creado correctamente !!!")
 
     End Sub

@@ -402,10 +402,11 @@ Public Class configuracion_form
     End Sub
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' Runs back on the UI thread, so the grid can be filled here. Values go in by column
-        ' index: mtto, asunto, estado, nombre_asunto, id_asunto.
+        ' index: mtto, asunto, estado, nombre_asunto, id_asunto. The check-box column takes the
+        ' flag as a Boolean.
         For x = 0 To table.Rows.Count - 1
             asuntos_mtto.Rows.Add()
-            asuntos_mtto(0, x).Value = table.Rows(x).Item("mtto")
+            asuntos_mtto(0, x).Value = CBool(table.Rows(x).Item("mtto"))
             asuntos_mtto(1, x).Value = table.Rows(x).Item("asunto")
             asuntos_mtto(2, x).Value = table.Rows(x).Item("estado")
             asuntos_mtto(3, x).Value = table.Rows(x).Item("nombre_subasunto")

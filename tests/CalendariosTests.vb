@@ -103,7 +103,7 @@ Public Class CalendariosTests
             REPLACE INTO delegaciones (id_delegacion, delegacion, id_empresa) VALUES (780, 'Otra delegación', 78);
             INSERT INTO relacion_empleado_delegacion (cod_empleado, id_delegacion, is_predeterminada) VALUES (@p0, 770, 1), (@p0, 780, 0);
             DELETE FROM subasuntos WHERE id_asunto = 7700;
-            REPLACE INTO asuntos (id_asunto, asunto, estado_asunto_libro, mtto_nobita, id_delegacion_libro_asuntos) VALUES (7700, 'CAL-7700', 'Picaje de Horas', 0, 770);
+            REPLACE INTO asuntos (id_asunto, asunto, estado_asunto_libro, mtto_nobita, id_delegacion_libro_asuntos) VALUES (7700, 'CAL-7700', 'Picaje de Horas', 1, 770);
             INSERT INTO subasuntos (id_asunto, subasunto, nombre_subasunto) VALUES (7700, 0, 'Base');", Usuario)
         Dim inicio As New Inicio_form With {._auth_id = Usuario}
         Dim d As New Dialogos
@@ -114,8 +114,17 @@ Public Class CalendariosTests
         Assert.Equal("77", inicio.empresa_sel)
 
         Esperar(Function() cnf.asuntos_mtto.Rows.Count > 0)
-        Invocar(cnf.asuntos_mtto, "OnCellClick", New DataGridViewCellEventArgs(0, Fila(cnf.asuntos_mtto, 4, 7700)))
-        Assert.Equal(1, CInt(Bd.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 7700")))
+        cnf.TabControl1.SelectedIndex = 1
+        Dim mtto = cnf.asuntos_mtto(0, Fila(cnf.asuntos_mtto, 4, 7700))
+        ' Cada pulsación en la casilla, que muestra lo guardado, guarda lo contrario.
+        For Each guardado In {1, 0, 1}
+            Assert.Equal(guardado = 1, mtto.EditedFormattedValue)
+            Dim centro = cnf.asuntos_mtto.GetCellDisplayRectangle(0, mtto.RowIndex, False).Location + New Size(25, 10)
+            For Each evento In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                Invocar(cnf.asuntos_mtto, evento, New MouseEventArgs(MouseButtons.Left, 1, centro.X, centro.Y, 0))
+            Next
+            Assert.Equal(1 - guardado, CInt(Bd.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 7700")))
+        Next
 
         cnf.empresa_combo.SelectedValue = "78"
         Assert.Equal("78", inicio.empresa_sel)
@@ -140,11 +149,13 @@ Public Class CalendariosTests
 
     <Fact>
     Public Sub J18_ComprobarAlertasYValidarUnCentro()
+        ' La validación del año anterior no cuenta para este.
+        Bd.Ejecutar("INSERT INTO calendarios_validaciones (id_centro_trabajo, anyo, cod_empleado_valida, fh_validacion) VALUES (7701, @p0, @p1, NOW())", anyo - 1, Usuario)
         Using d As New Dialogos
             EnCalendarios(
                 Sub(f)
                     Dim g = f.grid_calendarios_centros
-                    Assert.Equal("...", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)
+                    Assert.Equal({"...", ""}, {g.Rows(Fila(g, 0, 7701)).Cells(8).Value, g.Rows(Fila(g, 0, 7701)).Cells(9).Value})
                     f.comprobarAlertas.PerformClick()
                     ' Sin calendario base (1), sin ninguno de los cinco tipos de horas (5), días sin horario (1).
                     Assert.Equal("7", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)

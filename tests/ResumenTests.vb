@@ -15,7 +15,7 @@ Public Class ResumenTests
             DELETE FROM historico_picajes_borrados WHERE id_hist_picaje BETWEEN 93001 AND 93004;
             DELETE d FROM desglose_picaje_versiones_old d JOIN historico_picajes_versiones_old v ON v.id_hist_picaje_versiones_old = d.id_historico_picaje_versiones_old WHERE v.id_hist_picaje BETWEEN 93001 AND 93004;
             DELETE FROM historico_picajes_versiones_old WHERE id_hist_picaje BETWEEN 93001 AND 93004;
-            DELETE FROM desglose_picaje_versiones_old_borradas WHERE id_historico_picaje_versiones_old = 93003;
+            DELETE FROM desglose_picaje_versiones_old_borradas WHERE id_historico_picaje_versiones_old BETWEEN 93003 AND 93005;
             DELETE FROM historico_picajes_versiones_old_borradas WHERE id_hist_picaje BETWEEN 93001 AND 93004;
             DELETE FROM empresas WHERE id_empresa = 9301; DELETE FROM delegaciones WHERE id_delegacion = 9301;
             DELETE FROM relacion_empleado_delegacion WHERE cod_empleado = 93001; DELETE FROM empleados WHERE cod_empleado IN (93001, 93002);
@@ -113,7 +113,12 @@ Public Class ResumenTests
     End Sub
 
     <Fact>
-    Public Sub EliminaUnPicajeYLoMuestraEnLosBorrados()
+    Public Sub EliminaUnPicajeYLoMuestraEnLosBorradosConSusVersiones()
+        ' El picaje 93002 va por su tercera revisión.
+        Bd.Ejecutar("UPDATE historico_picajes SET revision = 3 WHERE id_hist_picaje = 93002;
+            INSERT INTO historico_picajes_versiones_old (id_hist_picaje_versiones_old, id_hist_picaje, revision, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje)
+                VALUES (93004, 93002, 1, 93001, 9301, '2018-05-08', 93001, '2018-05-08 18:00:00'), (93005, 93002, 2, 93001, 9301, '2018-05-08', 93001, '2018-05-08 18:00:00');
+            INSERT INTO desglose_picaje_versiones_old (id_historico_picaje_versiones_old, id_tipo_hora, horas) VALUES (93004, 1, 8), (93004, 2, 1.5), (93005, 1, 7), (93005, 2, 1.5);")
         Dim form = Resumen()
         Marcar(form, 93002)
         Using d As New Dialogos With {.Respuesta = DialogResult.Yes}
@@ -123,8 +128,9 @@ Public Class ResumenTests
         Assert.Equal(Usuario, CLng(Bd.Valor("SELECT id_empleado_borra FROM historico_picajes_borrados WHERE id_hist_picaje = 93002")))
         form.bt_borrados.PerformClick()
         Dim borrados = Application.OpenForms.OfType(Of HistoricoBorrados_form).Last()
-        Dim fila = borrados.grid_borrados.Rows.Cast(Of DataGridViewRow).Single(Function(r) CDate(r.Cells(1).Value) = #2018-05-08#)
-        Assert.Equal({"PRUEBAS RESUMEN, ANA", "8", "1", "Usuario Resumen"}, {fila.Cells(2).Value, fila.Cells(5).Value.ToString, fila.Cells(6).Value.ToString, fila.Cells(30).Value})
+        Dim filas = borrados.grid_borrados.Rows.Cast(Of DataGridViewRow).Where(Function(r) CDate(r.Cells(1).Value) = #2018-05-08#).OrderBy(Function(r) CInt(r.Cells(0).Value)).ToList()
+        Assert.Equal({"1 8 1,5", "2 7 1,5", "3 8 1"}, filas.Select(Function(r) r.Cells(0).Value & " " & r.Cells(5).Value & " " & r.Cells(6).Value))
+        Assert.Equal({"PRUEBAS RESUMEN, ANA", "Usuario Resumen"}, {filas(2).Cells(2).Value, filas(2).Cells(30).Value})
         borrados.Close()
         form.Close()
     End Sub
@@ -148,10 +154,13 @@ Public Class ResumenTests
         File.Delete(pdf)
         File.Delete(libro)
         Using d As New Dialogos
-            Using boton As New Responder(Of VentanaExportar)(Function(f) Pulsar(f.pdf_export))
-                form.bt_exportar.PerformClick()
-            End Using
-            Assert.Equal({"PDF Creado correctamente !!!"}, d.Textos)
+            ' La segunda exportación vuelve a escribir el fichero de la primera.
+            For i As Integer = 1 To 2
+                Using boton As New Responder(Of VentanaExportar)(Function(f) Pulsar(f.pdf_export))
+                    form.bt_exportar.PerformClick()
+                End Using
+            Next
+            Assert.Equal({"PDF Creado correctamente !!!", "PDF Creado correctamente !!!"}, d.Textos)
             Using boton As New Responder(Of VentanaExportar)(Function(f) Pulsar(f.excel_export)),
                   nombre As New Responder(Of Form)(Function(f) f.Text = "Generar informe" AndAlso f.AcceptButton IsNot Nothing AndAlso Pulsar(f.AcceptButton))
                 form.bt_exportar.PerformClick()

@@ -43,7 +43,7 @@ Public Class SubcontratasTests
         Dim frm As New Subcontratas_form
         frm._auth_id = 9220
         frm._id_empresa = "9220"
-        frm._miCnf = New Hashtable From {{"empresa9220", empresa}}
+        frm._miCnf = New Hashtable From {{"empresa9220", empresa}, {"empresa9221", New Hashtable From {{"id_empresa", "9221"}, {"empresa", "Otra J22"}}}}
         frm.Show()
         Dim limite As Date = Now.AddSeconds(60)
         Do While (frm.BackgroundWorker_cargarDatos.IsBusy Or frm.lista_subcontratas.Items.Count = 0) And Now < limite
@@ -89,6 +89,11 @@ Public Class SubcontratasTests
     Public Sub SinEttNoGuardaElContrato()
         Using dialogos As New Dialogos
             Dim frm As Subcontratas_form = abrirVentana()
+            ' El centro elegido es de la empresa anterior y deja de estar elegido.
+            frm.centro_cotizacion.Text = "centro ett j22"
+            Assert.Equal("CCC J22", frm.ccc.Text)
+            frm.cb_empresa.SelectedValue = "9221"
+            Assert.Equal("", frm.ccc.Text)
             frm.bt_nuevo_contrato.PerformClick()
             Assert.Equal({"Elija la ETT del contrato"}, dialogos.Textos.ToArray)
             Assert.Equal(1L, Bd.Valor("SELECT COUNT(*) FROM etts_contrato_pedido WHERE id_centro_cotizacion = 9220"))
