@@ -6,7 +6,7 @@ set -e
 cd "$(dirname "$0")/.."
 
 falta=""
-for p in mono-complete xvfb xauth mariadb-server mariadb-client slapd ldap-utils; do
+for p in mono-complete xvfb xauth mariadb-server mariadb-client openssl slapd ldap-utils; do
     dpkg -s "$p" >/dev/null 2>&1 || falta="$falta $p"
 done
 if [ -n "$falta" ]; then
@@ -14,6 +14,16 @@ if [ -n "$falta" ]; then
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $falta >/dev/null
 fi
 
+# El programa se conecta a MariaDB con TLS (SslMode=Required): el servidor lleva un certificado propio.
+if [ ! -f /etc/mysql/mariadb.conf.d/60-ssl.cnf ]; then
+    mkdir -p /etc/mysql/ssl
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=127.0.0.1" \
+        -keyout /etc/mysql/ssl/server-key.pem -out /etc/mysql/ssl/server-cert.pem >/dev/null 2>&1
+    chown mysql: /etc/mysql/ssl/*.pem
+    printf '[mariadbd]\nssl_cert=/etc/mysql/ssl/server-cert.pem\nssl_key=/etc/mysql/ssl/server-key.pem\n' \
+        > /etc/mysql/mariadb.conf.d/60-ssl.cnf
+    mariadb-admin shutdown >/dev/null 2>&1 || true
+fi
 if ! mariadb-admin ping >/dev/null 2>&1; then
     service mariadb start >/dev/null 2>&1 || (mysqld_safe >/dev/null 2>&1 &)
     for i in $(seq 1 60); do mariadb-admin ping >/dev/null 2>&1 && break; sleep 1; done

@@ -16,7 +16,7 @@ Public Class BBDD
                                            "user id=" & My.Settings.UsuarioBD & ";" &
                                            "password=" & My.Settings.PasswordBD & ";" &
                                            "database=intranet;" &
-                                           "SslMode=none;" &
+                                           "SslMode=Required;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"
             db = "intranet"
@@ -26,7 +26,7 @@ Public Class BBDD
                                            "user id=" & My.Settings.UsuarioBD & ";" &
                                            "password=" & My.Settings.PasswordBD & ";" &
                                            "database=Preproduccion;" &
-                                           "SslMode=none;" &
+                                           "SslMode=Required;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"
             db = "Preproduccion"

@@ -38,6 +38,7 @@ Partial Public Class NuevoParte_form
         Try
 
             For Each id As String In idsModificar
+                cambioFecha = False : cambioComercial = False : cambioAsunto = False : cambioHoras = False : cambioMarcado = False : cambioNotas = False : cambioResponsableParte = False
 
                 If Not baseDeDatos.isOpen() Then
                     baseDeDatos.abrirConexion()
@@ -116,7 +117,7 @@ Partial Public Class NuevoParte_form
                     id_historico_contrato_old = IIf(reader.Item("id_historico_contrato_old") & "" = "", "Null", reader.Item("id_historico_contrato_old") & "")
                     revision = reader.Item("revision_old") & ""
                     id_subasunto_old = reader.Item("id_subasunto_old") & ""
-                    id_subasunto = IIf(id_subasunto_old = "", 0, Long.Parse(id_subasunto_old))
+                    id_subasunto = If(id_subasunto_old = "", 0, Long.Parse(id_subasunto_old))
                     observaciones_old = reader.Item("observaciones_old") & ""
                     is_pdte_revisar_old = reader.Item("is_pdte_revisar_old") & ""
                     id_empleado_creacion_old = reader.Item("id_empleado_creacion_old") & ""
@@ -177,7 +178,9 @@ Partial Public Class NuevoParte_form
                                 baseDeDatos.manipuladorDatos("UPDATE desglose_picaje Set horas = '" & MySqlConnector.MySqlHelper.EscapeString(iFila.Value("valor").Replace(",", ".")) & "' WHERE id_historico_picaje = " & id & " And id_tipo_hora = " & iFila.Key)
                                 cambioHoras = True
                             ElseIf Double.Parse(IIf(iFila.Value("valor") = "", -1, iFila.Value("valor"))) = 0 Then
+                                baseDeDatos.manipuladorDatos("UPDATE historico_picajes Set id_empleado_mod = " & auth & ", fh_mod = Now() WHERE id_hist_picaje = " & id)
                                 baseDeDatos.manipuladorDatos("DELETE FROM desglose_picaje WHERE id_historico_picaje = " & id & " AND id_tipo_hora = " & iFila.Key)
+                                cambioHoras = True
                             End If
                         End If
 
@@ -281,7 +284,7 @@ Partial Public Class NuevoParte_form
                     baseDeDatos.manipuladorDatos("UPDATE " & "historico_picajes" & " " & "SET " & "observaciones" & " = '" & MySqlConnector.MySqlHelper.EscapeString(notas) & "'" & ", id_empleado_mod = " & auth & ", fh_mod = NOW() WHERE " & "id_hist_picaje" & " = " & id)
                     cambioNotas = True
                 Else
-                    If notas = "" Then
+                    If notas = "" And Not observaciones_old = "" And idsModificar.Length = 1 Then
                         baseDeDatos.manipuladorDatos("UPDATE " & "historico_picajes" & " " & "SET " & "observaciones" & " = null" & ", id_empleado_mod = " & auth & ", fh_mod = NOW() WHERE " & "id_hist_picaje" & " = " & id)
                         cambioNotas = True
                     End If
@@ -315,7 +318,7 @@ Partial Public Class NuevoParte_form
                         Dim sqlFindPartes As String = "SELECT DISTINCT " &
                                                     "CONCAT(ph.id_parte_hora) AS id_parte_hora " &
                                                     "FROM partes_horas AS ph WHERE ph.id_empleado_parte = " & responsableSelect &
-                                                    " AND ph.fh_parte_hora = '" & f_picaje_hora_old & "'"
+                                                    " AND ph.fh_parte_hora = '" & f_picaje_old & "'"
 
                         Dim readerFindPartes As MySqlConnector.MySqlDataReader = baseDeDatos.consulta(sqlFindPartes)
 
@@ -353,7 +356,7 @@ Partial Public Class NuevoParte_form
                 End If
 
                 If cambioAsunto = True Or cambioComercial = True Or cambioFecha = True Or cambioHoras = True Or cambioNotas = True Or cambioMarcado = True Or cambioResponsableParte Then
-                    baseDeDatos.manipuladorDatos("INSERT INTO historico_picajes_versiones_old (id_hist_picaje, revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora) VALUES (" & id & ", " & revision & ", " & id_historico_contrato_old & ", " & id_empleado_old & ", " & IIf(id_subasunto_old = "", "NULL", id_subasunto_old) & ", '" & f_picaje_hora_old & "', " & IIf(observaciones_old = "", "NULL", "'" & MySqlConnector.MySqlHelper.EscapeString(observaciones_old) & "'") & ", " & is_pdte_revisar_old & ", " & id_empleado_creacion_old & ", '" & fh_creacion_picaje_old & "', " & IIf(id_empleado_mod_old = "", "NULL", id_empleado_mod_old) & ", " & IIf(fh_mod_old = "", "NULL", "'" & fh_mod_old & "'") & ", '" & origen_picaje & "', " & IIf(id_parte_hora_update = 0, "NULL", id_parte_hora_update) & ");")
+                    baseDeDatos.manipuladorDatos("INSERT INTO historico_picajes_versiones_old (id_hist_picaje, revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora) VALUES (" & id & ", " & revision & ", " & id_historico_contrato_old & ", " & id_empleado_old & ", " & IIf(id_subasunto_old = "", "NULL", id_subasunto_old) & ", '" & f_picaje_hora_old & "', " & IIf(observaciones_old = "", "NULL", "'" & MySqlConnector.MySqlHelper.EscapeString(observaciones_old) & "'") & ", " & is_pdte_revisar_old & ", " & id_empleado_creacion_old & ", '" & fh_creacion_picaje_old & "', " & IIf(id_empleado_mod_old = "", "NULL", id_empleado_mod_old) & ", " & IIf(fh_mod_old = "", "NULL", "'" & fh_mod_old & "'") & ", '" & origen_picaje & "', " & IIf(id_parte_hora = "", "NULL", id_parte_hora) & ");")
                     Dim idHistoricoPicajeVersionOld As Long = baseDeDatos.ultimo_id("historico_picajes_versiones_old")
 
                     Dim IHashtable As IDictionaryEnumerator = horas_old.GetEnumerator()
@@ -397,6 +400,7 @@ Partial Public Class NuevoParte_form
         Catch ex As Exception
             baseDeDatos.myTrans.Rollback()
             baseDeDatos.cerrarConexion()
+            Throw
         End Try
     End Sub
 

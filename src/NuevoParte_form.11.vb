@@ -49,7 +49,7 @@ Partial Public Class NuevoParte_form
                             entry.Value("campo").Enabled = True
                         Else
                             entry.Value("campo").Enabled = False
-                            entry.Value("campo").Text = ""
+                            If _idsModificar.Count = 0 Then entry.Value("campo").Text = ""
                         End If
                     Else
                         entry.Value("campo").Enabled = True
@@ -59,12 +59,12 @@ Partial Public Class NuevoParte_form
                         If festivo Then
                             If entry.Value("id_grupo") = 1 Or entry.Value("id_grupo") = 2 Or entry.Value("id_grupo") = 4 Then
                                 entry.Value("campo").Enabled = False
-                                entry.Value("campo").Text = ""
+                                If _idsModificar.Count = 0 Then entry.Value("campo").Text = ""
                             End If
                         Else
                             If entry.Value("id_grupo") = 5 Or entry.Value("id_grupo") = 6 Then
                                 entry.Value("campo").Enabled = False
-                                entry.Value("campo").Text = ""
+                                If _idsModificar.Count = 0 Then entry.Value("campo").Text = ""
                             End If
                         End If
                     End If
@@ -339,12 +339,12 @@ Partial Public Class NuevoParte_form
             While dr.Read
                 Dim _aux As New Hashtable
                 ' "campo" holds the NumericUpDown named by campo_vista, or Nothing if no control
-                ' has that name.
+                ' has that name; such an hour type gets no field.
                 _aux.Add("campo", CType(Me.Controls.Find(dr.Item("campo_vista"), True).FirstOrDefault, NumericUpDown))
                 _aux.Add("id_grupo", dr.Item("id_grupo"))
                 ' Hashtable.Add throws on a repeated id_tipo_hora; the general handler then
                 ' reports the error and closes the form.
-                camposHoras.Add(dr.Item("id_tipo_hora"), _aux)
+                If _aux("campo") IsNot Nothing Then camposHoras.Add(dr.Item("id_tipo_hora"), _aux)
             End While
             dr.Close()
             db.cerrarConexion()

@@ -65,7 +65,7 @@ Partial Public Class NuevoParte_form
                 id_historico_contrato_old = IIf(dr("id_historico_contrato_old") & "" = "", "Null", dr("id_historico_contrato_old") & "")
                 revision = dr("revision_old") & ""
                 id_subasunto_old = dr("id_subasunto_old") & ""
-                id_asunto = IIf(id_subasunto_old = "", 0, Long.Parse(id_subasunto_old))
+                id_asunto = If(id_subasunto_old = "", 0, Long.Parse(id_subasunto_old))
                 observaciones_old = dr("observaciones_old") & ""
                 is_pdte_revisar_old = dr("is_pdte_revisar_old") & ""
                 id_empleado_creacion_old = dr("id_empleado_creacion_old") & ""
@@ -117,7 +117,8 @@ Partial Public Class NuevoParte_form
             subasunto.Text = subasunto_old_letra & subasunto_old_num & subasunto_old_letra_post
             asunto.ReadOnly = True
             subasunto.ReadOnly = True
-            If Not IsNothing(asuntos_ids) Then
+            ' An entry without a subasunto has no subject information to load.
+            If Not IsNothing(asuntos_ids) AndAlso id_asunto <> 0 Then
                 Dim cod_subasunto As String = asunto_old & IIf(subasunto_old_letra <> "" Or subasunto_old_num <> "0" Or subasunto_old_letra_post <> "", "-" & subasunto_old_letra & IIf(subasunto_old_num <> "0", subasunto_old_num, "") & subasunto_old_letra_post, "")
                 Dim id_subasunto As String = asuntos_ids(cod_subasunto)("id_subasunto")
                 cargarInformacionExtra(id_subasunto, cod_subasunto)
@@ -159,9 +160,9 @@ Partial Public Class NuevoParte_form
                 If ano.Text <> "" And mes.Text <> "" And dia.Text <> "" Then
                     Dim connectionString As String
                     If Entorno_form.entorno = 0 Then
-                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=none"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
                     Else
-                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=none"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"
                     End If
 
                     Dim dbConnection As New MySqlConnection(connectionString)
@@ -183,6 +184,7 @@ Partial Public Class NuevoParte_form
                     Dim adaptador = New MySqlDataAdapter(comando)
                     Dim dataSet = New DataSet()
                     adaptador.Fill(dataSet)
+                    dbConnection.Close()
 
                     Dim dataRow As DataRow = dataSet.Tables(0).NewRow()
                     dataRow("id_parte_hora") = "Nuevo"

@@ -14,7 +14,7 @@ Partial Public Class NuevoParte_form
         Dim xlWorkSheet As Worksheet = Nothing
         Dim xlSheets As Sheets = Nothing
 
-        Dim correcto As Boolean = False
+        Dim correcto As Boolean = True
         Dim eliminar_excel_erroneo As Boolean = False
         ' Workbooks that fail validation are saved to this folder with the bad cells marked, so
         ' the user can correct them and import again.
@@ -92,7 +92,8 @@ Partial Public Class NuevoParte_form
                     Dim empleados_bd2 = (From s In todosEmpleados Where s.ToLower.StartsWith(empleado)).Select(Function(s) s).Distinct().ToArray()
                     Array.Sort(empleados_bd2)
 
-                    If empleados_bd2.Count > 0 Then
+                    ' A blank name cell matches no employee.
+                    If empleados_bd2.Count > 0 And empleado <> "" Then
                         ' Two rows resolving to the same employee make Add throw, which ends in
                         ' the outer Catch.
                         importacion_excel.Add(empleados_bd2(0), datos)
@@ -197,9 +198,9 @@ Partial Public Class NuevoParte_form
 
             Next
             bd.manipuladorDatos(query_insert)
-            bd.cerrarConexion()
 
         End While
+        bd.cerrarConexion()
     End Sub
 
     ''' <summary>
@@ -304,7 +305,8 @@ Partial Public Class NuevoParte_form
         RemoveHandler btn_borrar_subasunto.Click, AddressOf btn_borrar_subasunto_Click
         btn_borrar_subasunto.Enabled = False
         Dim bd As New BBDD
-        Dim total = ""
+        ' Stays "-1" when the count below fails, so the sub-item is then kept as if in use.
+        Dim total = "-1"
         Dim id_subasunto = asuntos_ids(AsuntoSel)("id_subasunto")
 
         Try

@@ -19,10 +19,10 @@ Partial Public Class NuevoParte_form
         Try
             permisos = tool.getPermisos(_auth_id)
             inicializarFecha()
-            Me.cargaInicial_worker.RunWorkerAsync()
             ' The workers show, hide and change controls directly from their own threads; this
             ' setting lets those calls run without the cross-thread check.
             CheckForIllegalCrossThreadCalls = False
+            Me.cargaInicial_worker.RunWorkerAsync()
 
             ToolTip_block_dia.SetToolTip(lock_day, "Bloquear/Desbloquear (F2)")
             ToolTip_block_mes.SetToolTip(lock_month, "Bloquear/Desbloquear (F3)")

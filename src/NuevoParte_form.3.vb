@@ -85,10 +85,10 @@ Partial Public Class NuevoParte_form
 
         Catch ex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Ultimo Picaje", Nothing, Nothing, ex.Number)
-            grid_ult_picaje.DataSource = Nothing
+            e.Result = Nothing
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Ultimo Picaje", Nothing, Nothing, Nothing)
-            grid_ult_picaje.DataSource = Nothing
+            e.Result = Nothing
 
         End Try
 
@@ -277,24 +277,24 @@ Partial Public Class NuevoParte_form
         '### Si es una modificación de registros
         If _idsModificar.Count > 0 Then
             Dim CampoHoras_ht As New Hashtable
-            For Each Me_ht As DictionaryEntry In camposHoras
-                Dim CampoHoras As New Hashtable
-
-                ' Editing keeps any non-empty field, including "0", so an edit can set an hour
-                ' type to zero. Only empty fields are left out.
-                If Me_ht.Value("campo").Text <> "" Then
-                    ' Values are parsed in the current culture and stored with a dot decimal.
-                    ' Under a comma culture, "1,5" parses to 1.5, prints as "1,5" and becomes
-                    ' "1.5".
-                    CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
-                    CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
-                    CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
-                Else
-                    Continue For
-                End If
-            Next
-
             Try
+                For Each Me_ht As DictionaryEntry In camposHoras
+                    Dim CampoHoras As New Hashtable
+
+                    ' Editing keeps any non-empty field, including "0", so an edit can set an hour
+                    ' type to zero. Only empty fields are left out.
+                    If Me_ht.Value("campo").Text <> "" Then
+                        ' Values are parsed in the current culture and stored with a dot decimal.
+                        ' Under a comma culture, "1,5" parses to 1.5, prints as "1,5" and becomes
+                        ' "1.5".
+                        CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
+                        CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
+                        CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
+                    Else
+                        Continue For
+                    End If
+                Next
+
                 modificarPicaje(_idsModificar, CampoHoras_ht, Me.dia.Text, Me.mes.Text, Me.ano.Text, Me.empleados.Text, Me.asunto.Text, Me.subasunto.Text, AsuntoSel, Me.notas.Text, pendiente_rev, empleados_ids, asuntos_ids, _auth_id, False, responsableSelect, cod_parteSelect)
 
             Catch ex As MySqlException
@@ -318,27 +318,27 @@ Partial Public Class NuevoParte_form
                 _params.Add(responsableSelect)
                 _params.Add(cod_parteSelect)
 
-                err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Modificar Partes", "modificar", _params, ex.Number)
+                MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Modificar Partes", "modificar", _params, ex.Number), MsgBoxStyle.Critical)
             Catch ex As Exception
-                err.getError(_auth_id, Nothing, "Exception", ex.Message, "Modificar Partes", Nothing, Nothing, Nothing)
+                MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Modificar Partes", Nothing, Nothing, Nothing), MsgBoxStyle.Critical)
             End Try
         Else
             Dim CampoHoras_ht As New Hashtable
-            For Each Me_ht As DictionaryEntry In camposHoras
-                Dim CampoHoras As New Hashtable
-
-                ' New entries skip both empty and zero fields, so no zero-hour breakdown row is
-                ' inserted.
-                If IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text) <> 0 And Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)) <> 0.0 Then
-                    CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
-                    CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
-                    CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
-                Else
-                    Continue For
-                End If
-            Next
-
             Try
+                For Each Me_ht As DictionaryEntry In camposHoras
+                    Dim CampoHoras As New Hashtable
+
+                    ' New entries skip both empty and zero fields, so no zero-hour breakdown row is
+                    ' inserted.
+                    If IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text) <> 0 And Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)) <> 0.0 Then
+                        CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
+                        CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
+                        CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
+                    Else
+                        Continue For
+                    End If
+                Next
+
                 guardarPicaje(empleados, fechas, CampoHoras_ht, AsuntoSel, pendiente_rev, empleados_ids, asuntos_ids, _auth_id, False, responsableSelect, cod_parteSelect)
 
             Catch ex As MySqlException
@@ -356,9 +356,9 @@ Partial Public Class NuevoParte_form
                 _params.Add(responsableSelect)
                 _params.Add(cod_parteSelect)
 
-                err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Insertar Partes", "insertar", _params, ex.Number)
+                MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Insertar Partes", "insertar", _params, ex.Number), MsgBoxStyle.Critical)
             Catch ex As Exception
-                err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar Partes", Nothing, Nothing, Nothing)
+                MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar Partes", Nothing, Nothing, Nothing), MsgBoxStyle.Critical)
             End Try
         End If
 

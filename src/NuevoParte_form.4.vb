@@ -173,9 +173,9 @@ Partial Public Class NuevoParte_form
                         Dim query As String
                         Dim conectionString As String
                         If Entorno_form.entorno = 0 Then
-                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=none"
+                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
                         Else
-                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=none"
+                            conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"
                         End If
 
 
@@ -196,6 +196,7 @@ Partial Public Class NuevoParte_form
                         Dim dataADlist = New MySqlDataAdapter(listCod)
                         Dim dsList = New DataSet
                         dataADlist.Fill(dsList)
+                        conex.Close()
 
                         'CREO UN NUEVO ROW AL USUARIO PARA RELLENAR EL DROPDOWN Y COLOCO ESTE ROW EN LA POSICION 0 DE LA TABLA
                         Dim NuevoCodsAdd As DataRow = dsList.Tables(0).NewRow()

@@ -4,8 +4,8 @@ Partial Public Class NuevoParte_form
     Inherits System.Windows.Forms.Form
 
     Private Sub grid_picaje_dia_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid_picaje_dia.CellClick
-        ' Column index -1 is the row header.
-        If e.ColumnIndex > -1 Then
+        ' Column index -1 is the row header, and row index -1 the column header.
+        If e.ColumnIndex > -1 And e.RowIndex > -1 Then
             If grid_picaje_dia.Columns(e.ColumnIndex).Name = "acciones" Then
                 Dim idParte As New List(Of String)
                 ' The first cell holds the report id that the new form edits.
@@ -143,11 +143,12 @@ Partial Public Class NuevoParte_form
                     ' If the selected employee was dropped, the field is unlocked first (only if
                     ' disabled) and then cleared.
                     If borradoAutomatico Then
-                        If empleados.Enabled = False Then
-                            lock_empleado_Click(lock_empleado, New EventArgs)
-                        End If
-                        empleados.Text = ""
-
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        If empleados.Enabled = False Then
+                                                            lock_empleado_Click(lock_empleado, New EventArgs)
+                                                        End If
+                                                        empleados.Text = ""
+                                                    End Sub))
                     End If
 
                 Else
@@ -199,6 +200,10 @@ Partial Public Class NuevoParte_form
                     End If
                 End If
 
+            End If
+            ' A step within the year also keeps the day within the new month: 31 January +1 gives 28 February.
+            If sendField.Value >= 1 And sendField.Value <= 12 AndAlso Int32.Parse(dia.Text) > meses(CInt(sendField.Value)) Then
+                dia.Text = meses(CInt(sendField.Value))
             End If
             If festivo_worker.IsBusy Then
                 festivo_worker.CancelAsync()

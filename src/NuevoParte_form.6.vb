@@ -428,10 +428,10 @@ Partial Public Class NuevoParte_form
 
         Catch ex As Exception
             ' Rolling back also undoes a report created above, so a failed entry leaves no empty
-            ' report behind. The exception is swallowed, so the caller is not told and goes on
-            ' with the next date and employee.
+            ' report behind. The exception goes on to the caller, which stops there and reports it.
             BBDD.myTrans.Rollback()
             BBDD.cerrarConexion()
+            Throw
         End Try
 
     End Sub

@@ -25,7 +25,9 @@ Partial Public Class NuevoParte_form
         ' Every date string must pass IsDate, or the record is rejected.
         For Each fecha In fechasApicar
             If Not (IsDate(fecha)) Then
-                MsgBox("Fecha inválida", MsgBoxStyle.Critical)
+                If Not segundoPlano Then
+                    MsgBox("Fecha inválida", MsgBoxStyle.Critical)
+                End If
                 Return False
             End If
         Next

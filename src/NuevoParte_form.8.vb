@@ -28,6 +28,7 @@ Partial Public Class NuevoParte_form
 
                         If result.Item("is_max") = "1" Then
                             is_max = -1
+                            result.Close()
                             Exit For
                         End If
                     End If
@@ -90,7 +91,7 @@ Partial Public Class NuevoParte_form
                             is_max = 1
                             Exit For
                         Else
-                            If (res.Item("is_min") = "1" And h_normales <> "0") Then
+                            If (res.Item("is_min") = "1" And h_normales <> "0") And is_max <> 1 Then
                                 is_max = 2
                             End If
                         End If
@@ -164,7 +165,7 @@ Partial Public Class NuevoParte_form
                             ORDER BY h.id_hist_picaje DESC LIMIT 1")
         While res.Read
             If res.Item("fecha").ToString().Contains("0000-00-00") Then
-                fecha = Date.Now.Date.Year & "-" & Date.Now.Date.Month & Date.Now.Date.Day
+                fecha = Format(Date.Now.Date, "dd/MM/yyyy")
             Else
                 fecha = Format(res.Item("fecha"), "dd/MM/yyyy")
             End If

@@ -25,7 +25,7 @@ Public Class NuevoParteTests
         Bd.Ejecutar(Datos)
         Bd.Ejecutar("DELETE d FROM desglose_picaje d JOIN historico_picajes h ON h.id_hist_picaje = d.id_historico_picaje WHERE h.id_historico_contrato IN (9601, 9602, 9603);
                      DELETE FROM historico_picajes WHERE id_historico_contrato IN (9601, 9602, 9603);
-                     DELETE FROM partes_horas WHERE id_empleado_parte = 9603;
+                     DELETE FROM partes_horas WHERE id_empleado_parte IN (9601, 9603);
                      DELETE d FROM desglose_picaje_versiones_old d JOIN historico_picajes_versiones_old v ON v.id_hist_picaje_versiones_old = d.id_historico_picaje_versiones_old WHERE v.id_historico_contrato IN (9601, 9602, 9603);
                      DELETE FROM historico_picajes_versiones_old WHERE id_historico_contrato IN (9601, 9602, 9603);")
         auth = CLng(Bd.Valor("SELECT cod_empleado FROM empleados WHERE email = 'desarrollo@empresa-ejemplo.example'"))
@@ -235,7 +235,8 @@ Public Class NuevoParteTests
                 ajustes("PuertoBD") = puerto
             End Try
             form.Close()
-            Assert.Empty(d.Textos)
+            ' Se avisa de que no se ha podido guardar por falta de conexión.
+            Assert.Equal({"Sin internet, compruebe su conexión (Insertar Partes)"}, d.Textos.Select(Function(t) t.Split(":"c)(0)))
         End Using
         Assert.Equal(0, Picajes(9602, "2026-03-05").Rows.Count)
 
@@ -251,5 +252,101 @@ Public Class NuevoParteTests
         Assert.Equal(6D, CDec(guardado.Rows(0)("horas")))
         Assert.Equal(9603, CInt(guardado.Rows(0)("id_empleado_parte")))
         Assert.False(Tools.arrayErrores.ContainsKey("insertar"))
+    End Sub
+
+    ''' <summary>Un picaje de Ana (contrato 9601) con 8 horas normales, sin pasar por la ventana.</summary>
+    Private Sub Picaje(id As Integer, dia As String, subasunto As Object, notas As String, Optional parte As Object = Nothing)
+        Bd.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, revision, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar, origen_picaje, id_parte_hora)
+                     VALUES (@p0, 9601, 1, @p1, @p2, @p3, @p4, '2026-03-01 10:00:00', 0, 'Nobita', @p5);
+                     INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (@p0, 1, 8);", id, subasunto, dia, notas, auth, parte)
+    End Sub
+
+    Private Function Modificar(ids As String(), horas As Hashtable, fecha As Date, asunto As String, subasunto As String, notas As String, responsable As String) As NuevoParte_form
+        Dim form As New NuevoParte_form With {._miCnf = Alertas("1")}
+        Dim asuntos As New Hashtable From {{"PT9601", New Hashtable From {{"id_subasunto", 9601}}}}
+        form.modificarPicaje(ids.ToList(), horas, fecha.Day, fecha.Month, fecha.Year, "", asunto, subasunto, asunto, notas, 0, New Hashtable, asuntos, auth, True, responsable, "-1")
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ModificarVariosPicajesSoloVersionaLosQueCambianYConservaSusNotas()
+        Picaje(96011, "2026-03-10", 9602, "nota A")
+        Picaje(96012, "2026-03-10", 9601, "nota B")
+        ' Pasar los dos al subasunto base solo cambia el primero; las notas vacías no se tocan.
+        Modificar({"96011", "96012"}, New Hashtable, #2026-03-10#, "PT9601", "0", "", "")
+        Assert.Equal({2, 1}, {CInt(Bd.Valor("SELECT revision FROM historico_picajes WHERE id_hist_picaje = 96011")), CInt(Bd.Valor("SELECT revision FROM historico_picajes WHERE id_hist_picaje = 96012"))})
+        Assert.Equal(0L, CLng(Bd.Valor("SELECT COUNT(*) FROM historico_picajes_versiones_old WHERE id_hist_picaje = 96012")))
+        Assert.Equal({"nota A", "nota B"}, {Bd.Valor("SELECT observaciones FROM historico_picajes WHERE id_hist_picaje = 96011"), Bd.Valor("SELECT observaciones FROM historico_picajes WHERE id_hist_picaje = 96012")})
+    End Sub
+
+    <Fact>
+    Public Sub EditarPicajeSinSubasuntoHorasACeroYCambioDeFechaYResponsable()
+        Bd.Ejecutar("INSERT INTO partes_horas (id_parte_hora, fh_parte_hora, id_empleado_parte) VALUES (96011, '2026-03-10', 9603), (96012, '2026-03-11', 9601)")
+        Picaje(96013, "2026-03-10", DBNull.Value, "sin subasunto", 96011)
+        ' Las horas puestas a cero se borran y dejan versión.
+        Modificar({"96013"}, New Hashtable From {{1, New Hashtable From {{"valor", "0"}, {"grupo", 1}}}}, #2026-03-10#, "", "", "sin subasunto", "")
+        Assert.Equal(2, CInt(Bd.Valor("SELECT revision FROM historico_picajes WHERE id_hist_picaje = 96013")))
+        Assert.Null(Bd.Valor("SELECT horas FROM desglose_picaje WHERE id_historico_picaje = 96013"))
+        Assert.Equal(8D, CDec(Bd.Valor("SELECT d.horas FROM historico_picajes_versiones_old v JOIN desglose_picaje_versiones_old d ON d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old WHERE v.id_hist_picaje = 96013 AND v.revision = 1")))
+        ' Al día siguiente y con Ana de responsable, va al parte que ella ya tiene ese día; la versión guarda el parte de antes.
+        Modificar({"96013"}, New Hashtable, #2026-03-11#, "", "", "sin subasunto", "9601")
+        Assert.Equal(96012, CInt(Bd.Valor("SELECT id_parte_hora FROM historico_picajes WHERE id_hist_picaje = 96013")))
+        Assert.Equal(96011, CInt(Bd.Valor("SELECT id_parte_hora FROM historico_picajes_versiones_old WHERE id_hist_picaje = 96013 AND revision = 2")))
+    End Sub
+
+    <Fact>
+    Public Sub EdicionDeUnPicajeSinSubasuntoCargaSusDatos()
+        Picaje(96014, "2026-03-12", DBNull.Value, "sin subasunto")
+        Using d As New Dialogos
+            Dim form = Abrir(New List(Of String) From {"96014"})
+            Assert.Equal({"sin subasunto", "8"}, {form.notas.Text, CDec(form.h_normales.Text).ToString("0")})
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HorasQueNoSonNumeroAvisanYElBotonSigueActivo()
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Rellenar(form, New Date(2026, 3, 13), "r9601", "pt9601-1")
+            form.h_normales.Controls.OfType(Of TextBox).Single().Text = "-"
+            form.guardar.PerformClick()
+            Esperar(form)
+            Assert.True(form.guardar.Enabled)
+            Assert.Single(d.Textos)
+            form.Close()
+        End Using
+        Assert.Equal(0, Picajes(9601, "2026-03-13").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AlPasarDeEneroAFebreroElDiaSeAjustaAlMes()
+        Using d As New Dialogos
+            Dim form = Abrir()
+            Fecha(form, New Date(2026, 1, 31))
+            form.mes.UpButton()
+            Esperar(form)
+            Assert.Equal({"28", "2"}, {form.dia.Text, form.mes.Text})
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TipoDeHoraSinCasillaEnLaVentanaNoImpideCargarLas()
+        Dim fallos As New List(Of Exception)
+        Dim apuntar As Threading.ThreadExceptionEventHandler = Sub(o, ev) fallos.Add(ev.Exception)
+        Bd.Ejecutar("INSERT IGNORE INTO tipos_horas (id_tipo_hora, descripcion, campo_vista, id_agrupacion_tipo_hora, orden) VALUES (9699, 'Sin casilla', 'h_inexistente', 1, 99)")
+        AddHandler Application.ThreadException, apuntar
+        Try
+            Using d As New Dialogos
+                Dim form = Abrir()
+                Assert.Empty(fallos)
+                Assert.All({form.h_normales, form.h_extras, form.h_festivos, form.h_vacaciones}, Sub(c) Assert.Equal("", c.Text))
+                form.Close()
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, apuntar
+            Bd.Ejecutar("DELETE FROM tipos_horas WHERE id_tipo_hora = 9699")
+        End Try
     End Sub
 End Class
