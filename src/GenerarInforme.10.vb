@@ -20,15 +20,17 @@ Partial Public Class GenerarInforme
             name = comprobarNombre(dir, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
         If name <> "" And name <> "-1" Then
+            Dim APP As Excel.Application = Nothing
+            Dim dbConnection As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
-                Dim APP As New Excel.Application
+                APP = New Excel.Application
                 APP.ScreenUpdating = False
                 Dim oLibro As Excel.Workbook
                 oLibro = APP.Workbooks.Add()
-                Dim dbConnection As New BBDD
+                dbConnection = New BBDD
                 If Not dbConnection.isOpen Then
                     dbConnection.abrirConexion()
                 End If
@@ -149,11 +151,11 @@ Partial Public Class GenerarInforme
                     ' Turned off so closing the unsaved-changes workbook does not prompt.
                     APP.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     APP.Quit()
-                    APP = Nothing
                     ReleaseComObject(APP)
+                    APP = Nothing
                     lector.Close()
                     Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
                     For Each P As Process In ProcessCollection
@@ -164,11 +166,11 @@ Partial Public Class GenerarInforme
                 Else
                     APP.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     APP.Quit()
-                    APP = Nothing
                     ReleaseComObject(APP)
+                    APP = Nothing
                     lector.Close()
 
                     Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
@@ -193,6 +195,15 @@ Partial Public Class GenerarInforme
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Ficha Empleado", Nothing, Nothing), MsgBoxStyle.Critical)
                 toRet = ex.Message
+            Finally
+                ' After an error part-way Excel and the connection are still open; both are
+                ' already released on the normal paths.
+                If APP IsNot Nothing Then
+                    APP.DisplayAlerts = False
+                    APP.Quit()
+                    ReleaseComObject(APP)
+                End If
+                If dbConnection IsNot Nothing Then dbConnection.cerrarConexion()
             End Try
         Else
             Dim toRe As String = ""

@@ -261,11 +261,11 @@ Partial Public Class GenerarInforme
                     ' With alerts off, Close does not stop to ask about saving.
                     app.DisplayAlerts = False
                     wb.Close()
-                    wb = Nothing
                     ReleaseComObject(wb)
+                    wb = Nothing
                     app.Quit()
-                    app = Nothing
                     ReleaseComObject(app)
+                    app = Nothing
                     rs.Close()
 
 
@@ -280,11 +280,11 @@ Partial Public Class GenerarInforme
                 Else
                     app.DisplayAlerts = False
                     wb.Close()
-                    wb = Nothing
                     ReleaseComObject(wb)
+                    wb = Nothing
                     app.Quit()
-                    app = Nothing
                     ReleaseComObject(app)
+                    app = Nothing
                     rs.Close()
 
 

@@ -188,12 +188,12 @@ Partial Public Class GenerarInforme
                     appxls.DisplayAlerts = False
 
                     libro.Close(Type.Missing, Type.Missing, Type.Missing)
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
 
                     appxls.Quit
-                    appxls = Nothing
                     ReleaseComObject(appxls)
+                    appxls = Nothing
 
                     Reader.Close()
 
@@ -207,12 +207,12 @@ Partial Public Class GenerarInforme
                     appxls.DisplayAlerts = False
 
                     libro.Close(Type.Missing, Type.Missing, Type.Missing)
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
 
                     appxls.Quit
-                    appxls = Nothing
                     ReleaseComObject(appxls)
+                    appxls = Nothing
 
                     Reader.Close()
 

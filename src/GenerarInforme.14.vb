@@ -203,11 +203,11 @@ Partial Public Class GenerarInforme
 
                     xlsApp.DisplayAlerts = False
                     xlsWorkBook.Close()
-                    xlsWorkBook = Nothing
                     ReleaseComObject(xlsWorkBook)
+                    xlsWorkBook = Nothing
                     xlsApp.Quit()
-                    xlsApp = Nothing
                     ReleaseComObject(xlsApp)
+                    xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
                         If tnt.MainWindowTitle.Trim() = "" Then
@@ -217,11 +217,11 @@ Partial Public Class GenerarInforme
                 Else
                     xlsApp.DisplayAlerts = False
                     xlsWorkBook.Close()
-                    xlsWorkBook = Nothing
                     ReleaseComObject(xlsWorkBook)
+                    xlsWorkBook = Nothing
                     xlsApp.Quit()
-                    xlsApp = Nothing
                     ReleaseComObject(xlsApp)
+                    xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
                         If tnt.MainWindowTitle.Trim() = "" Then

@@ -186,12 +186,12 @@ Partial Public Class GenerarInforme
 
                     oExcel.DisplayAlerts = False
                     oLibro.Close
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
 
                     oExcel.Quit
-                    oExcel = Nothing
                     ReleaseComObject(oExcel)
+                    oExcel = Nothing
                     dr.Close()
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
 
@@ -202,12 +202,12 @@ Partial Public Class GenerarInforme
                 Else
                     oExcel.DisplayAlerts = False
                     oLibro.Close
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
 
                     oExcel.Quit
-                    oExcel = Nothing
                     ReleaseComObject(oExcel)
+                    oExcel = Nothing
                     dr.Close()
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
 

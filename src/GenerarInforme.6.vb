@@ -226,11 +226,11 @@ Partial Public Class GenerarInforme
                     ' Alerts are off so Close does not ask to save the workbook.
                     oExcel.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     oExcel.Quit()
-                    oExcel = Nothing
                     ReleaseComObject(oExcel)
+                    oExcel = Nothing
 
                     consultBD.Close()
 
@@ -245,11 +245,11 @@ Partial Public Class GenerarInforme
                     ' prompt.
                     oExcel.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     oExcel.Quit()
-                    oExcel = Nothing
                     ReleaseComObject(oExcel)
+                    oExcel = Nothing
                     consultBD.Close()
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
                     For Each oproceso As Process In procesos

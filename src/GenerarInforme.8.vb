@@ -315,11 +315,11 @@ Partial Public Class GenerarInforme
 
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()
-                    libros_trabajo = Nothing
                     ReleaseComObject(libros_trabajo)
+                    libros_trabajo = Nothing
                     excell.Quit()
-                    excell = Nothing
                     ReleaseComObject(excell)
+                    excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
                         If ProcessKill.MainWindowTitle.Trim = "" Then
@@ -329,11 +329,11 @@ Partial Public Class GenerarInforme
                 Else
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()
-                    libros_trabajo = Nothing
                     ReleaseComObject(libros_trabajo)
+                    libros_trabajo = Nothing
                     excell.Quit()
-                    excell = Nothing
                     ReleaseComObject(excell)
+                    excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In Process.GetProcessesByName("EXCEL")
                         If ProcessKill.MainWindowTitle.Trim = "" Then

@@ -210,11 +210,11 @@ Partial Public Class GenerarInforme
                     ' Alerts are turned off so that closing does not ask to save.
                     oexcel.DisplayAlerts = False
                     obook.Close()
-                    obook = Nothing
                     ReleaseComObject(obook)
+                    obook = Nothing
                     oexcel.Quit()
-                    oexcel = Nothing
                     ReleaseComObject(oexcel)
+                    oexcel = Nothing
 
                     reader.Close()
 
@@ -231,11 +231,11 @@ Partial Public Class GenerarInforme
                     ' closing would otherwise ask about it.
                     oexcel.DisplayAlerts = False
                     obook.Close()
-                    obook = Nothing
                     ReleaseComObject(obook)
+                    obook = Nothing
                     oexcel.Quit()
-                    oexcel = Nothing
                     ReleaseComObject(oexcel)
+                    oexcel = Nothing
 
                     reader.Close()
 

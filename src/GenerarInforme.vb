@@ -22,7 +22,8 @@ Partial Public Class GenerarInforme
         Loop
 
         If nombre_fichero <> "" And nombre_fichero <> "-1" Then
-
+            Dim apl_xls As Microsoft.Office.Interop.Excel.Application = Nothing
+            Dim conexion As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
@@ -35,7 +36,7 @@ Partial Public Class GenerarInforme
                 Dim cambiar_sentido_fecha As Boolean = False
                 Dim bajas_empelado As Boolean = False
                 Dim emple_sin_alertas As Boolean = False
-                Dim conexion As BBDD = New BBDD
+                conexion = New BBDD
                 If conexion.isOpen = False Then conexion.abrirConexion()
                 Dim r As MySqlConnector.MySqlDataReader
                 ' Comprobaciones para que no salgan horas a 0 de un centro por tartar
@@ -118,7 +119,6 @@ Partial Public Class GenerarInforme
                     End If
 
                     ' obtenemos el tipo de horas que tiene el convenio para crear los campos Totales en el
-                    Dim apl_xls As Microsoft.Office.Interop.Excel.Application
                     Dim wkb_xls As Workbook
                     apl_xls = New Microsoft.Office.Interop.Excel.Application
                     apl_xls.ScreenUpdating = False
@@ -675,12 +675,12 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         wkb_xls.Close()
 
-                        wkb_xls = Nothing
                         ReleaseComObject(wkb_xls)
+                        wkb_xls = Nothing
 
                         apl_xls.Quit()
-                        apl_xls = Nothing
                         ReleaseComObject(apl_xls)
+                        apl_xls = Nothing
 
                         r.Close()
                         ' CERRAMOS APLICACIÓN
@@ -698,12 +698,12 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         apl_xls.DisplayAlerts = False
                         wkb_xls.Close()
 
-                        wkb_xls = Nothing
                         ReleaseComObject(wkb_xls)
+                        wkb_xls = Nothing
 
                         apl_xls.Quit()
-                        apl_xls = Nothing
                         ReleaseComObject(apl_xls)
+                        apl_xls = Nothing
 
                         Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
                         For Each Estudio As Process In Redning
@@ -735,6 +735,15 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Nóminas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 final = ex.Message
+            Finally
+                ' After an error part-way Excel, the connection and its reader are still open;
+                ' all are already released on the normal paths.
+                If apl_xls IsNot Nothing Then
+                    apl_xls.DisplayAlerts = False
+                    apl_xls.Quit()
+                    ReleaseComObject(apl_xls)
+                End If
+                If conexion IsNot Nothing Then conexion.cerrarConexion()
             End Try
         Else
             Dim mensaje_node As String = ""
