@@ -26,6 +26,8 @@ Partial Public Class GenerarInforme
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 APP = New Excel.Application
                 APP.ScreenUpdating = False
                 Dim oLibro As Excel.Workbook
@@ -159,7 +161,7 @@ Partial Public Class GenerarInforme
                     lector.Close()
                     Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
                     For Each P As Process In ProcessCollection
-                        If P.MainWindowTitle.Trim() = "" Then
+                        If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
                             P.Kill()
                         End If
                     Next
@@ -175,7 +177,7 @@ Partial Public Class GenerarInforme
 
                     Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
                     For Each P As Process In ProcessCollection
-                        If P.MainWindowTitle.Trim() = "" Then
+                        If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
                             P.Kill()
                         End If
                     Next

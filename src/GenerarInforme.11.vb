@@ -120,6 +120,8 @@ Partial Public Class GenerarInforme
                     where &= " WHERE (hp.f_picaje >= " & TextoSql(fecha_inicio) & " AND  hp.f_picaje <= " & TextoSql(fecha_fin) & ") AND (dlg.id_empresa = " & TextoSql(_id_empresa) & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
                 End If
                 where &= " AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & TextoSql(_auth_id) & ") OR ccc.id_delegacion IS NULL)"
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 app = New Excel.Application
                 app.ScreenUpdating = False
                 wb = app.Workbooks.Add()
@@ -269,11 +271,12 @@ Partial Public Class GenerarInforme
                     rs.Close()
 
 
-                    ' Any Excel process without a window title is ended, which catches the hidden
-                    ' instance started here. Excel windows that show a title are left running.
+                    ' Any Excel process without a window title that started during the report is
+                    ' ended, which catches the hidden instance started here. Excel windows that
+                    ' show a title, and those running before the report, are left running.
                     Dim excelProcess() As Process = System.Diagnostics.Process.GetProcessesByName("EXCEL")
                     For Each p As Process In excelProcess
-                        If p.MainWindowTitle.Trim = String.Empty Then
+                        If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next
@@ -290,7 +293,7 @@ Partial Public Class GenerarInforme
 
                     Dim excelProcess() As Process = System.Diagnostics.Process.GetProcessesByName("EXCEL")
                     For Each p As Process In excelProcess
-                        If p.MainWindowTitle.Trim = String.Empty Then
+                        If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next

@@ -34,6 +34,8 @@ Partial Public Class GenerarInforme
                 loader.loader.Text = "Preparando..."
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim appxls As New Excel.Application
                 appxls.ScreenUpdating = False
                 Dim libro As Excel.Workbook = appxls.Workbooks().Add(Type.Missing)
@@ -198,7 +200,7 @@ Partial Public Class GenerarInforme
                     Reader.Close()
 
                     For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" Then
+                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
                             Proceso.Kill()
                         End If
                     Next
@@ -217,7 +219,7 @@ Partial Public Class GenerarInforme
                     Reader.Close()
 
                     For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" Then
+                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
                             Proceso.Kill()
                         End If
                     Next

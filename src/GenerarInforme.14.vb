@@ -53,6 +53,8 @@ Partial Public Class GenerarInforme
                     " OR (a.estado_asunto_libro IN ('Picaje de Horas', 'Gastos Delegación', 'Gastos generales') AND (ccc.id_delegacion IN ( SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & " ) OR ccc.id_delegacion IS NULL))) "
                 End If
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim xlsApp = New Microsoft.Office.Interop.Excel.Application
                 xlsApp.ScreenUpdating = False
 
@@ -210,7 +212,7 @@ Partial Public Class GenerarInforme
                     xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" Then
+                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
                             tnt.Kill()
                         End If
                     Next
@@ -224,7 +226,7 @@ Partial Public Class GenerarInforme
                     xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" Then
+                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
                             tnt.Kill()
                         End If
                     Next

@@ -40,6 +40,8 @@ Partial Public Class GenerarInforme
                 loader.loader.Text = "Preparando..."
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim oExcel As New Microsoft.Office.Interop.Excel.Application
                 oExcel.ScreenUpdating = False
                 Dim oLibro As Microsoft.Office.Interop.Excel.Workbook
@@ -196,7 +198,7 @@ Partial Public Class GenerarInforme
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
 
                     For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" Then proceso.Kill()
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
                     Next
 
                 Else
@@ -212,7 +214,7 @@ Partial Public Class GenerarInforme
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
 
                     For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" Then proceso.Kill()
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
                     Next
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If

@@ -32,6 +32,8 @@ Partial Public Class GenerarInforme
                 DirectCast(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim oExcel As New Excel.Application 'Inicio una nueva instancia de Excel
                 ' Screen updates are off because every cell is written and formatted one at a
                 ' time.
@@ -236,7 +238,7 @@ Partial Public Class GenerarInforme
 
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
                     For Each oproceso As Process In procesos
-                        If oproceso.MainWindowTitle.Trim() = "" Then
+                        If oproceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(oproceso.Id) Then
                             oproceso.Kill()
                         End If
                     Next
@@ -253,7 +255,7 @@ Partial Public Class GenerarInforme
                     consultBD.Close()
                     Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
                     For Each oproceso As Process In procesos
-                        If oproceso.MainWindowTitle.Trim() = "" Then
+                        If oproceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(oproceso.Id) Then
                             oproceso.Kill()
                         End If
                     Next

@@ -32,6 +32,8 @@ Partial Public Class GenerarInforme
                 'Instanciar progressBar
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim excell As New Excel.Application
                 excell.ScreenUpdating = False
                 Dim libros_trabajo As Excel.Workbook = excell.Workbooks.Add
@@ -322,7 +324,7 @@ Partial Public Class GenerarInforme
                     excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" Then
+                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
                             ProcessKill.Kill()
                         End If
                     Next
@@ -336,7 +338,7 @@ Partial Public Class GenerarInforme
                     excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" Then
+                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
                             ProcessKill.Kill()
                         End If
                     Next

@@ -34,6 +34,8 @@ Partial Public Class GenerarInforme
 
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim oexcel As Excel.Application
                 oexcel = New Excel.Application()
                 oexcel.ScreenUpdating = False
@@ -218,11 +220,11 @@ Partial Public Class GenerarInforme
 
                     reader.Close()
 
-                    ' Every Excel process without a main window title is ended, not only the one
-                    ' started in this method.
+                    ' Every Excel process without a main window title that started during this
+                    ' method is ended; those running before it are left.
                     Dim exc As Process() = Process.GetProcessesByName("EXCEL")
                     For Each p In exc
-                        If p.MainWindowTitle.Trim() = "" Then
+                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next
@@ -241,7 +243,7 @@ Partial Public Class GenerarInforme
 
                     Dim exc As Process() = Process.GetProcessesByName("EXCEL")
                     For Each p In exc
-                        If p.MainWindowTitle.Trim() = "" Then
+                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next

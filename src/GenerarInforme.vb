@@ -120,6 +120,8 @@ Partial Public Class GenerarInforme
 
                     ' obtenemos el tipo de horas que tiene el convenio para crear los campos Totales en el
                     Dim wkb_xls As Workbook
+                    ' Excel processes already running before the report are not ended below.
+                    Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                     apl_xls = New Microsoft.Office.Interop.Excel.Application
                     apl_xls.ScreenUpdating = False
 
@@ -689,7 +691,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
                         For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" Then
+                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
                                 Estudio.Kill()
                             End If
                         Next
@@ -707,7 +709,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
                         For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" Then
+                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
                                 Estudio.Kill()
                             End If
                         Next
