@@ -115,9 +115,9 @@ Partial Public Class GenerarInforme
                 ' Both ends of the date range are inclusive. A delegation passes if it belongs to
                 ' the company, to one of its child companies in emp2, or if there is none.
                 If where <> "" Then
-                    where &= " AND (hp.f_picaje >= " & TextoSql(fecha_inicio) & " AND  hp.f_picaje <= " & TextoSql(fecha_fin) & ") AND (dlg.id_empresa = " & TextoSql(_id_empresa) & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
+                    where &= " AND (hp.f_picaje >= " & TextoSql(fecha_inicio) & " AND  hp.f_picaje <= " & TextoSql(fecha_fin) & ") AND (dlg.id_empresa = " & TextoSql(_id_empresa) & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
                 Else
-                    where &= " WHERE (hp.f_picaje >= " & TextoSql(fecha_inicio) & " AND  hp.f_picaje <= " & TextoSql(fecha_fin) & ") AND (dlg.id_empresa = " & TextoSql(_id_empresa) & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
+                    where &= " WHERE (hp.f_picaje >= " & TextoSql(fecha_inicio) & " AND  hp.f_picaje <= " & TextoSql(fecha_fin) & ") AND (dlg.id_empresa = " & TextoSql(_id_empresa) & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
                 End If
                 where &= " AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & TextoSql(_auth_id) & ") OR ccc.id_delegacion IS NULL)"
                 ' Excel processes already running before the report are not ended below.

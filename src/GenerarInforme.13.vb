@@ -114,7 +114,7 @@ Partial Public Class GenerarInforme
                                                     WHERE e2.id_empresa_padre = " & _id_empresa & "
                                                     GROUP BY e2.id_empresa_padre
                                                 ) AS emp2 ON emp2.id_empresa_padre = " & _id_empresa & "  WHERE " & IIf(fecha_inicio <> "0", filtros2 + " AND ", "") &
-                                      " (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) " &
+                                      " (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) OR dlg.id_empresa IS NULL) " &
                                       " GROUP BY hp.id_hist_picaje ) AS s " &
                                       " WHERE " & filtros1 & " ORDER BY s.Empleado ASC, s.Fecha ASC"
 

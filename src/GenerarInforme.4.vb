@@ -122,7 +122,7 @@ Partial Public Class GenerarInforme
                                         WHERE e2.id_empresa_padre = " & _id_empresa & "
                                         GROUP BY e2.id_empresa_padre
                                     ) AS emp ON emp.id_empresa_padre = " & _id_empresa & "
-	                                WHERE hp.f_picaje >= '" & fecha_inicio & "' AND hp.f_picaje <= '" & fecha_fin & "' AND (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR ccc.id_delegacion IS NULL)) AS s
+	                                WHERE hp.f_picaje >= '" & fecha_inicio & "' AND hp.f_picaje <= '" & fecha_fin & "' AND (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR ccc.id_delegacion IS NULL)) AS s
 	                                LEFT JOIN empleados As e On e.cod_empleado = s.id_empleado
 	                                LEFT JOIN fechas AS f ON f.fecha = s.f_picaje
                                     LEFT JOIN calendarios_base As cb On cb.id_empresa = " & _id_empresa & " AND cb.anyo = YEAR(f.fecha)

@@ -131,7 +131,7 @@ Partial Public Class GenerarInforme
                                         GROUP BY e2.id_empresa_padre
                                     ) AS emp ON emp.id_empresa_padre = '" & idEmpresaSeguro & "'
                                 WHERE hp.is_pdte_revisar = 1 
-                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = '" & idEmpresaSeguro & "' OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = '" & authIdSeguro & "') OR ccc.id_delegacion IS NULL))) AS s
+                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = '" & idEmpresaSeguro & "' OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = '" & authIdSeguro & "') OR ccc.id_delegacion IS NULL))) AS s
                                 LEFT JOIN empleados AS e ON e.cod_empleado = s.cod_empleado
                                 LEFT JOIN subasuntos As su ON su.id_subasunto = s.id_subasunto
                                 LEFT JOIN asuntos As a ON a.id_asunto = su.id_asunto

@@ -10,13 +10,14 @@ Public Class InformesTests
     Private Const Empresa As String = "9101"
 
     Shared Sub New()
-        Bd.Ejecutar("DELETE FROM desglose_picaje WHERE id_historico_picaje IN (91001, 91002);
-            DELETE FROM historico_picajes WHERE id_hist_picaje IN (91001, 91002);
-            DELETE FROM empresas WHERE id_empresa = 9101; DELETE FROM delegaciones WHERE id_delegacion = 9101;
+        Bd.Ejecutar("DELETE FROM desglose_picaje WHERE id_historico_picaje IN (91001, 91002, 91003);
+            DELETE FROM historico_picajes WHERE id_hist_picaje IN (91001, 91002, 91003);
+            DELETE FROM empresas WHERE id_empresa IN (9101, 9102, 9103); DELETE FROM delegaciones WHERE id_delegacion IN (9101, 9103);
             DELETE FROM relacion_empleado_delegacion WHERE cod_empleado = 91001; DELETE FROM empleados WHERE cod_empleado IN (91001, 91002);
             DELETE FROM centros_trabajo WHERE id_centro_trabajo = 9101; DELETE FROM cuentas_cotizacion WHERE id_cuenta_cotizacion = 9101;
-            DELETE FROM centros_cotizacion WHERE id_centro_cotizacion = 9101; DELETE FROM historico_contratos WHERE id_historico_contrato = 91001;
-            DELETE FROM contratos_centros_trabajo WHERE id_historico_contrato = 91001; DELETE FROM historico_contratos_condiciones WHERE id_historico_contrato = 91001;
+            DELETE FROM centros_cotizacion WHERE id_centro_cotizacion = 9101; DELETE FROM historico_contratos WHERE id_historico_contrato IN (91001, 91003);
+            DELETE FROM contratos_centros_trabajo WHERE id_historico_contrato = 91001; DELETE FROM historico_contratos_condiciones WHERE id_historico_contrato IN (91001, 91003);
+            DELETE FROM historico_condicionesPeriodos_defecto WHERE f_inicio = '2019-03-01' AND f_fin = '2019-03-31';
             DELETE FROM asuntos WHERE id_asunto = 9101; DELETE FROM subasuntos WHERE id_subasunto = 9101;
             DELETE FROM horas_convenio WHERE id_hora_conv = 91001; DELETE FROM horas_convenio_dias WHERE id_hora_conv = 91001;
             INSERT INTO empresas (id_empresa, empresa, cod_empresa) VALUES (9101, 'Empresa Informes', 'INF91');
@@ -119,6 +120,23 @@ Public Class InformesTests
         Dim ruta = Generar("control", Function(i) i.Generar_control_horas())
         Assert.Equal(8.0, Celda(ruta, "Control de horas", "K5"))
         Assert.Equal(2.0, Celda(ruta, "Control de horas", "L6"))
+    End Sub
+
+    ''' <summary>
+    ''' Los asuntos de una delegación de la segunda empresa hija también salen en los informes.
+    ''' </summary>
+    <Fact>
+    Public Sub AsuntoDeOtraEmpresaHija()
+        Bd.Ejecutar("INSERT INTO empresas (id_empresa, empresa, cod_empresa, id_empresa_padre) VALUES (9102, 'Hija Uno', 'INF92', 9101), (9103, 'Hija Dos', 'INF93', 9101);
+            INSERT INTO delegaciones (id_delegacion, delegacion, id_empresa) VALUES (9103, 'Delegación Hija Dos', 9103);
+            UPDATE asuntos SET id_delegacion_libro_asuntos = 9103 WHERE id_asunto = 9101;")
+        Try
+            Assert.Equal(8.0, Celda(Generar("control_hija", Function(i) i.Generar_control_horas()), "Control de horas", "K5"))
+            Assert.Equal("Revisar parte", Celda(Generar("revision_hija", Function(i) i.Generar_observaciones(), carpeta:="Nobita"), "Hoja1", "E5"))
+        Finally
+            Bd.Ejecutar("UPDATE asuntos SET id_delegacion_libro_asuntos = 9101 WHERE id_asunto = 9101;
+                DELETE FROM delegaciones WHERE id_delegacion = 9103; DELETE FROM empresas WHERE id_empresa IN (9102, 9103);")
+        End Try
     End Sub
 
     <Fact>
