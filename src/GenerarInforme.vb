@@ -418,7 +418,7 @@ LEFT JOIN empleados AS e_p ON hcp.cod_empleado = e_p.cod_empleado
 LEFT JOIN tipos_horas AS th ON dp.id_tipo_hora = th.id_tipo_hora
 LEFT JOIN agrupacion_tipos_horas AS ah ON th.id_agrupacion_tipo_hora = ah.id_agrupacion_horas
 -- LEFT JOIN contratos AS c ON c.cod_contrato = hcp.id_contrato 
-WHERE YEAR ( hp.f_picaje ) = YEAR ( '" & fecha_inicio & "' ) AND ( MONTH ( hp.f_picaje ) BETWEEN MONTH ( '" & fecha_inicio & "' ) AND MONTH ( '" & fecha_fin & "' ) ) 
+WHERE hp.f_picaje >= '" & fecha_inicio & "' 
 AND hp.f_picaje <= '" & fecha_fin & "' 
 GROUP BY hp.f_picaje, e_p.cod_empleado) AS t ON f.id_centro_trabajo = t.id_centro_trabajo AND f.fecha = t.f_picaje AND e_p.cod_RRHH = t.cod_RRHH " & filtroEmpleado & " " & filtroWheres & " GROUP BY ccc.id_cuenta_cotizacion, cc.id_centro_cotizacion, ct.id_centro_trabajo, f.fecha, e_p.cod_RRHH, dp.id_tipo_hora ORDER BY " & order_by_aux.Replace("w.", "") & ";
 

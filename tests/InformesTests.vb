@@ -44,10 +44,10 @@ Public Class InformesTests
     ''' acepta el nombre que ofrece la pregunta del fichero y devuelve la ruta del libro guardado.
     ''' </summary>
     Private Function Generar(nombre As String, ejecutar As Func(Of GenerarInforme, String), Optional opciones As String = "",
-                             Optional hasta As String = "2019-03-05", Optional carpeta As String = "Cybenor") As String
+                             Optional hasta As String = "2019-03-05", Optional carpeta As String = "Cybenor", Optional desde As String = "2019-03-04") As String
         Dim ruta As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), carpeta, "Informes", nombre & ".xlsx")
         File.Delete(ruta)
-        Dim informe As New GenerarInforme(nombre, "2019-03-04", hasta, New ArrayList From {9101}, New ArrayList From {9101}, New ArrayList From {91002},
+        Dim informe As New GenerarInforme(nombre, desde, hasta, New ArrayList From {9101}, New ArrayList From {9101}, New ArrayList From {91002},
                                           New ArrayList From {9101}, New ArrayList(opciones.ToCharArray().Select(Function(c) CStr(c)).ToList()), Usuario, Empresa)
         Using nombres As New AceptarNombre, avisos As New Dialogos
             Assert.Equal("0", ejecutar(informe))
@@ -77,6 +77,23 @@ Public Class InformesTests
         Assert.Equal("R91002 PRUEBAS INFORME, ANA", Celda(ruta, "Resumen por centro", "A4"))
         Assert.Equal(16.0, Celda(ruta, "Resumen por centro", "C5"))
         Assert.Equal(2.0, Celda(ruta, "Resumen por centro", "C6"))
+    End Sub
+
+    ''' <summary>
+    ''' Un rango de diciembre a enero cuenta las horas de enero: el día con sus 8 horas no tiene alerta.
+    ''' </summary>
+    <Fact>
+    Public Sub NominasDeFinDeAnyo()
+        Bd.Ejecutar("UPDATE horas_convenio SET f_ini = '2018-12-01' WHERE id_hora_conv = 91001;
+            INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar) VALUES (91003, 91001, 9101, '2019-01-01', 91001, NOW(), 0);
+            INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (91003, 1, 8);")
+        Try
+            Dim ruta = Generar("fin_anyo", Function(i) i.Generar_horasCentro(), desde:="2018-12-31", hasta:="2019-01-01")
+            Assert.Equal("Validado", Celda(ruta, "Resumen por centro", "E4"))
+        Finally
+            Bd.Ejecutar("DELETE FROM desglose_picaje WHERE id_historico_picaje = 91003; DELETE FROM historico_picajes WHERE id_hist_picaje = 91003;
+                UPDATE horas_convenio SET f_ini = '2019-01-01' WHERE id_hora_conv = 91001;")
+        End Try
     End Sub
 
     <Fact>
