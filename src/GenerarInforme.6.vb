@@ -132,7 +132,7 @@ Partial Public Class GenerarInforme
                     "SELECT hcu.cod_empleado, s.f_picaje, hccu.* FROM historico_contratos AS hcu " &
                     "INNER JOIN historico_contratos_condiciones AS hccu ON hccu.id_historico_contrato = hcu.id_historico_contrato " &
                     "INNER JOIN ( " &
-                        "SELECT hcs.cod_empleado, hcs.id_historico_contrato, psc.f_picaje, max(hccs.f_ini_condicion) AS max_f_ini_condicion FROM " &
+                        "SELECT hcs.cod_empleado, SUBSTRING_INDEX(GROUP_CONCAT(hcs.id_historico_contrato ORDER BY hccs.f_ini_condicion DESC), ',', 1) AS id_historico_contrato, psc.f_picaje, max(hccs.f_ini_condicion) AS max_f_ini_condicion FROM " &
                         "(SELECT IFNULL(hc.cod_empleado, hp.id_empleado) AS cod_empleado, hp.f_picaje, dp.id_tipo_hora, ah.agrupacion_precio FROM historico_picajes AS hp " &
                         "LEFT JOIN historico_contratos AS hc ON hp.id_historico_contrato = hc.id_historico_contrato " &
                         "LEFT JOIN historico_contratos_condiciones AS hcc ON hcc.id_historico_contrato = hp.id_historico_contrato AND hp.f_picaje >= hcc.f_ini_condicion AND (hp.f_picaje <= hcc.f_fin_condicion OR hcc.f_fin_condicion IS NULL) " &
@@ -143,7 +143,7 @@ Partial Public Class GenerarInforme
                         "GROUP BY cod_empleado, psc.f_picaje " &
                     ") AS s ON s.id_historico_contrato = hcu.id_historico_contrato AND hccu.f_ini_condicion = s.max_f_ini_condicion " &
                 ") AS hccAnt ON hccAnt.cod_empleado = e_p.cod_empleado AND hccAnt.f_picaje = hp.f_picaje " &
-                "LEFT JOIN historico_condicionesPeriodos_defecto As pd ON pd.f_inicio <= hp.f_picaje AND (pd.f_fin IS NULL OR hp.f_picaje <= pd.f_fin) AND pd.G_R = 'R' AND IF(hc.d_i <> 'I', pd.d_i = 'D', pd.d_i = 'I') " &
+                "LEFT JOIN historico_condicionesPeriodos_defecto As pd ON pd.f_inicio <= hp.f_picaje AND (pd.f_fin IS NULL OR hp.f_picaje <= pd.f_fin) AND pd.G_R = 'R' AND IF(hc.d_i <> 'I' OR hc.d_i IS NULL, pd.d_i = 'D', pd.d_i = 'I') " &
                 "WHERE hp.f_picaje >= " & literalSql(fecha_inicio) & " AND hp.f_picaje <= " & literalSql(fecha_fin) & " AND (" & condicional_centro & ") " & condicional_asunto &
             " ) AS s GROUP BY s.id_centro_cotizacion, s.id_centro_trabajo, " & separar_horas & "s.asunto_completo ORDER BY s.centro_cotizacion asc, s.centro_trabajo asc, s.delegacion asc, s.asunto_completo ASC, s.nombre_completo ASC, s.f_picaje ASC"
 

@@ -110,6 +110,29 @@ Public Class InformesTests
         Assert.Equal(190.0, Celda(ruta, "Resumen costes por centro", "D7"))
     End Sub
 
+    ''' <summary>
+    ''' Sin coste en la condición del contrato: un contrato sin directo/indirecto toma el periodo
+    ''' por defecto directo, y si el empleado tiene una condición más reciente en otro contrato, esa.
+    ''' </summary>
+    <Fact>
+    Public Sub CosteSinCondicionDelContrato()
+        Bd.Ejecutar("UPDATE historico_contratos SET d_i = NULL WHERE id_historico_contrato = 91001;
+            UPDATE historico_contratos_condiciones SET coste_hn = NULL WHERE id_historico_contrato = 91001;
+            INSERT INTO historico_condicionesPeriodos_defecto (f_inicio, f_fin, G_R, d_i, coste_hn, coste_hen, coste_hef) VALUES
+                ('2019-03-01', '2019-03-31', 'R', 'D', 30, 30, 30), ('2019-03-01', '2019-03-31', 'R', 'I', 50, 50, 50);")
+        Try
+            Assert.Equal(510.0, Celda(Generar("costes_defecto", Function(i) i.Generar_costeFases()), "Resumen costes por centro", "D7"))
+            Bd.Ejecutar("INSERT INTO historico_contratos (id_historico_contrato, cod_empleado, f_alta, porcentaje_jornada, id_centro_cotizacion, d_i) VALUES (91003, 91002, '2019-02-01', 100, 9101, 'D');
+                INSERT INTO historico_contratos_condiciones (id_historico_contrato, f_ini_condicion, coste_hn, coste_hen, coste_hef) VALUES (91003, '2019-02-01', 25, 25, 25);")
+            Assert.Equal(430.0, Celda(Generar("costes_anterior", Function(i) i.Generar_costeFases()), "Resumen costes por centro", "D7"))
+        Finally
+            Bd.Ejecutar("DELETE FROM historico_contratos_condiciones WHERE id_historico_contrato = 91003; DELETE FROM historico_contratos WHERE id_historico_contrato = 91003;
+                DELETE FROM historico_condicionesPeriodos_defecto WHERE f_inicio = '2019-03-01' AND f_fin = '2019-03-31';
+                UPDATE historico_contratos SET d_i = 'D' WHERE id_historico_contrato = 91001;
+                UPDATE historico_contratos_condiciones SET coste_hn = 10 WHERE id_historico_contrato = 91001;")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PartesConAlertas()
         ' El miércoles no tiene picajes: día laborable sin horas.
