@@ -103,9 +103,8 @@ Partial Public Class GenerarInforme
                 olibro.Worksheets(hojaF.Name).Range("b3").Value = lect("centro_trabajo")
                 olibro.Worksheets(hojaF.Name).Range("b1").Value = "Finiquitos por centro"
 
-                ' The new shared settlements sheet starts its rows from the main sheet's position,
-                ' one row past filaN.
-                filaF = filaN + 1
+                ' The new shared settlements sheet: data starts at row 4, under the B3 heading.
+                filaF = 4
             End If
         End If
         Return hojaN.Name

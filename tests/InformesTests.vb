@@ -80,6 +80,21 @@ Public Class InformesTests
     End Sub
 
     ''' <summary>
+    ''' Con finiquitos, el primer empleado de la hoja Finiquitos va en la fila 4, bajo el centro.
+    ''' </summary>
+    <Fact>
+    Public Sub FiniquitosEmpiezanBajoElCentro()
+        Bd.Ejecutar("UPDATE historico_contratos SET f_baja = '2019-03-05' WHERE id_historico_contrato = 91001")
+        Try
+            Dim ruta = Generar("finiquitos", Function(i) i.Generar_horasCentro(), "C")
+            Assert.Equal("R91002 PRUEBAS INFORME, ANA", Celda(ruta, "Finiquitos", "A4"))
+            Assert.Equal("Finiquitado", Celda(ruta, "Finiquitos", "E4"))
+        Finally
+            Bd.Ejecutar("UPDATE historico_contratos SET f_baja = NULL WHERE id_historico_contrato = 91001")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Un rango de diciembre a enero cuenta las horas de enero: el día con sus 8 horas no tiene alerta.
     ''' </summary>
     <Fact>
