@@ -174,8 +174,8 @@ Partial Public Class GenerarInforme
                     End With
 
                     libro.Worksheets().Item("Hoja1").Range("C:C", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    libro.Worksheets().Item("Hoja1").Range("AD:AD", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    libro.Worksheets().Item("Hoja1").Range("AF:AF", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    libro.Worksheets().Item("Hoja1").Range("AE:AE", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    libro.Worksheets().Item("Hoja1").Range("AG:AG", Type.Missing).NumberFormat = "YYYY-MM-DD"
 
                     libro.Worksheets().Item("Hoja1").Range(range, Type.Missing).EntireColumn.AutoFit
 
