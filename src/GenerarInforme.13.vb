@@ -34,6 +34,8 @@ Partial Public Class GenerarInforme
                 loader.loader.Text = "Preparando..."
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim appxls As New Excel.Application
                 appxls.ScreenUpdating = False
                 Dim libro As Excel.Workbook = appxls.Workbooks().Add(Type.Missing)
@@ -112,7 +114,7 @@ Partial Public Class GenerarInforme
                                                     WHERE e2.id_empresa_padre = " & _id_empresa & "
                                                     GROUP BY e2.id_empresa_padre
                                                 ) AS emp2 ON emp2.id_empresa_padre = " & _id_empresa & "  WHERE " & IIf(fecha_inicio <> "0", filtros2 + " AND ", "") &
-                                      " (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) " &
+                                      " (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) OR dlg.id_empresa IS NULL) " &
                                       " GROUP BY hp.id_hist_picaje ) AS s " &
                                       " WHERE " & filtros1 & " ORDER BY s.Empleado ASC, s.Fecha ASC"
 
@@ -172,8 +174,8 @@ Partial Public Class GenerarInforme
                     End With
 
                     libro.Worksheets().Item("Hoja1").Range("C:C", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    libro.Worksheets().Item("Hoja1").Range("AD:AD", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    libro.Worksheets().Item("Hoja1").Range("AF:AF", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    libro.Worksheets().Item("Hoja1").Range("AE:AE", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    libro.Worksheets().Item("Hoja1").Range("AG:AG", Type.Missing).NumberFormat = "YYYY-MM-DD"
 
                     libro.Worksheets().Item("Hoja1").Range(range, Type.Missing).EntireColumn.AutoFit
 
@@ -188,17 +190,17 @@ Partial Public Class GenerarInforme
                     appxls.DisplayAlerts = False
 
                     libro.Close(Type.Missing, Type.Missing, Type.Missing)
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
 
                     appxls.Quit
-                    appxls = Nothing
                     ReleaseComObject(appxls)
+                    appxls = Nothing
 
                     Reader.Close()
 
                     For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" Then
+                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
                             Proceso.Kill()
                         End If
                     Next
@@ -207,17 +209,17 @@ Partial Public Class GenerarInforme
                     appxls.DisplayAlerts = False
 
                     libro.Close(Type.Missing, Type.Missing, Type.Missing)
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
 
                     appxls.Quit
-                    appxls = Nothing
                     ReleaseComObject(appxls)
+                    appxls = Nothing
 
                     Reader.Close()
 
                     For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" Then
+                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
                             Proceso.Kill()
                         End If
                     Next

@@ -53,6 +53,8 @@ Partial Public Class GenerarInforme
                     " OR (a.estado_asunto_libro IN ('Picaje de Horas', 'Gastos Delegación', 'Gastos generales') AND (ccc.id_delegacion IN ( SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & " ) OR ccc.id_delegacion IS NULL))) "
                 End If
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim xlsApp = New Microsoft.Office.Interop.Excel.Application
                 xlsApp.ScreenUpdating = False
 
@@ -203,28 +205,28 @@ Partial Public Class GenerarInforme
 
                     xlsApp.DisplayAlerts = False
                     xlsWorkBook.Close()
-                    xlsWorkBook = Nothing
                     ReleaseComObject(xlsWorkBook)
+                    xlsWorkBook = Nothing
                     xlsApp.Quit()
-                    xlsApp = Nothing
                     ReleaseComObject(xlsApp)
+                    xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" Then
+                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
                             tnt.Kill()
                         End If
                     Next
                 Else
                     xlsApp.DisplayAlerts = False
                     xlsWorkBook.Close()
-                    xlsWorkBook = Nothing
                     ReleaseComObject(xlsWorkBook)
+                    xlsWorkBook = Nothing
                     xlsApp.Quit()
-                    xlsApp = Nothing
                     ReleaseComObject(xlsApp)
+                    xlsApp = Nothing
                     Command.Close()
                     For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" Then
+                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
                             tnt.Kill()
                         End If
                     Next

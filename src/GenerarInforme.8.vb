@@ -32,6 +32,8 @@ Partial Public Class GenerarInforme
                 'Instanciar progressBar
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim excell As New Excel.Application
                 excell.ScreenUpdating = False
                 Dim libros_trabajo As Excel.Workbook = excell.Workbooks.Add
@@ -315,28 +317,28 @@ Partial Public Class GenerarInforme
 
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()
-                    libros_trabajo = Nothing
                     ReleaseComObject(libros_trabajo)
+                    libros_trabajo = Nothing
                     excell.Quit()
-                    excell = Nothing
                     ReleaseComObject(excell)
+                    excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" Then
+                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
                             ProcessKill.Kill()
                         End If
                     Next
                 Else
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()
-                    libros_trabajo = Nothing
                     ReleaseComObject(libros_trabajo)
+                    libros_trabajo = Nothing
                     excell.Quit()
-                    excell = Nothing
                     ReleaseComObject(excell)
+                    excell = Nothing
                     objeto_reader_partes.Close()
                     For Each ProcessKill As Process In Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" Then
+                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
                             ProcessKill.Kill()
                         End If
                     Next

@@ -34,6 +34,8 @@ Partial Public Class GenerarInforme
 
                 loader.Show()
 
+                ' Excel processes already running before the report are not ended below.
+                Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                 Dim oexcel As Excel.Application
                 oexcel = New Excel.Application()
                 oexcel.ScreenUpdating = False
@@ -129,7 +131,7 @@ Partial Public Class GenerarInforme
                                         GROUP BY e2.id_empresa_padre
                                     ) AS emp ON emp.id_empresa_padre = '" & idEmpresaSeguro & "'
                                 WHERE hp.is_pdte_revisar = 1 
-                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = '" & idEmpresaSeguro & "' OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = '" & authIdSeguro & "') OR ccc.id_delegacion IS NULL))) AS s
+                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = '" & idEmpresaSeguro & "' OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = '" & authIdSeguro & "') OR ccc.id_delegacion IS NULL))) AS s
                                 LEFT JOIN empleados AS e ON e.cod_empleado = s.cod_empleado
                                 LEFT JOIN subasuntos As su ON su.id_subasunto = s.id_subasunto
                                 LEFT JOIN asuntos As a ON a.id_asunto = su.id_asunto
@@ -210,19 +212,19 @@ Partial Public Class GenerarInforme
                     ' Alerts are turned off so that closing does not ask to save.
                     oexcel.DisplayAlerts = False
                     obook.Close()
-                    obook = Nothing
                     ReleaseComObject(obook)
+                    obook = Nothing
                     oexcel.Quit()
-                    oexcel = Nothing
                     ReleaseComObject(oexcel)
+                    oexcel = Nothing
 
                     reader.Close()
 
-                    ' Every Excel process without a main window title is ended, not only the one
-                    ' started in this method.
+                    ' Every Excel process without a main window title that started during this
+                    ' method is ended; those running before it are left.
                     Dim exc As Process() = Process.GetProcessesByName("EXCEL")
                     For Each p In exc
-                        If p.MainWindowTitle.Trim() = "" Then
+                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next
@@ -231,17 +233,17 @@ Partial Public Class GenerarInforme
                     ' closing would otherwise ask about it.
                     oexcel.DisplayAlerts = False
                     obook.Close()
-                    obook = Nothing
                     ReleaseComObject(obook)
+                    obook = Nothing
                     oexcel.Quit()
-                    oexcel = Nothing
                     ReleaseComObject(oexcel)
+                    oexcel = Nothing
 
                     reader.Close()
 
                     Dim exc As Process() = Process.GetProcessesByName("EXCEL")
                     For Each p In exc
-                        If p.MainWindowTitle.Trim() = "" Then
+                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next

@@ -22,7 +22,8 @@ Partial Public Class GenerarInforme
         Loop
 
         If nombre_fichero <> "" And nombre_fichero <> "-1" Then
-
+            Dim apl_xls As Microsoft.Office.Interop.Excel.Application = Nothing
+            Dim conexion As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
@@ -35,7 +36,7 @@ Partial Public Class GenerarInforme
                 Dim cambiar_sentido_fecha As Boolean = False
                 Dim bajas_empelado As Boolean = False
                 Dim emple_sin_alertas As Boolean = False
-                Dim conexion As BBDD = New BBDD
+                conexion = New BBDD
                 If conexion.isOpen = False Then conexion.abrirConexion()
                 Dim r As MySqlConnector.MySqlDataReader
                 ' Comprobaciones para que no salgan horas a 0 de un centro por tartar
@@ -118,8 +119,9 @@ Partial Public Class GenerarInforme
                     End If
 
                     ' obtenemos el tipo de horas que tiene el convenio para crear los campos Totales en el
-                    Dim apl_xls As Microsoft.Office.Interop.Excel.Application
                     Dim wkb_xls As Workbook
+                    ' Excel processes already running before the report are not ended below.
+                    Dim excelPrevios = Process.GetProcessesByName("EXCEL").Select(Function(pe) pe.Id).ToList()
                     apl_xls = New Microsoft.Office.Interop.Excel.Application
                     apl_xls.ScreenUpdating = False
 
@@ -416,7 +418,7 @@ LEFT JOIN empleados AS e_p ON hcp.cod_empleado = e_p.cod_empleado
 LEFT JOIN tipos_horas AS th ON dp.id_tipo_hora = th.id_tipo_hora
 LEFT JOIN agrupacion_tipos_horas AS ah ON th.id_agrupacion_tipo_hora = ah.id_agrupacion_horas
 -- LEFT JOIN contratos AS c ON c.cod_contrato = hcp.id_contrato 
-WHERE YEAR ( hp.f_picaje ) = YEAR ( '" & fecha_inicio & "' ) AND ( MONTH ( hp.f_picaje ) BETWEEN MONTH ( '" & fecha_inicio & "' ) AND MONTH ( '" & fecha_fin & "' ) ) 
+WHERE hp.f_picaje >= '" & fecha_inicio & "' 
 AND hp.f_picaje <= '" & fecha_fin & "' 
 GROUP BY hp.f_picaje, e_p.cod_empleado) AS t ON f.id_centro_trabajo = t.id_centro_trabajo AND f.fecha = t.f_picaje AND e_p.cod_RRHH = t.cod_RRHH " & filtroEmpleado & " " & filtroWheres & " GROUP BY ccc.id_cuenta_cotizacion, cc.id_centro_cotizacion, ct.id_centro_trabajo, f.fecha, e_p.cod_RRHH, dp.id_tipo_hora ORDER BY " & order_by_aux.Replace("w.", "") & ";
 
@@ -675,12 +677,12 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         wkb_xls.Close()
 
-                        wkb_xls = Nothing
                         ReleaseComObject(wkb_xls)
+                        wkb_xls = Nothing
 
                         apl_xls.Quit()
-                        apl_xls = Nothing
                         ReleaseComObject(apl_xls)
+                        apl_xls = Nothing
 
                         r.Close()
                         ' CERRAMOS APLICACIÓN
@@ -689,7 +691,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
                         For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" Then
+                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
                                 Estudio.Kill()
                             End If
                         Next
@@ -698,16 +700,16 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         apl_xls.DisplayAlerts = False
                         wkb_xls.Close()
 
-                        wkb_xls = Nothing
                         ReleaseComObject(wkb_xls)
+                        wkb_xls = Nothing
 
                         apl_xls.Quit()
-                        apl_xls = Nothing
                         ReleaseComObject(apl_xls)
+                        apl_xls = Nothing
 
                         Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
                         For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" Then
+                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
                                 Estudio.Kill()
                             End If
                         Next
@@ -735,6 +737,15 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Nóminas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 final = ex.Message
+            Finally
+                ' After an error part-way Excel, the connection and its reader are still open;
+                ' all are already released on the normal paths.
+                If apl_xls IsNot Nothing Then
+                    apl_xls.DisplayAlerts = False
+                    apl_xls.Quit()
+                    ReleaseComObject(apl_xls)
+                End If
+                If conexion IsNot Nothing Then conexion.cerrarConexion()
             End Try
         Else
             Dim mensaje_node As String = ""
