@@ -250,7 +250,7 @@ Public Class ReformaCalendario_form
 		                                            WHERE hc.id_tipo_dia = 1 AND hc.tipo_agrupacion = 'Convencionales'
 		                                            ) AS s ON s.id_dia_semana = d.id_dia_semana AND s.f_ini <= f.fecha AND (s.f_fin >= f.fecha Or s.f_fin IS NULL) AND s.id_centro_trabajo = ct.id_centro_trabajo
 		                                            LEFT JOIN horas_convenio AS hc ON hc.id_hora_conv = s.id_hora_conv 
-		                                            LEFT JOIN horas_convenio AS he ON he.f_ini <= f.fecha AND (he.f_fin >= f.fecha Or he.f_fin IS NULL) AND he.id_centro_trabajo = fc.id_centro_trabajo AND he.id_tipo_dia = IF(fc.id_festivo IS NOT NULL, 3, t.id_tipo_dia) AND he.tipo_agrupacion = 'Extras'                        
+		                                            LEFT JOIN horas_convenio AS he ON he.f_ini <= f.fecha AND (he.f_fin >= f.fecha Or he.f_fin IS NULL) AND he.id_centro_trabajo = ct.id_centro_trabajo AND he.id_tipo_dia = IF(fc.id_festivo IS NOT NULL, 3, t.id_tipo_dia) AND he.tipo_agrupacion = 'Extras'                        
 		                                            WHERE YEAR(f.fecha) = @anyo 
 		                                            GROUP BY ct.id_centro_trabajo
                                         ) AS h ON h.id_centro_trabajo = ct.id_centro_trabajo
@@ -348,10 +348,10 @@ Public Class ReformaCalendario_form
                 End If
 
                 Dim buscar As String = "SELECT
-                                                        fc.id_centro_trabajo,
+                                                        " & id_centro_trabajo & " AS id_centro_trabajo,
 		                                                IFNULL(COUNT(fc.fecha), 0) AS total
                                                     FROM festivos_convenio As fc 
-                                                    WHERE fc.id_calendario_base = " & id_calendario_base & " AND fc.id_centro_trabajo = " & id_centro_trabajo & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 2 GROUP BY fc.id_centro_trabajo;"
+                                                    WHERE fc.id_calendario_base = " & id_calendario_base & " AND fc.id_centro_trabajo = " & id_centro_trabajo & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 2;"
 
                 Dim Consulta As MySqlDataReader = bbdd.consulta(buscar)
 
@@ -376,10 +376,10 @@ Public Class ReformaCalendario_form
                 End If
 
                 Dim buscar As String = "SELECT
-                                                        fc.id_centro_trabajo,
+                                                        " & id_centro_trabajo & " AS id_centro_trabajo,
 		                                                IFNULL(COUNT(fc.fecha), 0) AS total
                                                     FROM festivos_convenio As fc 
-                                                    WHERE fc.id_calendario_base = " & id_calendario_base & " AND fc.id_centro_trabajo = " & id_centro_trabajo & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 3 GROUP BY fc.id_centro_trabajo;"
+                                                    WHERE fc.id_calendario_base = " & id_calendario_base & " AND fc.id_centro_trabajo = " & id_centro_trabajo & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 3;"
 
                 Dim Consulta As MySqlDataReader = bbdd.consulta(buscar)
 
@@ -518,7 +518,7 @@ Public Class ReformaCalendario_form
 
             ' Cell 8 shows the alert count when it is above zero. Otherwise it shows "Sin validar"
             ' when cell 9 is empty and "OK" when a validator is set. For example, a centre with no
-            ' base calendar and no hours rows gets 1 + 5 + 1 = 7 alerts.
+            ' base calendar, no holidays and no hours rows gets 1 + 2 + 5 + 1 = 9 alerts.
             row.Cells(8).Value = IIf(numAlertas = 0, IIf(row.Cells(9).Value = "", "Sin validar", "OK"), numAlertas.ToString)
             ' Salmon means alerts, yellow means no alerts but not validated, green means no alerts
             ' and validated.

@@ -157,8 +157,9 @@ Public Class CalendariosTests
                     Dim g = f.grid_calendarios_centros
                     Assert.Equal({"...", ""}, {g.Rows(Fila(g, 0, 7701)).Cells(8).Value, g.Rows(Fila(g, 0, 7701)).Cells(9).Value})
                     f.comprobarAlertas.PerformClick()
-                    ' Sin calendario base (1), sin ninguno de los cinco tipos de horas (5), días sin horario (1).
-                    Assert.Equal("7", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)
+                    ' Sin calendario base (1), sin festivos del centro ni de exceso de jornada (2), sin ninguno
+                    ' de los cinco tipos de horas (5), días sin horario (1).
+                    Assert.Equal("9", g.Rows(Fila(g, 0, 7701)).Cells(8).Value)
                     Invocar(g, "OnCellContentClick", New DataGridViewCellEventArgs(12, Fila(g, 0, 7701)))
                     Assert.Equal("CALENDARIOS, CARMEN", g.Rows(Fila(g, 0, 7701)).Cells(9).Value)
                     Invocar(g, "OnCellContentClick", New DataGridViewCellEventArgs(12, Fila(g, 0, 7701)))
@@ -260,5 +261,16 @@ Public Class CalendariosTests
         Assert.Equal(Bd.Valor(festivos, 7701), Bd.Valor(festivos, 7702))
         Dim periodos = "SELECT GROUP_CONCAT(h.id_tipo_dia, h.tipo_agrupacion, h.hora_min, h.f_ini, d.id_dia_semana ORDER BY d.id_dia_semana) FROM horas_convenio h JOIN horas_convenio_dias d ON d.id_hora_conv = h.id_hora_conv WHERE h.id_centro_trabajo = @p0"
         Assert.Equal(Bd.Valor(periodos, 7701), Bd.Valor(periodos, 7702))
+    End Sub
+
+    <Fact>
+    Public Sub J22_TotalDeHorasDelCentroConHorasExtrasDeFinDeSemana()
+        Bd.Ejecutar("INSERT INTO horas_convenio (id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES (7701, 2, 'Extras', 1, 1, @p0)", New Date(anyo, 1, 1))
+        Dim findes = CInt(Bd.Valor("SELECT COUNT(*) FROM fechas f JOIN dias_semana d ON d.id_dia_semana = f.id_dia_semana WHERE d.id_tipo_dia = 2 AND YEAR(f.fecha) = @p0", anyo))
+        EnCalendarios(
+            Sub(f)
+                Dim g = f.grid_calendarios_centros
+                Assert.Equal(CDec(findes), CDec(g.Rows(Fila(g, 0, 7701)).Cells(7).Value))
+            End Sub)
     End Sub
 End Class
