@@ -247,7 +247,8 @@ Public Class ReformaCalendarioDetalles
                 If cambiosFechas.ContainsKey(fecha) Then
 
                     If cambiosFechas(fecha)("origen") = 1 Then
-                        tempHash.Add("estado", cambiosFechas(fecha)("estado"))
+                        tempHash("origen") = 1
+                        tempHash.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                     Else
                         tempHash.Add("estado", 1)
                     End If
@@ -271,7 +272,8 @@ Public Class ReformaCalendarioDetalles
                     If cambiosFechas.ContainsKey(fecha) Then
 
                         If cambiosFechas(fecha)("origen") = 1 Then
-                            tempHash.Add("estado", cambiosFechas(fecha)("estado"))
+                            tempHash("origen") = 1
+                            tempHash.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                         Else
                             tempHash.Add("estado", 1)
                         End If
@@ -293,7 +295,8 @@ Public Class ReformaCalendarioDetalles
                     If cambiosFechas.ContainsKey(fecha) Then
 
                         If cambiosFechas(fecha)("origen") = 1 Then
-                            tempHash.Add("estado", cambiosFechas(fecha)("estado"))
+                            tempHash("origen") = 1
+                            tempHash.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                         Else
                             tempHash.Add("estado", 1)
                         End If
@@ -641,7 +644,7 @@ Public Class ReformaCalendarioDetalles
         Dim sql As String = "SELECT
                                     IF(hd.id_hora_conv IS NULL, 0, 1) AS solapados
                                 FROM horas_convenio As h
-                                INNER JOIN horas_convenio_dias AS hd ON hd.id_hora_conv = h.id_hora_conv AND hd.id_dia_semana IN (SELECT d.id_dia_semana FROM dias_semana AS d WHERE d.nombre_corto IN (" & getDiasCheck() & "))
+                                INNER JOIN horas_convenio_dias AS hd ON hd.id_hora_conv = h.id_hora_conv AND hd.id_dia_semana IN (SELECT d.id_dia_semana FROM dias_semana AS d WHERE d.nombre_corto IN (" & IIf(getDiasCheck() = "", "NULL", getDiasCheck()) & "))
                                 WHERE h.id_centro_trabajo = " & _centro_sel_id & " AND h.id_tipo_dia = " & combo_tipos_dias.SelectedValue & " AND h.tipo_agrupacion = @tipo_agrupacion AND 
                                 (
 		                            (h.f_ini <= '" & f_ini_periodo.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "' AND h.f_fin IS NULL) OR ( h.f_ini <= '" & f_ini_periodo.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "' AND '" & f_ini_periodo.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "' <= h.f_fin ) 
@@ -803,9 +806,10 @@ Public Class ReformaCalendarioDetalles
 
     Private Sub combo_bases_SelectedIndexChanged(sender As Object, e As EventArgs) Handles combo_bases.SelectedIndexChanged
         For Each fecha In cambiosFechas
-            cambiosFechas(fecha.Key)("estado") = 3
+            If cambiosFechas(fecha.Key)("estado") = 0 Then cambiosFechas(fecha.Key)("estado") = 3
         Next
 
+        festivosNac.Clear()
         getFesNacionales()
         For Each comp In Me.Panel1.Controls
             comp.ResetDateInfo()

@@ -84,6 +84,22 @@ Public Class CalendariosTests
         SinFallos()
     End Sub
 
+    ''' <summary>Color con el que el calendario pinta el día.</summary>
+    Private Shared Function ColorDia(calendario As Pabo.Calendar.MonthCalendar, dia As Date) As Color
+        Dim evento = CType(GetType(Pabo.Calendar.MonthCalendar).GetField("DayQueryInfoEvent", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(calendario), [Delegate])
+        Dim args As New Pabo.Calendar.DayQueryInfoEventArgs(dia, New Pabo.Calendar.DateItem)
+        evento.DynamicInvoke(calendario, args)
+        Return args.Info.BackColor1
+    End Function
+
+    Private Function Detalles(centro As String, id_base As Object, base_text As String) As ReformaCalendarioDetalles
+        Dim det As New ReformaCalendarioDetalles With {._auth_id = Usuario, ._id_empresa = "77", ._centro_sel_title = "Calendario " & centro,
+            ._centro_sel_id = centro, ._anyo_sel = anyo, ._id_base = id_base, ._is_base = 0, ._base_text = base_text}
+        det.Show()
+        Esperar(Function() Not det.BackgroundWorker1.IsBusy AndAlso Not det.BackgroundWorker2.IsBusy)
+        Return det
+    End Function
+
     Private Sub Periodo(det As ReformaCalendarioDetalles, tipoDia As Integer, tipoHora As String, horas As Decimal)
         det.combo_tipos_dias.SelectedValue = tipoDia
         det.combo_tipos_horas.SelectedValue = tipoHora
@@ -272,5 +288,39 @@ Public Class CalendariosTests
                 Dim g = f.grid_calendarios_centros
                 Assert.Equal(CDec(findes), CDec(g.Rows(Fila(g, 0, 7701)).Cells(7).Value))
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J23_FestivosQueSeQuitanYSeVuelvenAPonerCambioDeBaseYPeriodoSinDias()
+        Bd.Ejecutar("INSERT INTO calendarios_base (id_empresa, anyo) VALUES (77, @p0);
+            INSERT INTO festivos_convenio (fecha, id_centro_trabajo, id_calendario_base, id_tipo_festivo) VALUES
+                (@p1, NULL, LAST_INSERT_ID(), 1), (@p2, 7701, LAST_INSERT_ID(), 2);", anyo, New Date(anyo, 1, 1), New Date(anyo, 3, 19))
+        Dim id_base = Bd.Valor("SELECT id_calendario_base FROM calendarios_base WHERE id_empresa = 77 AND anyo = @p0", anyo)
+        Using d As New Dialogos
+            ' Un festivo cargado que se quita y se vuelve a poner sigue guardado; un periodo de fin de
+            ' semana sin días marcados se añade.
+            Dim det = Detalles("7701", id_base, "Empresa calendarios")
+            PulsarDia(det.MonthCalendar3, New Date(anyo, 3, 19))
+            PulsarDia(det.MonthCalendar3, New Date(anyo, 3, 19))
+            For Each dia In {det.check_l, det.check_m, det.check_x, det.check_j, det.check_v}
+                dia.Checked = False
+            Next
+            Periodo(det, 2, "Extras", 4)
+            Assert.Equal(1, det.grid_horario.Rows.Count)
+            det.guardar_calendario.PerformClick()
+
+            ' Al cambiar de calendario base se ven solo sus festivos y el festivo añadido antes se guarda.
+            det = Detalles("7702", 0, "0")
+            PulsarDia(det.MonthCalendar4, New Date(anyo, 4, 1))
+            det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("Empresa calendarios")
+            Assert.Equal(Color.LightCoral, ColorDia(det.MonthCalendar1, New Date(anyo, 1, 1)))
+            det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("")
+            Assert.NotEqual(Color.LightCoral, ColorDia(det.MonthCalendar1, New Date(anyo, 1, 1)))
+            det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("Empresa calendarios")
+            det.guardar_calendario.PerformClick()
+            Assert.True(d.Textos.Count = 0, String.Join("|", d.Textos))
+        End Using
+        Assert.Equal(1, CInt(Bd.Valor("SELECT COUNT(*) FROM festivos_convenio WHERE id_centro_trabajo = 7701 AND id_tipo_festivo = 2 AND fecha = @p0", New Date(anyo, 3, 19))))
+        Assert.Equal(1, CInt(Bd.Valor("SELECT COUNT(*) FROM festivos_convenio WHERE id_centro_trabajo = 7702 AND id_tipo_festivo = 2 AND id_calendario_base = @p0 AND fecha = @p1", id_base, New Date(anyo, 4, 1))))
     End Sub
 End Class
