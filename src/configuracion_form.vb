@@ -431,14 +431,20 @@ Public Class configuracion_form
             Else
                 _tipo_mtto = 0
             End If
-            Using conexion As New MySqlConnection(bbdd.conectionString)
-                conexion.Open()
-                Using cmd As New MySqlCommand("UPDATE asuntos Set mtto_nobita = @tipo_mtto WHERE id_asunto = @id_asunto", conexion)
-                    cmd.Parameters.AddWithValue("@tipo_mtto", _tipo_mtto)
-                    cmd.Parameters.AddWithValue("@id_asunto", grid.Rows(e.RowIndex).Cells(4).Value)
-                    cmd.ExecuteNonQuery()
+            Try
+                Using conexion As New MySqlConnection(bbdd.conectionString)
+                    conexion.Open()
+                    Using cmd As New MySqlCommand("UPDATE asuntos Set mtto_nobita = @tipo_mtto WHERE id_asunto = @id_asunto", conexion)
+                        cmd.Parameters.AddWithValue("@tipo_mtto", _tipo_mtto)
+                        cmd.Parameters.AddWithValue("@id_asunto", grid.Rows(e.RowIndex).Cells(4).Value)
+                        cmd.ExecuteNonQuery()
+                    End Using
                 End Using
-            End Using
+            Catch MyEx As MySqlException
+                MsgBox(err.getError(_auth_id, Nothing, "MySqlException", MyEx.Message, "Configuración Mtto asuntos", Nothing, Nothing, MyEx.Number), MsgBoxStyle.Critical)
+            Catch ex As Exception
+                MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Configuración Mtto asuntos", Nothing, Nothing), MsgBoxStyle.Critical)
+            End Try
 
             bbdd.cerrarConexion()
         End If
