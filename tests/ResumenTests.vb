@@ -136,6 +136,35 @@ Public Class ResumenTests
     End Sub
 
     <Fact>
+    Public Sub BorradosDeLaEmpresaMadreIncluyenLosDeSuSegundaEmpresaHija()
+        ' 9301 tiene dos empresas hijas; el picaje borrado y su versión anterior son de un asunto
+        ' de la delegación de la segunda.
+        Const hijas As String = "DELETE FROM desglose_picaje_borrado WHERE id_historico_picaje = 93004; DELETE FROM historico_picajes_borrados WHERE id_hist_picaje = 93004;
+            DELETE FROM desglose_picaje_versiones_old_borradas WHERE id_historico_picaje_versiones_old = 93005; DELETE FROM historico_picajes_versiones_old_borradas WHERE id_hist_picaje = 93004;
+            DELETE FROM empresas WHERE id_empresa IN (9302, 9303); DELETE FROM delegaciones WHERE id_delegacion = 9303;
+            DELETE FROM asuntos WHERE id_asunto = 9303; DELETE FROM subasuntos WHERE id_subasunto = 9303;"
+        Bd.Ejecutar(hijas & "INSERT INTO empresas (id_empresa, empresa, cod_empresa, id_empresa_padre) VALUES (9302, 'Hija Uno', 'RES93A', 9301), (9303, 'Hija Dos', 'RES93B', 9301);
+            INSERT INTO delegaciones (id_delegacion, delegacion, id_empresa) VALUES (9303, 'Delegación Hija Dos', 9303);
+            INSERT INTO asuntos (id_asunto, asunto, estado_asunto_libro, is_permitido_picar_horas, id_delegacion_libro_asuntos) VALUES (9303, 'RES9303', 'Picaje de Horas', 1, 9303);
+            INSERT INTO subasuntos (id_subasunto, id_asunto, subasunto) VALUES (9303, 9303, 0);
+            INSERT INTO historico_picajes_borrados (id_hist_picaje, id_historico_contrato, revision, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, id_empleado_borra, fh_borrado)
+                VALUES (93004, 93001, 2, 9303, '2018-06-04', 93001, '2018-06-04 18:00:00', 93001, '2018-06-05 09:00:00');
+            INSERT INTO desglose_picaje_borrado (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (93991, 93004, 1, 6);
+            INSERT INTO historico_picajes_versiones_old_borradas (id_hist_picaje_versiones_old, id_hist_picaje, revision, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje)
+                VALUES (93005, 93004, 1, 93001, 9303, '2018-06-04', 93001, '2018-06-04 18:00:00');
+            INSERT INTO desglose_picaje_versiones_old_borradas (id_historico_picaje_versiones_old, id_tipo_hora, horas) VALUES (93005, 1, 5);")
+        Try
+            Dim borrados As New HistoricoBorrados_form With {.id_empleado = Usuario, ._id_empresa = "9301"}
+            borrados.Show()
+            Assert.Equal({"1 5", "2 6"}, borrados.grid_borrados.Rows.Cast(Of DataGridViewRow).Where(Function(r) CDate(r.Cells(1).Value) = #2018-06-04#).
+                                             Select(Function(r) r.Cells(0).Value & " " & r.Cells(5).Value).OrderBy(Function(t) t))
+            borrados.Close()
+        Finally
+            Bd.Ejecutar(hijas)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub HistoricoDeCambiosMuestraLasDosVersiones()
         Dim form = Resumen()
         Marcar(form, 93003)
