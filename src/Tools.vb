@@ -53,18 +53,24 @@ Public Class Tools
 
     ''' <summary>
     ''' Nothing is replayed without a connection. Work is done on a copy so that log() can keep
-    ''' adding to arrayErrores during the pass.
+    ''' adding to arrayErrores during the pass. Rows of the copy that the pass does not get to go
+    ''' back to the queue at the end.
     ''' </summary>
     Private Sub vaciarArray()
+        Dim hashTemporal As New Hashtable
         Try
 
             If hayInternet() Then
 
-                Dim hashTemporal As New Hashtable
+                ' The queue is only taken while no pass is running, and under the same lock as every
+                ' other use of arrayErrores, so nothing is added between the copy and the clear.
+                SyncLock arrayErrores
+                    If Not ocupado Then
+                        hashTemporal = arrayErrores.Clone
 
-                hashTemporal = arrayErrores.Clone
-
-                arrayErrores.Clear()
+                        arrayErrores.Clear()
+                    End If
+                End SyncLock
 
                 If hashTemporal.Count > 0 And Not ocupado Then
 
@@ -74,22 +80,27 @@ Public Class Tools
 
                     For Each item As DictionaryEntry In hashTemporal
 
+                        ' Each row leaves the copy before it is replayed, so a row that throws is
+                        ' not handed back with the rest.
                         If item.Key = "insertar" Then
-                            For Each fila In item.Value
+                            For Each fila In item.Value.Clone()
+                                item.Value.RemoveAt(0)
                                 ' The True argument sits between fila(7) and fila(8), so the row
                                 ' values are not passed in one unbroken sequence.
                                 picaje.guardarPicaje(fila(0), fila(1), fila(2), fila(3), fila(4), fila(5), fila(6), fila(7), True, fila(8), fila(9))
                                 correctosCola += 1
                             Next
                         ElseIf item.Key = "modificar" Then
-                            For Each fila In item.Value
+                            For Each fila In item.Value.Clone()
+                                item.Value.RemoveAt(0)
                                 picaje.modificarPicaje(fila(0), fila(1), fila(2), fila(3), fila(4), fila(5), fila(6), fila(7), fila(8), fila(9), fila(10), fila(11), fila(12), fila(13), True, fila(14), fila(15))
                                 correctosCola += 1
                             Next
                         ElseIf item.Key = "logs" Then
                             Dim baseDatos As New BBDD()
                             If Not baseDatos.isOpen() Then baseDatos.abrirConexion()
-                            For Each consulta In item.Value
+                            For Each consulta In item.Value.Clone()
+                                item.Value.RemoveAt(0)
                                 baseDatos.manipuladorDatos(consulta)
                             Next
                             baseDatos.cerrarConexion()
@@ -108,13 +119,23 @@ Public Class Tools
             End If
 
         Catch ex As MySqlException
-            ' A single failure ends the whole pass and counts as one error, however many rows were
-            ' still pending.
+            ' A single failure ends the whole pass and counts as one error. The row that failed is
+            ' dropped; the rows still pending go back to the queue below.
             erroresCola += 1
             ocupado = False
         Catch ex As Exception
             ocupado = False
             erroresCola += 1
+        Finally
+            ' Ahead of anything queued meanwhile, so the rows keep their order.
+            SyncLock arrayErrores
+                For Each item As DictionaryEntry In hashTemporal
+                    If item.Value.Count > 0 Then
+                        If Not arrayErrores.ContainsKey(item.Key) Then arrayErrores.Add(item.Key, New ArrayList())
+                        arrayErrores(item.Key).InsertRange(0, item.Value)
+                    End If
+                Next
+            End SyncLock
         End Try
 
     End Sub
@@ -128,12 +149,14 @@ Public Class Tools
 
         Dim total As Integer = 0
 
-        For Each item As DictionaryEntry In arrayErrores
+        SyncLock arrayErrores
+            For Each item As DictionaryEntry In arrayErrores
 
-            For Each regs In item.Value
-                total += 1
+                For Each regs In item.Value
+                    total += 1
+                Next
             Next
-        Next
+        End SyncLock
 
         Return total
     End Function
@@ -342,12 +365,14 @@ Public Class Tools
                     comando.Connection = conexion
                     comando.ExecuteNonQuery()
                 Else
-                    If arrayErrores.ContainsKey("logs") Then
-                        arrayErrores("logs").Add(consultaLog)
-                    Else
-                        arrayErrores.Add("logs", New ArrayList())
-                        arrayErrores("logs").Add(consultaLog)
-                    End If
+                    SyncLock arrayErrores
+                        If arrayErrores.ContainsKey("logs") Then
+                            arrayErrores("logs").Add(consultaLog)
+                        Else
+                            arrayErrores.Add("logs", New ArrayList())
+                            arrayErrores("logs").Add(consultaLog)
+                        End If
+                    End SyncLock
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                 End If
 
@@ -368,24 +393,28 @@ Public Class Tools
                     comando.Connection = conexion
                     comando.ExecuteNonQuery()
                 Else
-                    If arrayErrores.ContainsKey("logs") Then
-                        arrayErrores("logs").Add(consultaLog)
-                    Else
-                        arrayErrores.Add("logs", New ArrayList())
-                        arrayErrores("logs").Add(consultaLog)
-                    End If
+                    SyncLock arrayErrores
+                        If arrayErrores.ContainsKey("logs") Then
+                            arrayErrores("logs").Add(consultaLog)
+                        Else
+                            arrayErrores.Add("logs", New ArrayList())
+                            arrayErrores("logs").Add(consultaLog)
+                        End If
+                    End SyncLock
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                 End If
 
                 conexion.Close()
             End Try
         Else
-            If arrayErrores.ContainsKey("logs") Then
-                arrayErrores("logs").Add(consultaLog)
-            Else
-                arrayErrores.Add("logs", New ArrayList())
-                arrayErrores("logs").Add(consultaLog)
-            End If
+            SyncLock arrayErrores
+                If arrayErrores.ContainsKey("logs") Then
+                    arrayErrores("logs").Add(consultaLog)
+                Else
+                    arrayErrores.Add("logs", New ArrayList())
+                    arrayErrores("logs").Add(consultaLog)
+                End If
+            End SyncLock
         End If
 
     End Sub

@@ -252,4 +252,39 @@ Public Class NuevoParteTests
         Assert.Equal(9603, CInt(guardado.Rows(0)("id_empleado_parte")))
         Assert.False(Tools.arrayErrores.ContainsKey("insertar"))
     End Sub
+
+    ''' <summary>Mensajes de log_picajes que empiezan por el texto dado, en orden.</summary>
+    Private Shared Function Logs(inicio As String, Optional esperados As Integer = 0) As String()
+        Dim mensajes As String() = {}
+        For i As Integer = 1 To 50
+            Threading.Thread.Sleep(200)
+            Using c = Bd.Conexion(), cmd As New MySqlConnector.MySqlCommand("SELECT mensaje FROM log_picajes WHERE mensaje LIKE CONCAT(@p0, '%') ORDER BY mensaje", c)
+                cmd.Parameters.AddWithValue("@p0", inicio)
+                Dim t As New DataTable
+                t.Load(cmd.ExecuteReader())
+                mensajes = t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+            End Using
+            If mensajes.Length >= esperados Then Exit For
+        Next
+        Return mensajes
+    End Function
+
+    <Fact>
+    Public Sub LogsEnColaTrasUnoQueFallaSeGuardanEnLaPasadaSiguiente()
+        Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba cola%'")
+        Dim t As New Tools
+        Try
+            ' El primero no cabe en tipo_mensaje (20 caracteres) y la base de datos lo rechaza.
+            SyncLock Tools.arrayErrores
+                Tools.arrayErrores("logs") = New ArrayList From {
+                    "INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (" & auth & ", NOW(), 'Informacion demasiado larga', 'Prueba cola 1');",
+                    "INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (" & auth & ", NOW(), 'Info', 'Prueba cola 2');"}
+            End SyncLock
+            t.cargarTempo()
+            Assert.Equal({"Prueba cola 2"}, Logs("Prueba cola", 1))
+        Finally
+            CType(GetType(Tools).GetField("tempo", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(t), IDisposable).Dispose()
+            Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba cola%'")
+        End Try
+    End Sub
 End Class
