@@ -300,7 +300,9 @@ Public Class Tools
         Me.mensaje = mensaje
         Me.motivo = motivo
 
-        Dim subprocesoInsertarLog As Thread = New System.Threading.Thread(AddressOf Me.insertarLog)
+        ' The thread works on a copy of this instance taken now, so a second call cannot change
+        ' these values before the first thread has read them.
+        Dim subprocesoInsertarLog As Thread = New System.Threading.Thread(AddressOf DirectCast(Me.MemberwiseClone(), Tools).insertarLog)
         ' When asincrono is True, the thread does not keep the process alive at exit, so a pending
         ' insert can be cut off on shutdown.
         subprocesoInsertarLog.IsBackground = asincrono
@@ -363,7 +365,13 @@ Public Class Tools
                     comando.CommandText = consultaLog
                     comando.CommandType = CommandType.Text
                     comando.Connection = conexion
-                    comando.ExecuteNonQuery()
+                    ' If the error line cannot be written either, the user is told as below and the
+                    ' connection is still closed.
+                    Try
+                        comando.ExecuteNonQuery()
+                    Catch
+                        MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
+                    End Try
                 Else
                     SyncLock arrayErrores
                         If arrayErrores.ContainsKey("logs") Then
@@ -391,7 +399,13 @@ Public Class Tools
                     comando.CommandText = consultaLog
                     comando.CommandType = CommandType.Text
                     comando.Connection = conexion
-                    comando.ExecuteNonQuery()
+                    ' If the error line cannot be written either, the user is told as below and the
+                    ' connection is still closed.
+                    Try
+                        comando.ExecuteNonQuery()
+                    Catch
+                        MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
+                    End Try
                 Else
                     SyncLock arrayErrores
                         If arrayErrores.ContainsKey("logs") Then

@@ -270,6 +270,19 @@ Public Class NuevoParteTests
     End Function
 
     <Fact>
+    Public Sub DosLogsSeguidosDelMismoToolsSeGuardanLosDos()
+        Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba log seguido%'")
+        Try
+            Dim t As New Tools
+            t.log(auth, "", "Info", "Prueba log seguido 1", "", False)
+            t.log(auth, "", "Info", "Prueba log seguido 2", "", False)
+            Assert.Equal({"Prueba log seguido 1", "Prueba log seguido 2"}, Logs("Prueba log seguido", 2))
+        Finally
+            Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba log seguido%'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LogsEnColaTrasUnoQueFallaSeGuardanEnLaPasadaSiguiente()
         Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba cola%'")
         Dim t As New Tools
