@@ -814,15 +814,16 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
     End Function
     ''' <summary>
     ''' Tag 1 marks the selected button and Tag 0 an unselected one. This overwrites the empty Tag
-    ''' given at creation.
+    ''' given at creation. A click from the keyboard carries no mouse button and selects, as the
+    ''' left button does.
     ''' </summary>
-    Public Sub seleccionar_boton_unico(sender As Button, e As MouseEventArgs)
+    Public Sub seleccionar_boton_unico(sender As Button, e As EventArgs)
         Dim btn_nuevo As New Button
         btn_nuevo = sender
         Dim tlp_boton As New TableLayoutPanel
         tlp_boton = btn_nuevo.Parent
 
-        If e.Button = MouseButtons.Left Then
+        If Not TypeOf e Is MouseEventArgs OrElse DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
 
             ' Resetting every button under the same parent first leaves at most one button with
             ' Tag 1 in that container, nested containers included.
@@ -832,7 +833,7 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             Next
             btn_nuevo.BackColor = Color.PaleGreen
             btn_nuevo.Tag = 1
-        ElseIf e.Button = MouseButtons.Right Then
+        ElseIf DirectCast(e, MouseEventArgs).Button = MouseButtons.Right Then
             btn_nuevo.BackColor = SystemColors.Control
             btn_nuevo.Tag = 0
         End If

@@ -101,4 +101,23 @@ Public Class SubcontratasTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BotonDeLaRejillaPulsadoConElTecladoQuedaElegido()
+        Dim dt As New DataTable
+        dt.Columns.Add("id")
+        dt.Columns.Add("cod")
+        dt.Rows.Add("b1", "Uno")
+        dt.Rows.Add("b2", "Dos")
+        Using frm As New Form
+            frm.Controls.Add(New Subcontratas("9220", "9220").crear_tlp_botones(2, 1, "rejilla", 0, dt))
+            frm.Show()
+            Dim botones = frm.Controls.Find("b1", True).Concat(frm.Controls.Find("b2", True)).Cast(Of Button).ToArray()
+            ' PerformClick es la pulsación con espacio o Intro: llega un EventArgs sin botón de ratón.
+            botones(0).PerformClick()
+            botones(1).PerformClick()
+            Assert.Equal({"0", "1"}, botones.Select(Function(b) b.Tag.ToString))
+            Assert.Equal(Color.PaleGreen, botones(1).BackColor)
+        End Using
+    End Sub
+
 End Class
