@@ -75,11 +75,11 @@ Public Class Asuntos
                                                     "" & vbCrLf & vbTab & "                                                    AND (" &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                                    dlg.id_empresa = " + id_empresa +
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & "                                                    OR" &
-                                                    "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                                    dlg.id_empresa IN ( SELECT " &
+                                                    "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                                    FIND_IN_SET( dlg.id_empresa, ( SELECT " &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & "                                IFNULL( GROUP_CONCAT( e2.id_empresa ), 0 ) AS ids_empresa_padre" &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                FROM empresas AS e2" &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                WHERE e2.id_empresa_padre = " + id_empresa +
-                                                    "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                GROUP BY e2.id_empresa_padre)" &
+                                                    "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                GROUP BY e2.id_empresa_padre))" &
                                                     "" & vbCrLf & "                                                                OR" &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & "                                                    dlg.id_empresa IN ( SELECT " &
                                                     "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & "                                IFNULL( GROUP_CONCAT( e2.id_empresa_padre ), 0 ) AS ids_empresa_padre" &
@@ -148,51 +148,56 @@ Public Class Asuntos
             bbdd.abrirConexion()
         End If
 
-        Dim reader As MySqlConnector.MySqlDataReader = bbdd.consulta("SELECT" &
-                                            "" & vbCrLf & vbTab & vbTab & "                                            s.id_subasunto," &
-                                            "" & vbCrLf & vbTab & vbTab & "                                            s.id_asunto As id_asunto_padre," &
-                                            "" & vbCrLf & vbTab & vbTab & "                                            a.asunto AS asunto_padre," &
-                                            "" & vbCrLf & vbTab & vbTab & "                                            CONCAT(a.asunto, IF(s.siglas_prev <> '' OR s.subasunto <> 0 OR s.siglas_post <> '', " &
-                                            "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "                                            CONCAT('-', s.siglas_prev, IF(s.subasunto <> 0, s.subasunto, ''), s.siglas_post), '')) AS subasunto," &
-                                            "" & vbCrLf & vbTab & vbTab & "                                            a.estado_asunto_libro" &
-                                            "" & vbCrLf & "                                            FROM historico_picajes AS hp" &
-                                            "" & vbCrLf & "                                            LEFT JOIN contratos_centros_trabajo AS ccc ON ccc.id_historico_contrato = hp.id_historico_contrato" &
-                                            "" & vbCrLf & "                                            LEFT JOIN subasuntos AS s ON s.id_subasunto = hp.id_subasunto" &
-                                            "" & vbCrLf & "                                            LEFT JOIN asuntos AS a ON s.id_asunto = a.id_asunto" &
-                                            "" & vbCrLf & "                                            LEFT JOIN delegaciones AS dlg ON dlg.id_delegacion = a.id_delegacion_libro_asuntos" &
-                                            "" & vbCrLf & "                                            LEFT JOIN (" &
-                                            "" & vbCrLf & "                                                    SELECT " &
-                                            "" & vbCrLf & "                                                        e2.id_empresa_padre," &
-                                            "" & vbCrLf & "                                                        IFNULL(GROUP_CONCAT(e2.id_empresa), 0) AS ids_empresa" &
-                                            "" & vbCrLf & "                                                    FROM empresas AS e2" &
-                                            "" & vbCrLf & "                                                    WHERE e2.id_empresa_padre = " + id_empresa +
-                                            "" & vbCrLf & "                                                    GROUP BY e2.id_empresa_padre" &
-                                            "" & vbCrLf & "                                                ) AS emp ON emp.id_empresa_padre = " + id_empresa +
-                                            "" & vbCrLf & "                                            WHERE (dlg.id_empresa = " + id_empresa + " OR dlg.id_empresa IN (emp.ids_empresa)) AND hp.f_picaje BETWEEN '" + MySqlConnector.MySqlHelper.EscapeString(f_ini) + "' AND '" + MySqlConnector.MySqlHelper.EscapeString(f_fin) + "' " & IIf(centros <> "", " AND ccc.id_centro_trabajo IN (" + listaEscapada(centros) + ")", " AND (a.id_delegacion_libro_asuntos IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " + _auth_id + ") OR a.id_delegacion_proxima IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " + _auth_id + ") OR (a.estado_asunto_libro IN ( 'Picaje de Horas', 'Gastos Delegación', 'Gastos Generales' )))") &
-                                            " GROUP BY s.id_subasunto" &
-                                            "" & vbCrLf & "                                            ORDER BY a.asunto ASC")
+        ' The connection is closed in Finally, which also closes the reader, so a query or a read
+        ' that throws does not leave it open.
+        Try
+            Dim reader As MySqlConnector.MySqlDataReader = bbdd.consulta("SELECT" &
+                                                "" & vbCrLf & vbTab & vbTab & "                                            s.id_subasunto," &
+                                                "" & vbCrLf & vbTab & vbTab & "                                            s.id_asunto As id_asunto_padre," &
+                                                "" & vbCrLf & vbTab & vbTab & "                                            a.asunto AS asunto_padre," &
+                                                "" & vbCrLf & vbTab & vbTab & "                                            CONCAT(a.asunto, IF(s.siglas_prev <> '' OR s.subasunto <> 0 OR s.siglas_post <> '', " &
+                                                "" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "                                            CONCAT('-', s.siglas_prev, IF(s.subasunto <> 0, s.subasunto, ''), s.siglas_post), '')) AS subasunto," &
+                                                "" & vbCrLf & vbTab & vbTab & "                                            a.estado_asunto_libro" &
+                                                "" & vbCrLf & "                                            FROM historico_picajes AS hp" &
+                                                "" & vbCrLf & "                                            LEFT JOIN contratos_centros_trabajo AS ccc ON ccc.id_historico_contrato = hp.id_historico_contrato" &
+                                                "" & vbCrLf & "                                            LEFT JOIN subasuntos AS s ON s.id_subasunto = hp.id_subasunto" &
+                                                "" & vbCrLf & "                                            LEFT JOIN asuntos AS a ON s.id_asunto = a.id_asunto" &
+                                                "" & vbCrLf & "                                            LEFT JOIN delegaciones AS dlg ON dlg.id_delegacion = a.id_delegacion_libro_asuntos" &
+                                                "" & vbCrLf & "                                            LEFT JOIN (" &
+                                                "" & vbCrLf & "                                                    SELECT " &
+                                                "" & vbCrLf & "                                                        e2.id_empresa_padre," &
+                                                "" & vbCrLf & "                                                        IFNULL(GROUP_CONCAT(e2.id_empresa), 0) AS ids_empresa" &
+                                                "" & vbCrLf & "                                                    FROM empresas AS e2" &
+                                                "" & vbCrLf & "                                                    WHERE e2.id_empresa_padre = " + id_empresa +
+                                                "" & vbCrLf & "                                                    GROUP BY e2.id_empresa_padre" &
+                                                "" & vbCrLf & "                                                ) AS emp ON emp.id_empresa_padre = " + id_empresa +
+                                                "" & vbCrLf & "                                            WHERE (dlg.id_empresa = " + id_empresa + " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa)) AND hp.f_picaje BETWEEN '" + MySqlConnector.MySqlHelper.EscapeString(f_ini) + "' AND '" + MySqlConnector.MySqlHelper.EscapeString(f_fin) + "' " & IIf(centros <> "", " AND ccc.id_centro_trabajo IN (" + listaEscapada(centros) + ")", " AND (a.id_delegacion_libro_asuntos IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " + _auth_id + ") OR a.id_delegacion_proxima IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " + _auth_id + ") OR (a.estado_asunto_libro IN ( 'Picaje de Horas', 'Gastos Delegación', 'Gastos Generales' )))") &
+                                                " GROUP BY s.id_subasunto" &
+                                                "" & vbCrLf & "                                            ORDER BY a.asunto ASC")
 
-        todosAsuntos = New List(Of String)()
+            todosAsuntos = New List(Of String)()
 
-        While reader.Read()
-            Dim registro As Hashtable = New Hashtable()
-            registro.Add("id_subasunto", reader("id_subasunto") & "")
-            registro.Add("id_asunto_padre", reader("id_asunto_padre") & "")
-            registro.Add("asunto_padre", reader("asunto_padre") & "")
-            registro.Add("estado_asunto_libro", reader("estado_asunto_libro") & "")
-            registro.Add("subasunto", reader("subasunto") & "")
+            While reader.Read()
+                Dim registro As Hashtable = New Hashtable()
+                registro.Add("id_subasunto", reader("id_subasunto") & "")
+                registro.Add("id_asunto_padre", reader("id_asunto_padre") & "")
+                registro.Add("asunto_padre", reader("asunto_padre") & "")
+                registro.Add("estado_asunto_libro", reader("estado_asunto_libro") & "")
+                registro.Add("subasunto", reader("subasunto") & "")
 
-            If Not ids.ContainsKey(reader("subasunto") & "") Then
-                ids.Add(reader("subasunto") & "", registro)
-            End If
-            If Not todosAsuntos.Contains(reader("subasunto") & "") Then
-                todosAsuntos.Add(reader("subasunto") & "")
-            End If
-        End While
+                If Not ids.ContainsKey(reader("subasunto") & "") Then
+                    ids.Add(reader("subasunto") & "", registro)
+                End If
+                If Not todosAsuntos.Contains(reader("subasunto") & "") Then
+                    todosAsuntos.Add(reader("subasunto") & "")
+                End If
+            End While
 
-        data.DataSource = dataDictionary
-        reader.Close()
-        bbdd.cerrarConexion()
+            data.DataSource = dataDictionary
+            reader.Close()
+        Finally
+            bbdd.cerrarConexion()
+        End Try
 
         Return todosAsuntos
     End Function

@@ -32,7 +32,10 @@ Public Class Centros
 		command.CommandTimeout = 0
 		command.Parameters.AddWithValue("@id_empresa", id_empresa)
 		command.Parameters.AddWithValue("@auth_id", Me._auth_id)
-		Dim ld As MySqlDataReader = command.ExecuteReader
+		' The connection is closed in Finally, which also closes the reader, so a query or a read
+		' that throws does not leave it open.
+		Try
+			Dim ld As MySqlDataReader = command.ExecuteReader
 			Me.todosCentros = New List(Of String)
 			While ld.Read
 				Dim reg As New Hashtable
@@ -54,8 +57,10 @@ Public Class Centros
 			End While
 			bindingCentros.DataSource = centros3
 			ld.Close()
-			db.cerrarConexion()
 			Return Me.todosCentros
+		Finally
+			db.cerrarConexion()
+		End Try
 		End Function
 
 	'histroy
