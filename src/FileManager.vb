@@ -51,13 +51,16 @@ Public Class FileManager
 
         ElseIf My.Computer.FileSystem.FileExists(path2) Then 'Compruebo si es archivo
             Try
-                Dim p As New Process
-                Dim psi As New ProcessStartInfo(path2)
-                ' The shell opens the file in the application tied to its extension.
-                psi.UseShellExecute = True
-                psi.WindowStyle = ProcessWindowStyle.Normal
-                p.StartInfo = psi
-                p.Start()
+                ' Disposing the process object releases its handle; the opened application keeps
+                ' running.
+                Using p As New Process
+                    Dim psi As New ProcessStartInfo(path2)
+                    ' The shell opens the file in the application tied to its extension.
+                    psi.UseShellExecute = True
+                    psi.WindowStyle = ProcessWindowStyle.Normal
+                    p.StartInfo = psi
+                    p.Start()
+                End Using
 
             Catch ex As Exception
                 MsgBox("Error al abrir fichero" + ex.Message, vbExclamation)

@@ -38,8 +38,8 @@ Public Class NuevoSubasunto_form
         End If
         If todoOK Then
 
+            Dim bd As New BBDD
             Try
-                Dim bd As New BBDD
                 If Not bd.isOpen Then
                     bd.abrirConexion()
                 End If
@@ -131,6 +131,9 @@ Public Class NuevoSubasunto_form
             Catch ex As Exception
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Subasuntos", Nothing, Nothing, 0),
                       MsgBoxStyle.Critical)
+            Finally
+                ' Closing the connection also closes a reader left open by an error.
+                bd.cerrarConexion()
             End Try
         End If
     End Sub
