@@ -397,4 +397,48 @@ Public Class NuevoParteTests
             Bd.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Prueba cola%'")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EdicionPreguntaAntesDeBorrarHorasQueLaNuevaFechaNoPermite()
+        Picaje(96015, "2026-03-10", 9602, "")
+        Using d As New Dialogos
+            ' Con la alerta A activa, en fin de semana no se admiten horas normales.
+            Dim form = Abrir(New List(Of String) From {"96015"}, Sub(f) f._miCnf("A") = New Hashtable From {{"id_estado_alerta", "2"}, {"alerta", "Alerta A"}})
+            Fecha(form, New Date(2026, 3, 14))
+            Assert.Contains("Tienes horas cargadas en tipos de horas no permitidas. Si continuas se borraran. ¿Quieres continuar?", d.Textos)
+            form.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Guarda con F12 el mismo picaje en varias fechas y devuelve los avisos.</summary>
+    Private Function GuardarEnFechas(alerta As String, fechas As String(), campo As Func(Of NuevoParte_form, NumericUpDown)) As List(Of String)
+        Using d As New Dialogos
+            Dim form = Abrir(Nothing, Sub(f) f._miCnf(alerta) = New Hashtable From {{"id_estado_alerta", "4"}, {"alerta", "Alerta " & alerta}})
+            Rellenar(form, CDate(fechas(0)), "r9601", "pt9601-1")
+            form.listado_fechas.Items.AddRange(fechas)
+            campo(form).Value = 2
+            Pulsar(form, Keys.F12)
+            Esperar(form)
+            form.Close()
+            Return d.Textos
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub AvisosDeHorasAlGuardarEnVariasFechas()
+        ' El 10 pasa del máximo del convenio (8 + 2 > 8) y el 11 queda bajo el mínimo (2 < 4): se avisa del exceso.
+        Picaje(96016, "2026-03-10", 9602, "")
+        Bd.Ejecutar("INSERT INTO horas_convenio (id_hora_conv, id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES (96011, 9601, 1, 'Convencionales', 4, 8, '2026-01-01');
+                     INSERT INTO horas_convenio_dias (id_hora_conv, id_dia_semana) VALUES (96011, 1), (96011, 2), (96011, 3), (96011, 4), (96011, 5)")
+        Try
+            Assert.Equal({"Alerta C"}, GuardarEnFechas("C", {"10/03/2026", "11/03/2026"}, Function(f) f.h_normales))
+        Finally
+            Bd.Ejecutar("DELETE FROM horas_convenio_dias WHERE id_hora_conv = 96011; DELETE FROM horas_convenio WHERE id_hora_conv = 96011")
+        End Try
+        ' El sábado 14 ya tiene horas nocturnas en el subasunto: se avisa aunque quede otra fecha por mirar.
+        Picaje(96017, "2026-03-14", 9602, "")
+        Bd.Ejecutar("INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (96017, 6, 2)")
+        Assert.Equal({"Alerta F"}, GuardarEnFechas("F", {"14/03/2026", "15/03/2026"}, Function(f) f.h_festivos))
+        Assert.Equal(0, Picajes(9601, "2026-03-11").Rows.Count + Picajes(9601, "2026-03-15").Rows.Count)
+    End Sub
 End Class
