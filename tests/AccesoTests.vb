@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Acceso (J1), elección de entorno (J2), ayuda (J3) y ventana principal (J4), con el directorio
+''' Acceso, elección de entorno, ayuda y ventana principal, con el directorio
 ''' de stubs/ldap y sus usuarios "desarrollo" y "sinpermiso" (contraseña Cambiar123).
 ''' </summary>
 Public Class AccesoTests

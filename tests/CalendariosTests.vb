@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 
 ''' <summary>
-''' Configuración de alertas (J17) y calendarios (J18-J21) sobre la empresa 77, su delegación 770
+''' Configuración de alertas y calendarios sobre la empresa 77, su delegación 770
 ''' y sus centros 7701 y 7702, con el empleado 77001.
 ''' </summary>
 Public Class CalendariosTests
@@ -110,7 +110,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J17_ConfiguracionGuardaElNivelDeAlertaYLaVentanaPrincipalLoRecarga()
+    Public Sub ConfiguracionGuardaElNivelDeAlertaYLaVentanaPrincipalLoRecarga()
         Bd.Ejecutar("DELETE FROM empleados_estados_alertas_picajes WHERE cod_empleado = @p0;
             DELETE FROM permission_user WHERE user_id = @p0;
             INSERT INTO permission_user (permission_id, user_id) SELECT id, @p0 FROM permissions WHERE slug IN ('_modificar_estado_alertas', 'a1', 'a4');
@@ -164,7 +164,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J18_ComprobarAlertasYValidarUnCentro()
+    Public Sub ComprobarAlertasYValidarUnCentro()
         ' La validación del año anterior no cuenta para este.
         Bd.Ejecutar("INSERT INTO calendarios_validaciones (id_centro_trabajo, anyo, cod_empleado_valida, fh_validacion) VALUES (7701, @p0, @p1, NOW())", anyo - 1, Usuario)
         Using d As New Dialogos
@@ -186,7 +186,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J19_CalendarioBaseYDeCentroConFestivosYPeriodos()
+    Public Sub CalendarioBaseYDeCentroConFestivosYPeriodos()
         Using d As New Dialogos
             EnCalendarios(
                 Sub(f)
@@ -228,7 +228,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J20_FinalizarUnPeriodoDesdeLaColumnaFinalizar()
+    Public Sub FinalizarUnPeriodoDesdeLaColumnaFinalizar()
         Bd.Ejecutar("INSERT INTO horas_convenio (id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES (7701, 2, 'Extras', 0, 4, @p0)", New Date(anyo, 1, 1))
         Dim det As New ReformaCalendarioDetalles With {._auth_id = Usuario, ._id_empresa = "77", ._centro_sel_title = "Calendario Centro origen",
             ._centro_sel_id = "7701", ._anyo_sel = anyo, ._id_base = 0, ._is_base = 0, ._base_text = "0"}
@@ -250,7 +250,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J21_CopiarElCalendarioDeUnCentroAOtroDeLaEmpresa()
+    Public Sub CopiarElCalendarioDeUnCentroAOtroDeLaEmpresa()
         Bd.Ejecutar("INSERT INTO calendarios_base (id_empresa, anyo) VALUES (77, @p0);
             INSERT INTO festivos_convenio (fecha, id_centro_trabajo, id_calendario_base, id_tipo_festivo) VALUES
                 (@p1, 7701, LAST_INSERT_ID(), 2), (@p2, 7701, LAST_INSERT_ID(), 3), (@p3, 7702, LAST_INSERT_ID(), 2);
@@ -280,7 +280,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J22_TotalDeHorasDelCentroConHorasExtrasDeFinDeSemana()
+    Public Sub TotalDeHorasDelCentroConHorasExtrasDeFinDeSemana()
         Bd.Ejecutar("INSERT INTO horas_convenio (id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES (7701, 2, 'Extras', 1, 1, @p0)", New Date(anyo, 1, 1))
         Dim findes = CInt(Bd.Valor("SELECT COUNT(*) FROM fechas f JOIN dias_semana d ON d.id_dia_semana = f.id_dia_semana WHERE d.id_tipo_dia = 2 AND YEAR(f.fecha) = @p0", anyo))
         EnCalendarios(
@@ -291,7 +291,7 @@ Public Class CalendariosTests
     End Sub
 
     <Fact>
-    Public Sub J23_FestivosQueSeQuitanYSeVuelvenAPonerCambioDeBaseYPeriodoSinDias()
+    Public Sub FestivosQueSeQuitanYSeVuelvenAPonerCambioDeBaseYPeriodoSinDias()
         Bd.Ejecutar("INSERT INTO calendarios_base (id_empresa, anyo) VALUES (77, @p0);
             INSERT INTO festivos_convenio (fecha, id_centro_trabajo, id_calendario_base, id_tipo_festivo) VALUES
                 (@p1, NULL, LAST_INSERT_ID(), 1), (@p2, 7701, LAST_INSERT_ID(), 2);", anyo, New Date(anyo, 1, 1), New Date(anyo, 3, 19))

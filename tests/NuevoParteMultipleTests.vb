@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports ControlDeHoras.Tests.NuevoParteTests
 
 ''' <summary>
-''' Picaje múltiple (J6), crear (J8) y borrar (J9) subasuntos y los otros botones de NuevoParte_form
-''' (J10), con centro, empleados, delegación y asuntos propios (códigos 55xx).
+''' Picaje múltiple, crear y borrar subasuntos y los otros botones de NuevoParte_form
+''' con centro, empleados, delegación y asuntos propios (códigos 55xx).
 ''' </summary>
 Public Class NuevoParteMultipleTests
 

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Picaje individual (J5), picajes del día, último picaje y edición (J7) y cola sin conexión (J23)
+''' Picaje individual, picajes del día, último picaje y edición y cola sin conexión
 ''' en NuevoParte_form, con empleados, contratos, centro y asunto propios (códigos 96xx).
 ''' </summary>
 Public Class NuevoParteTests

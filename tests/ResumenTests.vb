@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Resumen de picajes (J11), borrados (J12), histórico de cambios (J13) y exportación (J14), sobre
+''' Resumen de picajes, borrados, histórico de cambios y exportación, sobre
 ''' datos propios: empresa 9301, mayo de 2018, picajes 93001 a 93004 de la empleada 93002.
 ''' </summary>
 Public Class ResumenTests
