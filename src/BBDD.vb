@@ -10,7 +10,7 @@ Public Class BBDD
     Dim db As String
     Public Sub New()
         Me.conexion = New MySqlConnection
-        If Entorno_form.entorno = 0 Then
+        If Entorno_form.entorno = Global.ControlDeHoras.Entorno.Produccion Then
             Me.conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";" &
                                            "port=" & My.Settings.PuertoBD & ";" &
                                            "user id=" & My.Settings.UsuarioBD & ";" &

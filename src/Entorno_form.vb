@@ -1,15 +1,15 @@
 Public Enum Entorno
-    Desarrollo = 0
+    Produccion = 0
     Preproduccion = 1
 End Enum
 
 Public Class Entorno_form
     'Entorno elegido para toda la aplicación (0 = Produccion, base de datos intranet)
-    Public Shared entorno As Integer = Global.ControlDeHoras.Entorno.Desarrollo
+    Public Shared entorno As Integer = Global.ControlDeHoras.Entorno.Produccion
     Public Shared _auth As String
 
     Private Sub Entorno_form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        rb_produccion.Checked = (entorno = Global.ControlDeHoras.Entorno.Desarrollo)
+        rb_produccion.Checked = (entorno = Global.ControlDeHoras.Entorno.Produccion)
         rb_preproduccion.Checked = (entorno = Global.ControlDeHoras.Entorno.Preproduccion)
     End Sub
 
@@ -17,7 +17,7 @@ Public Class Entorno_form
         If rb_preproduccion.Checked Then
             entorno = Global.ControlDeHoras.Entorno.Preproduccion
         Else
-            entorno = Global.ControlDeHoras.Entorno.Desarrollo
+            entorno = Global.ControlDeHoras.Entorno.Produccion
         End If
         Me.Close()
     End Sub

@@ -159,7 +159,7 @@ Partial Public Class NuevoParte_form
             Try
                 If ano.Text <> "" And mes.Text <> "" And dia.Text <> "" Then
                     Dim connectionString As String
-                    If Entorno_form.entorno = 0 Then
+                    If Entorno_form.entorno = Global.ControlDeHoras.Entorno.Produccion Then
                         connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
                     Else
                         connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"

@@ -172,7 +172,7 @@ Partial Public Class NuevoParte_form
 
                         Dim query As String
                         Dim conectionString As String
-                        If Entorno_form.entorno = 0 Then
+                        If Entorno_form.entorno = Global.ControlDeHoras.Entorno.Produccion Then
                             conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
                         Else
                             conectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"

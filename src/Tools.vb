@@ -335,7 +335,7 @@ Public Class Tools
         If Me.hayInternet() Then
             Dim conexion As New MySqlConnection
 
-            If Entorno_form.entorno = Entorno.Desarrollo Then
+            If Entorno_form.entorno = Entorno.Produccion Then
                 conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
             Else
                 conexion.ConnectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"

@@ -32,7 +32,7 @@ Public Class AccesoTests
             form.aceptar.PerformClick()
             Assert.Contains("database=Preproduccion;", New BBDD().conectionString)
         Finally
-            Entorno_form.entorno = Entorno.Desarrollo
+            Entorno_form.entorno = Entorno.Produccion
         End Try
         Assert.Contains("database=intranet;", New BBDD().conectionString)
     End Sub
