@@ -562,11 +562,11 @@ Public Class ReformaCalendarioDetalles
         Dim diasSem As String = getDiasCheck()
         Dim bbk As New BBDD
         Dim sql As String = ""
-        Dim nuevoPeriodo As Integer = 0
+        Dim resultadoComprobacion As Integer = 0
 
-        nuevoPeriodo = comprobarPeriodos()
+        resultadoComprobacion = comprobarPeriodos()
 
-        If nuevoPeriodo = 1 Then
+        If resultadoComprobacion = 1 Then
             Try
 
                 'INSERTAR EN HORAS CONVENIO
@@ -610,15 +610,15 @@ Public Class ReformaCalendarioDetalles
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar periodo.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
             End Try
         Else
-            If nuevoPeriodo = 2 Then
+            If resultadoComprobacion = 2 Then
                 MsgBox("No se pueden definir horas Convencionales para el tipo de día seleccionado.", MsgBoxStyle.Critical)
-            ElseIf nuevoPeriodo = 3 Then
+            ElseIf resultadoComprobacion = 3 Then
                 MsgBox("Fecha inicio no puede ser mayor que la fecha fin.", MsgBoxStyle.Critical)
-            ElseIf nuevoPeriodo = 4 Then
+            ElseIf resultadoComprobacion = 4 Then
                 MsgBox("El valor máximo de horas no puede ser 0.", MsgBoxStyle.Critical)
-            ElseIf nuevoPeriodo = 5 Then
+            ElseIf resultadoComprobacion = 5 Then
                 MsgBox("No has elegido ningún día de la semana.", MsgBoxStyle.Critical)
-            ElseIf nuevoPeriodo = 6 Then
+            ElseIf resultadoComprobacion = 6 Then
                 MsgBox("El intervalo que intentas insertar se solapa con la fila marcada.", MsgBoxStyle.Critical)
             End If
 

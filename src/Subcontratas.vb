@@ -555,7 +555,7 @@ ORDER BY fr.puesto_pt")
     ''' Looks up by centre name, not by id. Returns an empty string when nothing matches. Each
     ''' matching contract adds a row, and the last row read wins.
     ''' </summary>
-    Public Function id_proveedor_murano(etts As String) As String
+    Public Function proveedor_centro_murano(centro As String) As String
         Dim bbdd As BBDD = New BBDD()
         If bbdd.isOpen() = False Then
             bbdd.abrirConexion()
@@ -565,7 +565,7 @@ ORDER BY fr.puesto_pt")
         Dim cmd As New MySqlCommand("SELECT p.RazonSocial FROM murano.murano_Proveedores AS p 
 LEFT JOIN centros_cotizacion as cc on cc.murano_CodigoEmpresa=p.CodigoEmpresa and cc.murano_CodigoProveedor=p.CodigoProveedor
 LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cotizacion WHERE cc.centro_cotizacion = @etts", bbdd.conexion)
-        cmd.Parameters.AddWithValue("@etts", etts)
+        cmd.Parameters.AddWithValue("@etts", centro)
         dr = cmd.ExecuteReader()
         While dr.Read
             proveedor = dr("RazonSocial")
@@ -732,11 +732,11 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             new_tlp.AutoScroll = True
         End If
 
-        For iterador_King As Integer = 0 To new_tlp.ColumnCount - 1
+        For iterador_columna As Integer = 0 To new_tlp.ColumnCount - 1
             new_tlp.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 1 / col))
         Next
 
-        For iterador_Queen As Integer = 0 To new_tlp.RowCount - 1
+        For iterador_fila As Integer = 0 To new_tlp.RowCount - 1
             new_tlp.RowStyles.Add(New RowStyle(SizeType.Percent, 1 / fila))
         Next
 
@@ -765,11 +765,11 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             new_tlp.AutoScroll = True
         End If
 
-        For iterador_King As Integer = 0 To new_tlp.ColumnCount - 1
+        For iterador_columna As Integer = 0 To new_tlp.ColumnCount - 1
             new_tlp.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 1 / col))
         Next
 
-        For iterador_Queen As Integer = 0 To new_tlp.RowCount - 1
+        For iterador_fila As Integer = 0 To new_tlp.RowCount - 1
             ' Every row is a fixed 30 pixels high, so the grid's height grows with the number of
             ' rows.
             new_tlp.RowStyles.Add(New RowStyle(SizeType.Absolute, 30))
@@ -844,13 +844,13 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
     ''' </summary>
     Public Function Consulta_datatable(sql As String) As DataTable
         Dim dt As New DataTable
-        Dim sqldatapedidos As MySqlDataAdapter
+        Dim adaptador As MySqlDataAdapter
         Dim bbdd As BBDD = New BBDD()
         If bbdd.isOpen() = False Then
             bbdd.abrirConexion()
         End If
-        sqldatapedidos = New MySqlDataAdapter(sql, bbdd.conexion)
-        sqldatapedidos.Fill(dt)
+        adaptador = New MySqlDataAdapter(sql, bbdd.conexion)
+        adaptador.Fill(dt)
         bbdd.cerrarConexion()
         Return dt
     End Function

@@ -203,9 +203,9 @@ Partial Public Class Subcontratas_form
             AddHandler centro_cotizacion.TextChanged, AddressOf centro_cotizacion_TextChanged
             centroscotizacionSelect = Centroscotizacion_ids(centro)("id_centro_cotizacion").ToString
             ccc.Text = Centroscotizacion_ids(centro)("cuenta_cotizacion") & ""
-            ' id_proveedor_murano returns the RazonSocial of the centre's supplier, the name that
+            ' proveedor_centro_murano returns the RazonSocial of the centre's supplier, the name that
             ' getPedidos looks up.
-            EttsSelect = subcontratas.id_proveedor_murano(centro)
+            EttsSelect = subcontratas.proveedor_centro_murano(centro)
             subcontrata.Text = EttsSelect
             cargarContratosEtt()
         End If
