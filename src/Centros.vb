@@ -131,8 +131,8 @@ Public Class Centros
     Public Function getCIds() As Hashtable
         Return Me.cids
     End Function
-    Public Function getI(ByVal cc As String) As String
-        Return Me.cids(cc)
+    Public Function getI(ByVal centro As String) As String
+        Return Me.cids(centro)
     End Function
 
 End Class

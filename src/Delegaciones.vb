@@ -79,8 +79,8 @@ Public Class Delegaciones
     Public Function getDIds() As Hashtable
         Return Me.dids
     End Function
-    Public Function getI(cc As String) As String
+    Public Function getI(delegacion As String) As String
         ' Expects the bare branch name, not the "(id) name" text; unknown names give Nothing.
-        Return Me.dids(cc)
+        Return Me.dids(delegacion)
     End Function
 End Class

@@ -28,7 +28,7 @@ Public Class HistoricoBorrados_form
         grid_borrados.Refresh()
 
         Dim bbdd As BBDD
-        Dim campos As String
+        Dim consulta As String
         Dim query As String
         Dim cadena As String
         Dim bbddAdapt As MySqlDataAdapter
@@ -55,7 +55,7 @@ Public Class HistoricoBorrados_form
             ' type 2 with 1.25 h give Normales 4.5 and Extras 1.25. An entry with no breakdown
             ' rows shows 0 in every hour column. Rows whose subject has no delegation pass the
             ' company filter for any company.
-            campos = "SELECT	
+            consulta = "SELECT	
 	                                s.revision,
 	                                s.f_picaje,
 	                                s.empleado,
@@ -211,7 +211,7 @@ Public Class HistoricoBorrados_form
             bbddAdapt = New MySqlDataAdapter
             origen_de_datos = New BindingSource
 
-            bbddAdapt = New MySqlDataAdapter(campos, cadena)
+            bbddAdapt = New MySqlDataAdapter(consulta, cadena)
             ' This one parameter feeds every company filter in both branches of the query.
             bbddAdapt.SelectCommand.Parameters.AddWithValue("@id_empresa", _id_empresa)
             bbddComBuilder = New MySqlCommandBuilder(bbddAdapt)

@@ -167,34 +167,34 @@ Public Class HistoricoCambiosPicaje
                                          "Fh Modificación"}
             ' This counter is 1-based and runs in step with the grid columns, so the numbers below
             ' are SELECT positions. For example, 7 is h_normales and 25 is h_sanciones.
-            Dim columnas As Integer = 1
+            Dim contador As Integer = 1
 
-            For Each columns As DataGridViewColumn In grid_hist_cambios.Columns
-                columns.HeaderText = cabeceras(columnas - 1)
+            For Each columna As DataGridViewColumn In grid_hist_cambios.Columns
+                columna.HeaderText = cabeceras(contador - 1)
                 ' Header sorting reorders the rows on screen, replacing the revision order that
                 ' comes from the query.
-                columns.SortMode = DataGridViewColumnSortMode.Automatic
+                columna.SortMode = DataGridViewColumnSortMode.Automatic
 
-                If columnas = 1 Then
+                If contador = 1 Then
                     ' The record id is the same on every row, so its column is hidden.
-                    columns.Visible = False
-                ElseIf columnas = 2 Then
-                    columns.Width = 30
-                ElseIf columnas = 3 Or columnas = 29 Or columnas = 31 Or columnas = 27 Then
-                    columns.Width = 75
-                ElseIf columnas = 4 Or columnas = 28 Or columnas = 30 Then
-                    columns.Width = 250
-                ElseIf columnas = 5 Then
-                    columns.Width = 100
-                ElseIf columnas = 6 Then
-                    columns.Width = 85
-                ElseIf columnas >= 7 And columnas <= 25 Then
-                    columns.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    columns.Width = 80
-                ElseIf columnas = 26 Then
-                    columns.Width = 300
+                    columna.Visible = False
+                ElseIf contador = 2 Then
+                    columna.Width = 30
+                ElseIf contador = 3 Or contador = 29 Or contador = 31 Or contador = 27 Then
+                    columna.Width = 75
+                ElseIf contador = 4 Or contador = 28 Or contador = 30 Then
+                    columna.Width = 250
+                ElseIf contador = 5 Then
+                    columna.Width = 100
+                ElseIf contador = 6 Then
+                    columna.Width = 85
+                ElseIf contador >= 7 And contador <= 25 Then
+                    columna.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                    columna.Width = 80
+                ElseIf contador = 26 Then
+                    columna.Width = 300
                 End If
-                columnas += 1
+                contador += 1
             Next
 
             grid_hist_cambios.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

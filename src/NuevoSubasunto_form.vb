@@ -46,7 +46,7 @@ Public Class NuevoSubasunto_form
                 Dim siglas_previas As String = ", ''"
                 Dim siglas_posteriores As String = ", ''"
                 Dim descr_subasunto As String = ", ''"
-                Dim nombre_asunto As String = ", ''"
+                Dim nombre_subasunto As String = ", ''"
                 Dim num_subasunto As String
 
                 If (Me.subasunto.Text = "" Or Me.subasunto.Text = Nothing) Then
@@ -70,15 +70,15 @@ Public Class NuevoSubasunto_form
                     descr_subasunto = ", '" & escaparSql(Me.descripcion.Text) & "'"
                 End If
                 If (Me.nombre.Text = "" Or Me.nombre.Text = Nothing) Then
-                    nombre_asunto = ", ''"
+                    nombre_subasunto = ", ''"
                 Else
-                    nombre_asunto = ", '" & escaparSql(Me.nombre.Text) & "'"
+                    nombre_subasunto = ", '" & escaparSql(Me.nombre.Text) & "'"
                 End If
-                Dim sqlInsert As String = "INSERT INTO subasuntos (id_asunto, subasunto, nombre_subasunto, descripcion, siglas_prev, siglas_post) VALUES (" & _id_padre & num_subasunto & nombre_asunto & descr_subasunto & siglas_previas & siglas_posteriores & ");"
+                Dim sqlInsert As String = "INSERT INTO subasuntos (id_asunto, subasunto, nombre_subasunto, descripcion, siglas_prev, siglas_post) VALUES (" & _id_padre & num_subasunto & nombre_subasunto & descr_subasunto & siglas_previas & siglas_posteriores & ");"
 
                 bd.manipuladorDatos(sqlInsert)
 
-                Dim consuldy As MySqlConnector.MySqlDataReader = bd.consulta("SELECT 
+                Dim reader As MySqlConnector.MySqlDataReader = bd.consulta("SELECT 
 		                                                s.id_subasunto,
 		                                                s.id_asunto As id_asunto_padre,
 		                                                a.asunto AS asunto_padre,
@@ -107,17 +107,17 @@ Public Class NuevoSubasunto_form
                                                 WHERE s.id_subasunto = " & bd.ultimo_id("subasuntos") & " GROUP BY s.id_subasunto
                                                 ORDER BY a.asunto ASC")
                 Dim hash As New Hashtable
-                Do While consuldy.Read
+                Do While reader.Read
 
-                    hash.Add("id_subasunto", consuldy("id_subasunto") & "")
-                    hash.Add("id_asunto_padre", consuldy("id_asunto_padre") & "")
-                    hash.Add("asunto_padre", consuldy("asunto_padre") & "")
-                    hash.Add("estado_asunto_libro", consuldy("estado_asunto_libro") & "")
-                    hash.Add("id_division", consuldy("id_division") & "")
-                    hash.Add("ids_tipos_horas_permitidos", consuldy("ids_tipos_horas_permitidos") & "")
-                    hash.Add("subasunto", consuldy("subasunto") & "")
+                    hash.Add("id_subasunto", reader("id_subasunto") & "")
+                    hash.Add("id_asunto_padre", reader("id_asunto_padre") & "")
+                    hash.Add("asunto_padre", reader("asunto_padre") & "")
+                    hash.Add("estado_asunto_libro", reader("estado_asunto_libro") & "")
+                    hash.Add("id_division", reader("id_division") & "")
+                    hash.Add("ids_tipos_horas_permitidos", reader("ids_tipos_horas_permitidos") & "")
+                    hash.Add("subasunto", reader("subasunto") & "")
                 Loop
-                consuldy.Close()
+                reader.Close()
                 _datos_creado = hash
                 bd.cerrarConexion()
                 _creado = Me.letra_sub.Text & IIf((Me.subasunto.Text = "" Or Me.subasunto.Text = Nothing), "", Me.subasunto.Text) & Me.siglas_post.Text

@@ -149,7 +149,7 @@ Public Class VentanaAyuda
     ''' and indent 10. Bold words come last, because setting SelectionFont on the body replaces any
     ''' bold set before it.
     ''' </summary>
-    Private Sub pintar1(titulo As String, texto As Font)
+    Private Sub pintar1(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -187,7 +187,7 @@ Public Class VentanaAyuda
         ' 20-character title block and 300 characters in all, Select(20, 300) selects the 280
         ' characters of the body.
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
         ' Applied after the body font so the bold is not overwritten.
@@ -199,7 +199,7 @@ Public Class VentanaAyuda
 
     End Sub
 
-    Private Sub pintar2(titulo As String, texto As Font)
+    Private Sub pintar2(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -209,7 +209,7 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
         ' Collapses the body selection to a caret at the end, so the image is pasted after the
@@ -221,7 +221,7 @@ Public Class VentanaAyuda
         insertarImagen(My.Resources.inicio_form, 300, 200, HorizontalAlignment.Center)
     End Sub
 
-    Private Sub pintar3(titulo As String, texto As Font)
+    Private Sub pintar3(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -249,12 +249,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar4(titulo As String, texto As Font)
+    Private Sub pintar4(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -273,12 +273,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar5(titulo As String, texto As Font)
+    Private Sub pintar5(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -291,12 +291,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar6(titulo As String, texto As Font)
+    Private Sub pintar6(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -312,12 +312,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar7(titulo As String, texto As Font)
+    Private Sub pintar7(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -333,12 +333,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar8(titulo As String, texto As Font)
+    Private Sub pintar8(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -399,7 +399,7 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
         ponerNegrita("Total horas operarios por centro")
@@ -413,7 +413,7 @@ Public Class VentanaAyuda
         ponerNegrita("'C:\Users\[USUARIO]\Documents\Nobita\Informes'")
     End Sub
 
-    Private Sub pintar9(titulo As String, texto As Font)
+    Private Sub pintar9(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -425,12 +425,12 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
     End Sub
 
-    Private Sub pintar10(titulo As String, texto As Font)
+    Private Sub pintar10(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -467,7 +467,7 @@ Public Class VentanaAyuda
         texto_informativo.AppendText(vbCrLf)
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
         ponerNegrita("Nada")
@@ -476,7 +476,7 @@ Public Class VentanaAyuda
         ponerNegrita("Bloqueo")
     End Sub
 
-    Private Sub pintar11(titulo As String, texto As Font)
+    Private Sub pintar11(titulo As String, fuente As Font)
         Dim init As Integer = 0
         Dim fin As Integer = 0
         insertarTitulo(titulo)
@@ -554,7 +554,7 @@ Public Class VentanaAyuda
         texto_informativo.SelectionBullet = False
         fin = Len(texto_informativo.Text)
         texto_informativo.Select(init, fin)
-        texto_informativo.SelectionFont = texto
+        texto_informativo.SelectionFont = fuente
         texto_informativo.SelectionAlignment = HorizontalAlignment.Left
         texto_informativo.SelectionIndent = 10
         ' Each key name is bolded before its description, and "F1" is found at "(F1)" because that

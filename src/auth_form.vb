@@ -122,7 +122,7 @@ Public Class auth_form
         Me.status.Text = ""
     End Sub
 
-    Private Sub Aut_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
+    Private Sub auth_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         If (Asc(e.KeyChar) = 13) Then e.Handled = True
     End Sub
 
