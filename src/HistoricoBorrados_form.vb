@@ -208,7 +208,6 @@ Public Class HistoricoBorrados_form
 
             cadena = bbdd.conectionString
 
-            bbddAdapt = New MySqlDataAdapter
             origen_de_datos = New BindingSource
 
             bbddAdapt = New MySqlDataAdapter(consulta, cadena)

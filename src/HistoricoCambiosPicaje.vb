@@ -136,7 +136,7 @@ Public Class HistoricoCambiosPicaje
             ' Fill opens and closes its own connection built from this string, so the connection
             ' held by bd is not used for the read.
             Dim connectString As String = bd.conectionString
-            Dim da As MySqlDataAdapter = New MySqlDataAdapter()
+            Dim da As MySqlDataAdapter
             Dim bs As BindingSource = New BindingSource()
             da = New MySqlDataAdapter(query, connectString)
             ' The record id goes in as a parameter instead of being pasted into the SQL text.

@@ -15,7 +15,6 @@ Public Class ReformaCalendarioDetalles
 
 
     Private Sub ReformaCalendarioDetalles_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim tool As New Tools
         tool.CenterForm(Me, ParentForm)
         titulo.Text = _centro_sel_title
 
@@ -146,7 +145,7 @@ Public Class ReformaCalendarioDetalles
         Dim bbk As New BBDD
         Dim conexionStr As String = bbk.conectionString
         Dim sql As String
-        Dim da As New MySqlDataAdapter
+        Dim da As MySqlDataAdapter
         Dim dt As DataTable
 
         Try
@@ -341,7 +340,7 @@ Public Class ReformaCalendarioDetalles
                                 GROUP BY h.id_hora_conv ORDER BY td.id_tipo_dia, h.tipo_agrupacion, h.f_ini"
 
             Dim connectionString As String = bbk.conectionString
-            Dim da As New MySqlDataAdapter
+            Dim da As MySqlDataAdapter
             Dim bsource1 As New BindingSource
             da = New MySqlDataAdapter(sql, connectionString)
             Dim buil As New MySqlCommandBuilder(da)

@@ -27,8 +27,7 @@ Public Class ReformaCalendario_form
     Private tool As New Tools
 
     Private Sub ReformaCalendario_form_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim tools As New Tools
-        tools.CenterForm(Me, Me.ParentForm)
+        tool.CenterForm(Me, Me.ParentForm)
         ' The worker hands the filling of the year list to the UI thread, and the first selection
         ' is made in RunWorkerCompleted. That selection is what triggers the first grid load.
         BackgroundWorker2.RunWorkerAsync()
@@ -50,8 +49,7 @@ Public Class ReformaCalendario_form
                 WHERE YEAR(f.fecha) >= 2010 AND YEAR(f.fecha) <= YEAR(NOW()) + 1 ORDER BY anos DESC"
 
             Dim bd As String = bbdd.conectionString
-            Dim consulta As MySqlDataAdapter = New MySqlDataAdapter
-            consulta = New MySqlDataAdapter(sql, bd)
+            Dim consulta As MySqlDataAdapter = New MySqlDataAdapter(sql, bd)
             Dim dsGrid As New DataTable
             consulta.Fill(dsGrid)
             ' Detached while binding, so assigning DataSource does not fire a grid reload before
@@ -132,7 +130,7 @@ Public Class ReformaCalendario_form
                                     GROUP BY e.id_empresa"
 
             Dim bd As String = bbdd.conectionString
-            Dim consulta As MySqlDataAdapter = New MySqlDataAdapter
+            Dim consulta As MySqlDataAdapter
             Dim conBuilder As MySqlCommandBuilder
             Dim bs As BindingSource = New BindingSource
 
@@ -259,7 +257,7 @@ Public Class ReformaCalendario_form
                                         ORDER BY d.delegacion"
 
             Dim bd As String = bbdd.conectionString
-            Dim consulta As MySqlDataAdapter = New MySqlDataAdapter
+            Dim consulta As MySqlDataAdapter
             Dim conBuilder As MySqlCommandBuilder
             Dim bs As BindingSource = New BindingSource
 
