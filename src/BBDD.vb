@@ -34,14 +34,10 @@ Public Class BBDD
 		Me.conectionString = Me.conexion.ConnectionString
     End Sub
     Public Function consulta(ByVal sentenciaSql As String) As MySqlDataReader
-        Dim vConsulta As MySqlDataReader
-        vConsulta = montadorSentencia(sentenciaSql).ExecuteReader
-        Return vConsulta
+        Return montadorSentencia(sentenciaSql).ExecuteReader
     End Function
     Public Function manipuladorDatos(ByVal sentenciaSql As String) As Integer
-        Dim regisAfectados As Integer
-        regisAfectados = montadorSentencia(sentenciaSql).ExecuteNonQuery
-		Return regisAfectados
+		Return montadorSentencia(sentenciaSql).ExecuteNonQuery
     End Function
     Private Function montadorSentencia(ByVal sentenciaSql As String) As MySqlCommand
         Dim command As New MySqlCommand

@@ -781,8 +781,7 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
         ' Each row of dt needs "id" and "cod" columns: id becomes the button Name and cod its
         ' text. Buttons fill left to right and move to the next row after col buttons.
         For Each row In dt.Rows
-            Dim btn As New Button
-            btn = crear_cuadro_herramienta(5, row("id"), row("cod"), "", 1)
+            Dim btn As Button = crear_cuadro_herramienta(5, row("id"), row("cod"), "", 1)
             ' Clicking a button marks it as the single selected button of this grid.
             AddHandler btn.Click, AddressOf seleccionar_boton_unico
             new_tlp.Controls.Add(btn, columna, fila)
@@ -818,10 +817,8 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
     ''' left button does.
     ''' </summary>
     Public Sub seleccionar_boton_unico(sender As Button, e As EventArgs)
-        Dim btn_nuevo As New Button
-        btn_nuevo = sender
-        Dim tlp_boton As New TableLayoutPanel
-        tlp_boton = btn_nuevo.Parent
+        Dim btn_nuevo As Button = sender
+        Dim tlp_boton As TableLayoutPanel = btn_nuevo.Parent
 
         If Not TypeOf e Is MouseEventArgs OrElse DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
 

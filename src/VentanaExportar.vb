@@ -43,7 +43,7 @@ Public Class VentanaExportar
         'Build the DataTable
         For i As Integer = 3 To grid.Columns.Count - 1
 
-            Dim datacolumn As DataColumn = New DataColumn(grid.Columns.Item(i).HeaderText.ToString, GetType(String))
+            Dim datacolumn As DataColumn = New DataColumn(grid.Columns.Item(i).HeaderText, GetType(String))
             datatable.Columns.Add(datacolumn)
         Next
 
@@ -54,7 +54,7 @@ Public Class VentanaExportar
 
             For i As Integer = 3 To grid.Columns.Count - 1
 
-                datarow(grid.Columns.Item(i).HeaderText.ToString) = grid.Rows.Item(j).Cells(i).Value.ToString()
+                datarow(grid.Columns.Item(i).HeaderText) = grid.Rows.Item(j).Cells(i).Value.ToString()
             Next
             datatable.Rows.Add(datarow)
         Next
@@ -81,9 +81,7 @@ Public Class VentanaExportar
         Dim font21 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 6, iTextSharp.text.Font.NORMAL, BaseColor.BLACK) '' for table Cell
 
 
-        Dim m_text As New Phrase
-        m_text = New Phrase(New Chunk("Resumen Picajes (" & f_ini & " - " & f_fin & ")", font))
-        pdoc.Add(m_text)
+        pdoc.Add(New Phrase(New Chunk("Resumen Picajes (" & f_ini & " - " & f_fin & ")", font)))
 
         ' The first three grid columns are left out, so the grid needs more than three columns.
         Dim pdfTable As PdfPTable = New PdfPTable(grid.Columns.Count - 3)
@@ -110,7 +108,7 @@ Public Class VentanaExportar
             End If
 
 
-            pdfCell = New PdfPCell(New Phrase(New Chunk(grid.Columns.Item(i).HeaderText.ToString, font2)))
+            pdfCell = New PdfPCell(New Phrase(New Chunk(grid.Columns.Item(i).HeaderText, font2)))
             pdfCell.HorizontalAlignment = Element.ALIGN_CENTER
             pdfTable.AddCell(pdfCell)
         Next

@@ -56,20 +56,20 @@ Public Class configuracion_form
         ' company, and every other key holds one alert setting, so an alert key must never contain
         ' that word.
         For Each data As DictionaryEntry In _miCnf
-            If Not CType(data, DictionaryEntry).Key.ToString.Contains("empresa") Then
+            If Not data.Key.ToString.Contains("empresa") Then
                 Dim NewRow1 As DataRow = alertasConfTable.NewRow()
                 'id	cod_alerta	alerta	cnfActual  id_estado_alerta
-                NewRow1("id") = _miCnf(CType(data, DictionaryEntry).Key)("id")
-                NewRow1("cod_alerta") = _miCnf(CType(data, DictionaryEntry).Key)("cod_alerta")
-                NewRow1("alerta") = _miCnf(CType(data, DictionaryEntry).Key)("alerta")
-                NewRow1("cnf_actual") = _miCnf(CType(data, DictionaryEntry).Key)("estado_picaje")
-                NewRow1("id_cnf_actual") = _miCnf(CType(data, DictionaryEntry).Key)("id_estado_alerta")
+                NewRow1("id") = _miCnf(data.Key)("id")
+                NewRow1("cod_alerta") = _miCnf(data.Key)("cod_alerta")
+                NewRow1("alerta") = _miCnf(data.Key)("alerta")
+                NewRow1("cnf_actual") = _miCnf(data.Key)("estado_picaje")
+                NewRow1("id_cnf_actual") = _miCnf(data.Key)("id_estado_alerta")
                 alertasConfTable.Rows.Add(NewRow1)
             Else
                 Dim EmpresasRow As DataRow = alertasEmpresasTable.NewRow()
-                EmpresasRow("id") = _miCnf(CType(data, DictionaryEntry).Key)("id_empresa")
-                EmpresasRow("empresa") = _miCnf(CType(data, DictionaryEntry).Key)("empresa")
-                EmpresasRow("is_predeterminada") = _miCnf(CType(data, DictionaryEntry).Key)("is_predeterminada")
+                EmpresasRow("id") = _miCnf(data.Key)("id_empresa")
+                EmpresasRow("empresa") = _miCnf(data.Key)("empresa")
+                EmpresasRow("is_predeterminada") = _miCnf(data.Key)("is_predeterminada")
                 alertasEmpresasTable.Rows.Add(EmpresasRow)
             End If
         Next
@@ -190,7 +190,7 @@ Public Class configuracion_form
 
                 Dim strConnString As String = bbdd.conectionString
 
-                Dim sqlAdapter As New MySqlDataAdapter
+                Dim sqlAdapter As MySqlDataAdapter
                 Dim sqlBldr As MySqlCommandBuilder
                 Dim currency As New BindingSource
 
@@ -382,7 +382,7 @@ Public Class configuracion_form
 
         Dim strConnString As String = bbdd.conectionString
 
-        Dim sqlAdapter As New MySqlDataAdapter
+        Dim sqlAdapter As MySqlDataAdapter
         Dim sqlBldr As MySqlCommandBuilder
         Dim currency As New BindingSource
 
