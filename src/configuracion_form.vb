@@ -451,9 +451,9 @@ Public Class configuracion_form
     End Sub
 
     Private Sub Configuracion_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        ' KeyPreview is on, so the form sees keys first. Enter (13) is swallowed here, just as F12
-        ' and F1 are caught in KeyDown.
-        If Asc(e.KeyChar) = 13 Then e.Handled = True
+        ' KeyPreview is on, so the form sees keys first. Enter (a carriage return) is swallowed
+        ' here, just as F12 and F1 are caught in KeyDown.
+        If e.KeyChar = ControlChars.Cr Then e.Handled = True
     End Sub
 
     Private Sub ir_calendarios_Click(sender As Object, e As EventArgs) Handles ir_calendarios.Click
