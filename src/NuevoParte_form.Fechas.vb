@@ -115,12 +115,11 @@ Partial Public Class NuevoParte_form
                     ' Only checked when f_baja is set. An empty f_alta in that case makes
                     ' Convert.ToDateTime throw, and the catch below logs it.
                     If f_baja <> "" Then
-                        ' falta holds the f_baja date and fbaja holds the f_alta date. The test is
-                        ' true when the chosen date falls outside that range.
+                        ' The test is true when the chosen date falls outside the f_alta to f_baja range.
                         Dim fselect As DateTime = Convert.ToDateTime(fechaSelect)
-                        Dim falta As DateTime = Convert.ToDateTime(f_baja)
-                        Dim fbaja As DateTime = Convert.ToDateTime(f_alta)
-                        If fselect > falta Or fselect < fbaja Then
+                        Dim fbaja As DateTime = Convert.ToDateTime(f_baja)
+                        Dim falta As DateTime = Convert.ToDateTime(f_alta)
+                        If fselect > fbaja Or fselect < falta Then
                             borradoAutomatico = empl.actualizarContrato(todosEmpleados, empleados_ids, _miCnf("E")("id_estado_alerta"), fechaSelect, empleados_ids(empleados.Text)("cod_empleado"), empleados.Text, borrar)
 
                         End If

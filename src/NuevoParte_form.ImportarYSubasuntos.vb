@@ -163,24 +163,24 @@ Partial Public Class NuevoParte_form
         Dim datos_excel = datos.GetEnumerator()
         While datos_excel.MoveNext()
             Dim dato_excel As DictionaryEntry = datos_excel.Current
-            Dim cod_empleado = ""
             Dim id_his_contrato = ""
+            Dim cod_empleado = ""
 
             ' Exactly one of the two id columns gets a value. Employees with status "Alta" go by
             ' contract history, the rest by employee code. The text "null" becomes SQL NULL.
             If empleados_ids(dato_excel.Key)("estado_empleado") <> "Alta" Then
-                cod_empleado = "null"
-                id_his_contrato = empleados_ids(dato_excel.Key)("cod_empleado")
-            Else
-                cod_empleado = empleados_ids(dato_excel.Key)("id_historico_contrato")
                 id_his_contrato = "null"
+                cod_empleado = empleados_ids(dato_excel.Key)("cod_empleado")
+            Else
+                id_his_contrato = empleados_ids(dato_excel.Key)("id_historico_contrato")
+                cod_empleado = "null"
             End If
 
-            Dim id_asunto As String = asuntos_ids(dato_excel.Value("subasunto"))("id_subasunto")
+            Dim id_subasunto As String = asuntos_ids(dato_excel.Value("subasunto"))("id_subasunto")
             Dim fecha As String = dato_excel.Value("fecha")
 
             Dim query_insert As String = "INSERT INTO historico_picajes (id_historico_contrato, id_empleado, revision, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar)" &
-                " VALUES (" & cod_empleado & ", " & id_his_contrato & ", 1, " & IIf(id_asunto = "", "NULL", id_asunto) & ", '" & MySqlConnector.MySqlHelper.EscapeString(fecha) & "', Null, " & _auth_id & ", NOW(), 0);"
+                " VALUES (" & id_his_contrato & ", " & cod_empleado & ", 1, " & IIf(id_subasunto = "", "NULL", id_subasunto) & ", '" & MySqlConnector.MySqlHelper.EscapeString(fecha) & "', Null, " & _auth_id & ", NOW(), 0);"
             bd.manipuladorDatos(query_insert)
 
             Dim id_his_picaje As Long = 0
