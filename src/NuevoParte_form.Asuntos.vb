@@ -20,33 +20,33 @@ Partial Public Class NuevoParte_form
 
             lista_asuntos.Items.Clear()
 
-            Dim test_array = todosAsuntos.ToArray
+            Dim asuntos_filtrados = todosAsuntos.ToArray
 
             For Each item_filtro In filtros_array
                 If item_filtro <> "" Then
                     ' Filters are combined, so a subject must contain every typed word,
                     ' case-insensitively. Empty words from repeated spaces are skipped.
-                    test_array = test_array.Where(Function(s) s.ToLower.Contains(item_filtro)).Select(Function(s) s).ToArray
+                    asuntos_filtrados = asuntos_filtrados.Where(Function(s) s.ToLower.Contains(item_filtro)).Select(Function(s) s).ToArray
                 End If
             Next
 
             ' A single match is chosen automatically through the list click handler, and the field
             ' becomes read-only.
-            If test_array.Count = 1 Then
-                lista_asuntos.Items.AddRange(test_array)
+            If asuntos_filtrados.Count = 1 Then
+                lista_asuntos.Items.AddRange(asuntos_filtrados)
                 lista_asuntos.SetSelected(0, True)
                 lista_asuntos_Click(sender, e)
                 lista_asuntos.Hide()
                 asunto.ReadOnly = True
                 asunto.BackColor = Color.White
             Else
-                If test_array.Count = 0 Then
+                If asuntos_filtrados.Count = 0 Then
                     ' Zero matches: the last typed character is dropped, which raises TextChanged
                     ' again with the shorter text, and the caret is moved back to the end.
                     asunto.Text = asunto.Text.Remove(asunto.Text.Length - 1)
                     asunto.Select(asunto.Text.Length, 0)
                 Else
-                    lista_asuntos.Items.AddRange(test_array)
+                    lista_asuntos.Items.AddRange(asuntos_filtrados)
                     lista_asuntos.Show()
                     lista_asuntos.BringToFront()
                 End If

@@ -264,7 +264,7 @@ Partial Public Class NuevoParte_form
     ''' <summary>
     ''' Every arrow click scrolls twelve months, a whole year within that three-year range.
     ''' </summary>
-    Private Sub MonthCalendar1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles calendario.MouseDown
+    Private Sub calendario_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles calendario.MouseDown
         Dim mouseX As Integer = e.X
         Dim mouseY As Integer = e.Y
         Dim fecha As Date = Date.Today

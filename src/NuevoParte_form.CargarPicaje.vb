@@ -79,7 +79,7 @@ Partial Public Class NuevoParte_form
                 subasunto_old_letra = dr("subasunto_old_letra") & ""
                 subasunto_old_letra_post = dr("subasunto_old_letra_post") & ""
                 horas_old.Add(dr("id_tipo_hora_old"), dr("horas_old"))
-                cuenta_cot_old = dr("centro_trabajo") & ""
+                centro_trabajo_old = dr("centro_trabajo") & ""
                 retri_old = dr("retribucion") & ""
                 d_i_old = dr("d_i") & ""
                 cod_RRHH_old = dr("cod_RRHH") & ""
@@ -133,7 +133,7 @@ Partial Public Class NuevoParte_form
             Next
             If is_pdte_revisar_old = "1" Then : pendiente_rev.Checked = True : Else : pendiente_rev.Checked = False : End If
             notas.Text = observaciones_old : notas.ReadOnly = True
-            cc.Text = cuenta_cot_old
+            cc.Text = centro_trabajo_old
             retribucion.Text = retri_old
             d_i.Text = d_i_old
             cod_RRHH.Text = cod_RRHH_old
@@ -167,11 +167,11 @@ Partial Public Class NuevoParte_form
 
                     Dim dbConnection As New MySqlConnection(connectionString)
                     dbConnection.Open()
-                    Dim aux As String = ""
+                    Dim cod_responsable As String = ""
                     If codResponsableOld <> "" Then
-                        aux = codResponsableOld
+                        cod_responsable = codResponsableOld
                     Else
-                        aux = " -1 "
+                        cod_responsable = " -1 "
                     End If
                     Dim consultaSql = "SELECT DISTINCT CONCAT(ph.id_parte_hora) AS id_parte_hora FROM partes_horas AS ph WHERE ph.id_empleado_parte = @responsable AND ph.fh_parte_hora = @fecha"
 
@@ -179,7 +179,7 @@ Partial Public Class NuevoParte_form
                     comando.CommandText = consultaSql
                     comando.CommandType = CommandType.Text
                     comando.Connection = dbConnection
-                    comando.Parameters.AddWithValue("@responsable", aux)
+                    comando.Parameters.AddWithValue("@responsable", cod_responsable)
                     comando.Parameters.AddWithValue("@fecha", fecha)
                     Dim adaptador = New MySqlDataAdapter(comando)
                     Dim dataSet = New DataSet()

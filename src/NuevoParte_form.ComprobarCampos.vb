@@ -60,7 +60,7 @@ Partial Public Class NuevoParte_form
                 horasNormales = 0.0
                 horasExtras = 0.0
 
-                Dim num As Integer
+                Dim superadoLimite As Integer
                 Dim horasFest As Boolean
 
                 Dim _enumerator As IEnumerator = horas.GetEnumerator()
@@ -83,8 +83,8 @@ Partial Public Class NuevoParte_form
 
                 ' The normal-hours total is passed as text formatted by the current culture. Only
                 ' a result of 1 raises alert "C"; 2 does nothing.
-                num = comprobarHorasNormalesMax(empleadosApicar, fechasApicar, horasNormales.ToString)
-                If num = 1 Then
+                superadoLimite = comprobarHorasNormalesMax(empleadosApicar, fechasApicar, horasNormales.ToString)
+                If superadoLimite = 1 Then
                     If Not segundoPlano Then
                         Select Case _miCnf("C")("id_estado_alerta")
                             Case "4"
@@ -99,10 +99,10 @@ Partial Public Class NuevoParte_form
                                 End If
 
                             Case "2"
-                                Dim _enumaratorx As IEnumerator = Me.camposHoras.GetEnumerator()
+                                Dim _enumeratorx As IEnumerator = Me.camposHoras.GetEnumerator()
                                 Dim rowx As DictionaryEntry
-                                While _enumaratorx.MoveNext()
-                                    rowx = CType(_enumaratorx.Current, DictionaryEntry)
+                                While _enumeratorx.MoveNext()
+                                    rowx = CType(_enumeratorx.Current, DictionaryEntry)
                                     If rowx.Value("id_grupo") = 1 Then
                                         rowx.Value("campo").BackColor = Color.FromArgb(255, 204, 204)
                                     End If
@@ -112,10 +112,10 @@ Partial Public Class NuevoParte_form
                                 ' fixed grey used here, while the other alerts reset to
                                 ' Color.Empty.
                                 If Me.alertaActiva Then
-                                    Dim _enumaratorz As IEnumerator = Me.camposHoras.GetEnumerator()
+                                    Dim _enumeratorz As IEnumerator = Me.camposHoras.GetEnumerator()
                                     Dim rowz As DictionaryEntry
-                                    While _enumaratorz.MoveNext()
-                                        rowz = CType(_enumaratorz.Current, DictionaryEntry)
+                                    While _enumeratorz.MoveNext()
+                                        rowz = CType(_enumeratorz.Current, DictionaryEntry)
                                         If rowz.Value("id_grupo") = 1 Then
                                             rowz.Value("campo").BackColor = Color.FromArgb(231, 227, 226)
                                         End If
@@ -130,7 +130,7 @@ Partial Public Class NuevoParte_form
                         Return False
                     End If
 
-                ElseIf num = 2 Then
+                ElseIf superadoLimite = 2 Then
                 End If
 
                 ' The holiday check uses Me.emplPick, not the empleadosApicar list.
@@ -152,10 +152,10 @@ Partial Public Class NuevoParte_form
                                 End If
 
                             Case "2"
-                                Dim _enumaratorx As IEnumerator = Me.camposHoras.GetEnumerator()
+                                Dim _enumeratorx As IEnumerator = Me.camposHoras.GetEnumerator()
                                 Dim rowx As DictionaryEntry
-                                While _enumaratorx.MoveNext()
-                                    rowx = CType(_enumaratorx.Current, DictionaryEntry)
+                                While _enumeratorx.MoveNext()
+                                    rowx = CType(_enumeratorx.Current, DictionaryEntry)
                                     If rowx.Value("id_grupo") = 1 Then
                                         rowx.Value("campo").BackColor = Color.FromArgb(255, 204, 204)
                                     End If
@@ -171,10 +171,10 @@ Partial Public Class NuevoParte_form
 
 
                                 If Me.alertaActiva Then
-                                    Dim _enumaratorz As IEnumerator = Me.camposHoras.GetEnumerator()
+                                    Dim _enumeratorz As IEnumerator = Me.camposHoras.GetEnumerator()
                                     Dim rowz As DictionaryEntry
-                                    While _enumaratorz.MoveNext()
-                                        rowz = CType(_enumaratorz.Current, DictionaryEntry)
+                                    While _enumeratorz.MoveNext()
+                                        rowz = CType(_enumeratorz.Current, DictionaryEntry)
                                         If rowz.Value("id_grupo") = 1 Then
                                             rowz.Value("campo").BackColor = Color.Empty
                                         End If
@@ -217,10 +217,10 @@ Partial Public Class NuevoParte_form
 
                                 Case "2"
 
-                                    Dim _enumarator3 As IEnumerator = Me.camposHoras.GetEnumerator()
+                                    Dim _enumerator3 As IEnumerator = Me.camposHoras.GetEnumerator()
                                     Dim row3 As DictionaryEntry
-                                    While _enumarator3.MoveNext()
-                                        row3 = CType(_enumarator3.Current, DictionaryEntry)
+                                    While _enumerator3.MoveNext()
+                                        row3 = CType(_enumerator3.Current, DictionaryEntry)
                                         ' Only enabled extra-hour fields are highlighted and later
                                         ' cleared.
                                         If row3.Value("campo").Enabled Then
@@ -238,10 +238,10 @@ Partial Public Class NuevoParte_form
 
 
                                     If Me.alertaActiva Then
-                                        Dim _enumarator2 As IEnumerator = Me.camposHoras.GetEnumerator()
+                                        Dim _enumerator2 As IEnumerator = Me.camposHoras.GetEnumerator()
                                         Dim row2 As DictionaryEntry
-                                        While _enumarator2.MoveNext()
-                                            row2 = CType(_enumarator2.Current, DictionaryEntry)
+                                        While _enumerator2.MoveNext()
+                                            row2 = CType(_enumerator2.Current, DictionaryEntry)
                                             If row2.Value("campo").Enabled Then
                                                 If row2.Value("id_grupo") = 5 Or row2.Value("id_grupo") = 6 Then
                                                     row2.Value("campo").BackColor = Color.Empty
@@ -334,7 +334,7 @@ Partial Public Class NuevoParte_form
 
                 ' "1" means the calendar matches. Any other value is shown in brackets in the
                 ' message.
-                Dim infoCalendario As String = comprobaHorasCalendario(empleadosApicar)
+                Dim infoCalendario As String = comprobarHorasCalendario(empleadosApicar)
                 If infoCalendario <> "1" Then
                     ' Alert "J" has no state "2" branch, so a highlight setting lets the record
                     ' through.

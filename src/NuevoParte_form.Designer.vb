@@ -1801,7 +1801,7 @@ Partial Class NuevoParte_form
     Dim subasunto_old_num As String = ""
     Dim subasunto_old_letra As String = ""
     Dim subasunto_old_letra_post As String = ""
-    Dim cuenta_cot_old As String = ""
+    Dim centro_trabajo_old As String = ""
     Dim retri_old As String = ""
 
     Dim d_i_old As String = ""

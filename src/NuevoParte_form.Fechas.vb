@@ -7,18 +7,18 @@ Partial Public Class NuevoParte_form
         ' Column index -1 is the row header, and row index -1 the column header.
         If e.ColumnIndex > -1 And e.RowIndex > -1 Then
             If grid_picaje_dia.Columns(e.ColumnIndex).Name = "acciones" Then
-                Dim idParte As New List(Of String)
-                ' The first cell holds the report id that the new form edits.
-                idParte.Add(grid_picaje_dia.Rows(e.RowIndex).Cells(0).Value)
-                If idParte.Count > 0 Then
-                    Dim NuevoParte_form_ As New NuevoParte_form
-                    NuevoParte_form_._idsModificar = idParte
-                    NuevoParte_form_._auth_id = _auth_id
-                    NuevoParte_form_._miCnf = _miCnf
-                    NuevoParte_form_._id_empresa = _id_empresa
+                Dim idsModificar As New List(Of String)
+                ' The first cell holds the id_hist_picaje of the entry that the new form edits.
+                idsModificar.Add(grid_picaje_dia.Rows(e.RowIndex).Cells(0).Value)
+                If idsModificar.Count > 0 Then
+                    Dim nuevaForm As New NuevoParte_form
+                    nuevaForm._idsModificar = idsModificar
+                    nuevaForm._auth_id = _auth_id
+                    nuevaForm._miCnf = _miCnf
+                    nuevaForm._id_empresa = _id_empresa
                     ' The nested form gets no summary form.
-                    NuevoParte_form_.formResumen = Nothing
-                    NuevoParte_form_.ShowDialog()
+                    nuevaForm.formResumen = Nothing
+                    nuevaForm.ShowDialog()
                 Else
                     MsgBox("no has seleccionado ningún parte")
                 End If

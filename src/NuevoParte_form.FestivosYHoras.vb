@@ -5,7 +5,7 @@ Imports MySqlConnector
 Partial Public Class NuevoParte_form
     Inherits System.Windows.Forms.Form
 
-    Private Function comprobarSiTengoHorasFestivas(lista_empleados As List(Of String), lista_fechas As List(Of String), id_asunto As String) As Boolean
+    Private Function comprobarSiTengoHorasFestivas(lista_empleados As List(Of String), lista_fechas As List(Of String), id_subasunto As String) As Boolean
 
         Dim is_max As Integer = 0
         Dim res As Boolean = False
@@ -19,7 +19,7 @@ Partial Public Class NuevoParte_form
                 "INNER JOIN historico_contratos AS hc ON hc.cod_empleado= " & empleados_ids(empleado_)("cod_empleado") & " AND (hc.f_alta <= '" & fecha_ & "' AND (hc.f_baja IS NULL OR '" & fecha_ & "' <= hc.f_baja)) " &
                 "LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= hc.f_alta AND (hc.f_baja <= cct.f_fin OR cct.f_fin IS NULL) " &
                 "LEFT JOIN festivos_convenio AS fes On fes.fecha = f.fecha AND (fes.id_centro_trabajo IS NULL OR fes.id_centro_trabajo = cct.id_centro_trabajo) " &
-                "INNER JOIN historico_picajes AS hp ON (hp.id_historico_contrato = hc.id_historico_contrato OR hp.id_empleado = " & empleados_ids(empleado_)("cod_empleado") & ") AND hp.f_picaje = '" & fecha_ & "' AND hp.id_subasunto = " & id_asunto & " " &
+                "INNER JOIN historico_picajes AS hp ON (hp.id_historico_contrato = hc.id_historico_contrato OR hp.id_empleado = " & empleados_ids(empleado_)("cod_empleado") & ") AND hp.f_picaje = '" & fecha_ & "' AND hp.id_subasunto = " & id_subasunto & " " &
                 "INNER JOIN desglose_picaje AS dp ON dp.id_historico_picaje = hp.id_hist_picaje AND dp.id_tipo_hora IN (5, 6) " &
                 "WHERE f.fecha = '" & fecha_ & "'"
                 Dim result As MySqlDataReader = bbdd.consulta(consultafestivo)
@@ -118,7 +118,7 @@ Partial Public Class NuevoParte_form
         Return "-1"
     End Function
 
-    Private Function comprobaHorasCalendario(lista_empleados As List(Of String)) As String
+    Private Function comprobarHorasCalendario(lista_empleados As List(Of String)) As String
         For Each row As String In lista_empleados
             Dim bbdd As New BBDD
             If Not bbdd.isOpen() Then bbdd.abrirConexion()

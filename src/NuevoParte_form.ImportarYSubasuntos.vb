@@ -22,12 +22,12 @@ Partial Public Class NuevoParte_form
 
         Dim RutaExcel As String = ""
         Dim importacion_excel As New Hashtable
-        Dim fecha_contrato_emp = ""
+        Dim fecha_picaje = ""
 
         OpenFileDialog1.Filter = "Excel files (*.xlsx)|*.xlsx|All files (*.*)|*.*"
         OpenFileDialog1.Multiselect = False
-        Dim activado_onefile As DialogResult = OpenFileDialog1.ShowDialog()
-        If activado_onefile = Windows.Forms.DialogResult.OK Then
+        Dim resultado As DialogResult = OpenFileDialog1.ShowDialog()
+        If resultado = Windows.Forms.DialogResult.OK Then
             RutaExcel = OpenFileDialog1.FileName
 
             Try
@@ -41,10 +41,10 @@ Partial Public Class NuevoParte_form
                 ' every employee row.
                 xlWorkSheet = xlSheets(1)
                 If IsDate(xlWorkSheet.Range("AA1").Text) Then
-                    fecha_contrato_emp = xlWorkSheet.Range("AA1").Text
+                    fecha_picaje = xlWorkSheet.Range("AA1").Text
                     ' Turns the displayed dd/mm/yyyy text into yyyy-mm-dd for the database. A date
                     ' shown without two slashes throws here and ends in the outer Catch.
-                    fecha_contrato_emp = fecha_contrato_emp.Split("/")(2) & "-" & fecha_contrato_emp.Split("/")(1) & "-" & fecha_contrato_emp.Split("/")(0)
+                    fecha_picaje = fecha_picaje.Split("/")(2) & "-" & fecha_picaje.Split("/")(1) & "-" & fecha_picaje.Split("/")(0)
                 Else
                     xlWorkSheet.Cells(1, "AA").Interior.Color = Color.LightCoral
                     correcto = False
@@ -62,7 +62,7 @@ Partial Public Class NuevoParte_form
                     Dim empleado = ""
                     Dim datos = New Hashtable
 
-                    datos.Add("fecha", fecha_contrato_emp)
+                    datos.Add("fecha", fecha_picaje)
 
                     Dim asuntos = New Hashtable
                     ' Sub-item headers start at column F (6).
@@ -89,14 +89,14 @@ Partial Public Class NuevoParte_form
                     datos.Add("subasunto", asuntos)
 
                     empleado = xlWorkSheet.Cells(fila, 2).Text.ToString.ToLower
-                    Dim empleados_bd2 = (From s In todosEmpleados Where s.ToLower.StartsWith(empleado)).Select(Function(s) s).Distinct().ToArray()
-                    Array.Sort(empleados_bd2)
+                    Dim empleados_bd = (From s In todosEmpleados Where s.ToLower.StartsWith(empleado)).Select(Function(s) s).Distinct().ToArray()
+                    Array.Sort(empleados_bd)
 
                     ' A blank name cell matches no employee.
-                    If empleados_bd2.Count > 0 And empleado <> "" Then
+                    If empleados_bd.Count > 0 And empleado <> "" Then
                         ' Two rows resolving to the same employee make Add throw, which ends in
                         ' the outer Catch.
-                        importacion_excel.Add(empleados_bd2(0), datos)
+                        importacion_excel.Add(empleados_bd(0), datos)
                     Else
                         xlWorkSheet.Cells(fila, 2).Interior.Color = Color.LightCoral
                         correcto = False

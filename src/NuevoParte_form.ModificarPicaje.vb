@@ -191,9 +191,9 @@ Partial Public Class NuevoParte_form
 
                         baseDeDatos.manipuladorDatos("UPDATE historico_picajes Set id_empleado_mod = " & auth & ", fh_mod = Now() WHERE id_hist_picaje = " & id)
 
-                        Dim IHashtable As IDictionaryEnumerator = horas.GetEnumerator()
-                        While IHashtable.MoveNext()
-                            Dim iFila As DictionaryEntry = IHashtable.Current
+                        Dim enumerador As IDictionaryEnumerator = horas.GetEnumerator()
+                        While enumerador.MoveNext()
+                            Dim iFila As DictionaryEntry = enumerador.Current
 
                             baseDeDatos.manipuladorDatos("INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (" & id & ", " & iFila.Key & ", '" & MySqlConnector.MySqlHelper.EscapeString(iFila.Value("valor").Replace(",", ".")) & "')")
                             cambioHoras = True
@@ -359,9 +359,9 @@ Partial Public Class NuevoParte_form
                     baseDeDatos.manipuladorDatos("INSERT INTO historico_picajes_versiones_old (id_hist_picaje, revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora) VALUES (" & id & ", " & revision & ", " & id_historico_contrato_old & ", " & id_empleado_old & ", " & IIf(id_subasunto_old = "", "NULL", id_subasunto_old) & ", '" & f_picaje_hora_old & "', " & IIf(observaciones_old = "", "NULL", "'" & MySqlConnector.MySqlHelper.EscapeString(observaciones_old) & "'") & ", " & is_pdte_revisar_old & ", " & id_empleado_creacion_old & ", '" & fh_creacion_picaje_old & "', " & IIf(id_empleado_mod_old = "", "NULL", id_empleado_mod_old) & ", " & IIf(fh_mod_old = "", "NULL", "'" & fh_mod_old & "'") & ", '" & origen_picaje & "', " & IIf(id_parte_hora = "", "NULL", id_parte_hora) & ");")
                     Dim idHistoricoPicajeVersionOld As Long = baseDeDatos.ultimo_id("historico_picajes_versiones_old")
 
-                    Dim IHashtable As IDictionaryEnumerator = horas_old.GetEnumerator()
-                    While IHashtable.MoveNext()
-                        Dim iFila As DictionaryEntry = IHashtable.Current
+                    Dim enumerador As IDictionaryEnumerator = horas_old.GetEnumerator()
+                    While enumerador.MoveNext()
+                        Dim iFila As DictionaryEntry = enumerador.Current
                         If Not IsDBNull(iFila.Key) Then
                             baseDeDatos.manipuladorDatos("INSERT INTO desglose_picaje_versiones_old (id_historico_picaje_versiones_old, id_tipo_hora, horas) VALUES (" & idHistoricoPicajeVersionOld & ", " & iFila.Key & ", " & iFila.Value.ToString.Replace(",", ".") & ")")
                         End If

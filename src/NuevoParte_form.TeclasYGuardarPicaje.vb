@@ -228,7 +228,7 @@ Partial Public Class NuevoParte_form
         Dim camposCorrectos As Boolean = comprobarCampos(multiple, empleadosApicar, fechasApicar, horas, asuntoS, segundoPlano, responsableSelect)
 
         If camposCorrectos = True Then
-            Dim subasunto As Object = asuntos_ids.Item(asuntoS).Item("id_subasunto")
+            Dim id_subasunto As Object = asuntos_ids.Item(asuntoS).Item("id_subasunto")
             Dim inicio As Integer = 0
 
 
@@ -241,7 +241,7 @@ Partial Public Class NuevoParte_form
 
                 For Each fechaU As String In fechasApicar
                     fechaAnterior = fechaU
-                    insertarBBDD(emple, subasunto, fechaU, notas.Text, pendiente, horas, empleados_ids, auth, responsableSelect, codParteSelect)
+                    insertarBBDD(emple, id_subasunto, fechaU, notas.Text, pendiente, horas, empleados_ids, auth, responsableSelect, codParteSelect)
                 Next
 
                 If segundoPlano = False Then
@@ -293,20 +293,20 @@ Partial Public Class NuevoParte_form
         End If
     End Sub
 
-    Private Sub insertarBBDD(ByVal e As String, ByVal id_subasunto As String, ByVal f As String, notas As String, pendiente As Integer, horas As Hashtable, empleados_ids As Hashtable, auth As String, responsableSelect As String, codParteSelect As String)
+    Private Sub insertarBBDD(ByVal emple As String, ByVal id_subasunto As String, ByVal f As String, notas As String, pendiente As Integer, horas As Hashtable, empleados_ids As Hashtable, auth As String, responsableSelect As String, codParteSelect As String)
         Dim id_historico_contrato As String = ""
         Dim id_empleado As String = ""
 
         ' Each entry is tied to either a contract or the bare employee, never both. Without a
         ' contract the entry is always forced to pending review.
-        If empleados_ids.Item(e).Item("id_historico_contrato") = Nothing Then
+        If empleados_ids.Item(emple).Item("id_historico_contrato") = Nothing Then
             id_historico_contrato = "null"
-            id_empleado = empleados_ids.Item(e).Item("cod_empleado")
+            id_empleado = empleados_ids.Item(emple).Item("cod_empleado")
 
             pendiente = 1
         Else
 
-            id_historico_contrato = empleados_ids.Item(e).Item("id_historico_contrato")
+            id_historico_contrato = empleados_ids.Item(emple).Item("id_historico_contrato")
             id_empleado = "null"
 
         End If

@@ -160,14 +160,14 @@ Partial Public Class NuevoParte_form
         If e.ColumnIndex > -1 And e.RowIndex > -1 Then
             If grid_ult_picaje.Columns(e.ColumnIndex).Name = "acciones" Then
                 '### Edita el picaje
-                Dim idsEliminar As New List(Of String)
+                Dim idsModificar As New List(Of String)
                 ' Cell 0 is the hidden id_hist_picaje. It opens another copy of this form in edit
                 ' mode for that entry.
-                idsEliminar.Add(grid_ult_picaje.Rows(e.RowIndex).Cells(0).Value)
+                idsModificar.Add(grid_ult_picaje.Rows(e.RowIndex).Cells(0).Value)
 
-                If idsEliminar.Count > 0 Then
+                If idsModificar.Count > 0 Then
                     Dim nuevaForm As New NuevoParte_form
-                    nuevaForm._idsModificar = idsEliminar
+                    nuevaForm._idsModificar = idsModificar
                     nuevaForm._auth_id = _auth_id
                     nuevaForm._miCnf = _miCnf
                     nuevaForm._id_empresa = _id_empresa
@@ -278,18 +278,18 @@ Partial Public Class NuevoParte_form
         If _idsModificar.Count > 0 Then
             Dim CampoHoras_ht As New Hashtable
             Try
-                For Each Me_ht As DictionaryEntry In camposHoras
+                For Each dictEntry As DictionaryEntry In camposHoras
                     Dim CampoHoras As New Hashtable
 
                     ' Editing keeps any non-empty field, including "0", so an edit can set an hour
                     ' type to zero. Only empty fields are left out.
-                    If Me_ht.Value("campo").Text <> "" Then
+                    If dictEntry.Value("campo").Text <> "" Then
                         ' Values are parsed in the current culture and stored with a dot decimal.
                         ' Under a comma culture, "1,5" parses to 1.5, prints as "1,5" and becomes
                         ' "1.5".
-                        CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
-                        CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
-                        CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
+                        CampoHoras.Add("valor", Double.Parse(IIf(dictEntry.Value("campo").Text = "", 0, dictEntry.Value("campo").Text)).ToString.Replace(",", "."))
+                        CampoHoras.Add("grupo", dictEntry.Value("id_grupo"))
+                        CampoHoras_ht.Add(dictEntry.Key, CampoHoras)
                     Else
                         Continue For
                     End If
@@ -325,15 +325,15 @@ Partial Public Class NuevoParte_form
         Else
             Dim CampoHoras_ht As New Hashtable
             Try
-                For Each Me_ht As DictionaryEntry In camposHoras
+                For Each dictEntry As DictionaryEntry In camposHoras
                     Dim CampoHoras As New Hashtable
 
                     ' New entries skip both empty and zero fields, so no zero-hour breakdown row is
                     ' inserted.
-                    If IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text) <> 0 And Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)) <> 0.0 Then
-                        CampoHoras.Add("valor", Double.Parse(IIf(Me_ht.Value("campo").Text = "", 0, Me_ht.Value("campo").Text)).ToString.Replace(",", "."))
-                        CampoHoras.Add("grupo", Me_ht.Value("id_grupo"))
-                        CampoHoras_ht.Add(Me_ht.Key, CampoHoras)
+                    If IIf(dictEntry.Value("campo").Text = "", 0, dictEntry.Value("campo").Text) <> 0 And Double.Parse(IIf(dictEntry.Value("campo").Text = "", 0, dictEntry.Value("campo").Text)) <> 0.0 Then
+                        CampoHoras.Add("valor", Double.Parse(IIf(dictEntry.Value("campo").Text = "", 0, dictEntry.Value("campo").Text)).ToString.Replace(",", "."))
+                        CampoHoras.Add("grupo", dictEntry.Value("id_grupo"))
+                        CampoHoras_ht.Add(dictEntry.Key, CampoHoras)
                     Else
                         Continue For
                     End If
