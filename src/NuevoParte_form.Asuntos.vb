@@ -26,7 +26,7 @@ Partial Public Class NuevoParte_form
                 If item_filtro <> "" Then
                     ' Filters are combined, so a subject must contain every typed word,
                     ' case-insensitively. Empty words from repeated spaces are skipped.
-                    asuntos_filtrados = asuntos_filtrados.Where(Function(s) s.ToLower.Contains(item_filtro)).Select(Function(s) s).ToArray
+                    asuntos_filtrados = asuntos_filtrados.Where(Function(s) s.ToLower.Contains(item_filtro)).ToArray
                 End If
             Next
 

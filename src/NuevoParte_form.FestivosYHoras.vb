@@ -203,8 +203,7 @@ Partial Public Class NuevoParte_form
         Dim fecha_ As New List(Of String)
         abrirAsincrona()
 
-        Dim fecha_select As String = ano.Text & "-" & mes.Text & "-" & dia.Text
-        fecha_.Add(fecha_select)
+        fecha_.Add(ano.Text & "-" & mes.Text & "-" & dia.Text)
         If festivo_worker.CancellationPending Then
             e.Cancel = True
         Else

@@ -72,7 +72,7 @@ Partial Public Class NuevoParte_form
                             ' Case-insensitive prefix match. When several items match, the
                             ' alphabetically first is used: "ab" matching "abc" and "abd" gives
                             ' "abc". An empty header matches every item.
-                            Dim asuntos_bd = (From s In todosAsuntos Where s.ToLower.StartsWith(asunto)).Select(Function(s) s).Distinct().ToArray()
+                            Dim asuntos_bd = (From s In todosAsuntos Where s.ToLower.StartsWith(asunto)).Distinct().ToArray()
                             Array.Sort(asuntos_bd)
                             If asuntos_bd.Count > 0 Then
                                 ' Hashtable.Add throws on a duplicate key, so two headers
@@ -89,7 +89,7 @@ Partial Public Class NuevoParte_form
                     datos.Add("subasunto", asuntos)
 
                     empleado = xlWorkSheet.Cells(fila, 2).Text.ToString.ToLower
-                    Dim empleados_bd = (From s In todosEmpleados Where s.ToLower.StartsWith(empleado)).Select(Function(s) s).Distinct().ToArray()
+                    Dim empleados_bd = (From s In todosEmpleados Where s.ToLower.StartsWith(empleado)).Distinct().ToArray()
                     Array.Sort(empleados_bd)
 
                     ' A blank name cell matches no employee.

@@ -157,10 +157,9 @@ Partial Public Class NuevoParte_form
                 reader.Close()
 
                 If idsModificar.Length = 1 Then
-                    Dim FilaPicajeHoras As Hashtable = horas
 
 
-                    For Each iFila As DictionaryEntry In FilaPicajeHoras
+                    For Each iFila As DictionaryEntry In horas
 
                         If Not horas_old.ContainsKey(iFila.Key) Then
                             'insert

@@ -79,7 +79,6 @@ Partial Public Class NuevoParte_form
                 conectionString = conex.conectionString
 
                 Dim DBdataAdapter As MySqlConnector.MySqlDataAdapter
-                DBdataAdapter = New MySqlConnector.MySqlDataAdapter()
 
                 Dim BSdataSource As BindingSource
                 BSdataSource = New BindingSource()
@@ -284,7 +283,7 @@ Partial Public Class NuevoParte_form
                 If cv <> "" Then
                     ' Every word typed must appear inside the entry, in any order. Each word
                     ' narrows the previous result.
-                    lista = lista.Where(Function(s) s.ToLower.Contains(cv)).Select(Function(s) s).Distinct.ToArray
+                    lista = lista.Where(Function(s) s.ToLower.Contains(cv)).Distinct.ToArray
                 End If
             Next
 
@@ -495,8 +494,7 @@ Partial Public Class NuevoParte_form
 
             Else
 
-                Dim BSdataSource As New BindingSource
-                e.Result = BSdataSource
+                e.Result = New BindingSource
 
             End If
 

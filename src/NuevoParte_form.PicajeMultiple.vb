@@ -286,8 +286,7 @@ Partial Public Class NuevoParte_form
         ' Any non-zero count disables the single-employee box, so the list and the box are never
         ' used together.
         If total_empleados.Text <> "" And total_empleados.Text <> "0" Then
-            Dim tot_emp As String = "(" & total_empleados.Text & " items seleccionados)"
-            info_empleados.Text = tot_emp
+            info_empleados.Text = "(" & total_empleados.Text & " items seleccionados)"
             empleados.Text = ""
             empleados.Enabled = False
             lock_empleado.Visible = False
@@ -312,8 +311,7 @@ Partial Public Class NuevoParte_form
             ano.Text = ""
             ano.Enabled = False
             lock_year.Visible = False
-            Dim sub_cad As String = "(" & total_fechas.Text & " items seleccionados)"
-            info_fechas.Text = sub_cad
+            info_fechas.Text = "(" & total_fechas.Text & " items seleccionados)"
         Else
             ' With no calendar dates only the day is editable; month and year stay disabled.
             inicializarFecha()

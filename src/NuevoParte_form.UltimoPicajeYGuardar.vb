@@ -46,9 +46,8 @@ Partial Public Class NuevoParte_form
                             GROUP BY s.id_hist_picaje"
 
             Dim conString As String = _BBDD.conectionString
-            Dim dAdapter As New MySqlDataAdapter
             Dim bSource As New BindingSource
-            dAdapter = New MySqlDataAdapter(sql_string, conString)
+            Dim dAdapter As New MySqlDataAdapter(sql_string, conString)
             dAdapter.SelectCommand.Parameters.AddWithValue("@auth_id", _auth_id)
             Dim cBuilder As New MySqlCommandBuilder(dAdapter)
             ' The adapter was built from the connection string rather than from this connection,
@@ -241,7 +240,7 @@ Partial Public Class NuevoParte_form
         If multiple Then
             festivo.Text = ""
             If emple_select.Items.Count = 0 Then
-                empleados.Add(CType(Me.empleados.Text, String))
+                empleados.Add(Me.empleados.Text)
             Else
                 For Each item As Object In emple_select.Items
                     empleados.Add(CType(item, String))
@@ -250,7 +249,7 @@ Partial Public Class NuevoParte_form
 
             If listado_fechas.Items.Count = 0 Then
                 ' The date is built as year-month-day from the up/down texts with no zero padding.
-                Dim fecha As String = CType(Me.ano.Text, String) & "-" & CType(Me.mes.Text, String) & "-" & CType(Me.dia.Text, String)
+                Dim fecha As String = Me.ano.Text & "-" & Me.mes.Text & "-" & Me.dia.Text
                 fechas.Add(fecha)
             Else
                 For Each item As String In listado_fechas.Items
@@ -262,9 +261,9 @@ Partial Public Class NuevoParte_form
             End If
 
         Else
-            Dim fecha As String = CType(Me.ano.Text, String) & "-" & CType(Me.mes.Text, String) & "-" & CType(Me.dia.Text, String)
+            Dim fecha As String = Me.ano.Text & "-" & Me.mes.Text & "-" & Me.dia.Text
             fechas.Add(fecha)
-            empleados.Add(CType(Me.empleados.Text, String))
+            empleados.Add(Me.empleados.Text)
         End If
 
         ' This local shadows the checkbox, so the checkbox needs Me. here. The flag is stored as 1
