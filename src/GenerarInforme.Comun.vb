@@ -89,14 +89,14 @@ Partial Public Class GenerarInforme
     ''' the range (fin_informe), to that sheet at filaF. The row used is moved past the block.
     ''' </summary>
     Sub insertar_empleado(libro As Excel.Workbook, nombreHoja As String, ByRef filaN As Long, ByRef filaF As Long, lect As DataRow,
-                          calc_temp As Integer, ceros_convencionales As Boolean, finiquitos As Boolean, fin_informe As Boolean, extras As Boolean)
+                          num_tipos_hora As Integer, detalle_teoricas As Boolean, finiquitos As Boolean, fin_informe As Boolean, pestaña_por_centro As Boolean)
         Dim hoja As String = nombreHoja
         Dim fila As Long = filaN
         If finiquitos And fin_informe Then
-            hoja = IIf(extras, Strings.Left("Fiq " & lect("centro_trabajo"), 30), "Finiquitos")
+            hoja = IIf(pestaña_por_centro, Strings.Left("Fiq " & lect("centro_trabajo"), 30), "Finiquitos")
             fila = filaF
         End If
-        Dim tipos As Integer = calc_temp
+        Dim tipos As Integer = num_tipos_hora
         If libro.Worksheets("Hoja1").Range("b3").Value = "Extras 1 y 2" Then
             tipos += 1
         End If
@@ -120,7 +120,7 @@ Partial Public Class GenerarInforme
                 .Range("c" & fila + t - 1).Value = libro.Worksheets("Hoja1").Range("c" & t).Value
                 libro.Worksheets("Hoja1").Range("c" & t).Value = 0
             Next
-            If ceros_convencionales Then
+            If detalle_teoricas Then
                 ' Theoretical hours of the calendar beside the real ones.
                 .Range("e" & fila + 2).Value = "Validación"
                 .Range("e" & fila + 2).font.bold = True

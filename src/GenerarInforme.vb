@@ -31,11 +31,11 @@ Partial Public Class GenerarInforme
                 Dim filtroEmpleado As String = ""
                 Dim filtroEmpleadoAux As String = ""
                 Dim finiquitos As Boolean = False
-                Dim extras As Boolean = False
-                Dim ceros_convencionales As Boolean = False
-                Dim cambiar_sentido_fecha As Boolean = False
-                Dim bajas_empelado As Boolean = False
-                Dim emple_sin_alertas As Boolean = False
+                Dim pestaña_por_centro As Boolean = False
+                Dim detalle_teoricas As Boolean = False
+                Dim solo_bajas As Boolean = False
+                Dim solo_altas As Boolean = False
+                Dim solo_con_alertas As Boolean = False
                 conexion = New BBDD
                 If conexion.isOpen = False Then conexion.abrirConexion()
                 Dim r As MySqlConnector.MySqlDataReader
@@ -51,7 +51,7 @@ Partial Public Class GenerarInforme
                         aux_cod_centro = aux_cod_centro & centros_id(i) & ","
                     End If
                 Next
-                Dim aux_consulta_centros As String = ""
+                Dim centro_sin_horario As String = ""
                 If aux_cod_centro <> "" Then
                     ' Returns one row per date and centre in the range that has no matching
                     ' horas_convenio entry. Any row means that centre lacks a schedule for some
@@ -84,11 +84,11 @@ Partial Public Class GenerarInforme
                     ' Each row overwrites the last, so the refusal message names only the last
                     ' centre found.
                     Do While r.Read
-                        aux_consulta_centros = r("centro_trabajo")
+                        centro_sin_horario = r("centro_trabajo")
                     Loop
                     r.Close()
                 End If
-                If aux_consulta_centros = "" Then
+                If centro_sin_horario = "" Then
                     ' A, B, C and J exclude each other, and the first in that order wins. E and F
                     ' combine with any of them.
                     If opciones.Contains("A") Then
@@ -97,11 +97,11 @@ Partial Public Class GenerarInforme
                         ' B keeps contracts ended by fecha_fin. Both start the WHERE, so the
                         ' filters built below then open with AND.
                         filtroEmpleado = " WHERE (hc.f_baja IS NULL OR hc.f_baja >= '" & fecha_fin & "')"
-                        bajas_empelado = True
+                        solo_altas = True
                     ElseIf opciones.Contains("B") Then
                         'muestra empleados que se han dado de baja
                         filtroEmpleado = " WHERE hc.f_baja IS NOT NULL AND hc.f_baja <= '" & fecha_fin & "'"
-                        cambiar_sentido_fecha = True
+                        solo_bajas = True
                     ElseIf opciones.Contains("C") Then
                         finiquitos = True
                     ElseIf opciones.Contains("J") Then
@@ -109,13 +109,13 @@ Partial Public Class GenerarInforme
                         ' TMP_informe3 all have cuenta_alertas 0. Only employees with at least one
                         ' counted alert remain.
                         filtroEmpleadoAux = " WHERE z.cod_empleado NOT IN (SELECT DISTINCT xx.cod_empleado FROM (SELECT x.cod_empleado, SUM(IF(x.cuenta_alertas=0, 0, 1)) as cuenta_alertas FROM TMP_informe3 AS x GROUP BY x.cod_empleado) as xx WHERE xx.cuenta_alertas = 0) "
-                        emple_sin_alertas = True
+                        solo_con_alertas = True
                     End If
                     If opciones.Contains("E") Then
-                        ceros_convencionales = True
+                        detalle_teoricas = True
                     End If
                     If opciones.Contains("F") Then
-                        extras = True
+                        pestaña_por_centro = True
                     End If
 
                     ' obtenemos el tipo de horas que tiene el convenio para crear los campos Totales en el
@@ -149,8 +149,8 @@ Partial Public Class GenerarInforme
                     wkb_xls.Worksheets("Hoja1").Range("e1:e1").VerticalAlignment = xlCenter
                     wkb_xls.Worksheets("Hoja1").Range("e1:e1").Interior.Color = Color.LightGray
 
-                    ' Si es informe por centro, ponemos varias otras cabeceras
-                    If ceros_convencionales Then
+                    ' Con el detalle de horas teóricas, ponemos varias otras cabeceras
+                    If detalle_teoricas Then
                         wkb_xls.Worksheets("Hoja1").Range("e3:e3").font.bold = True
                         wkb_xls.Worksheets("Hoja1").Range("f4:f4").HorizontalAlignment = xlLeft
                         wkb_xls.Worksheets("Hoja1").Range("f5:f5").HorizontalAlignment = xlLeft
@@ -169,24 +169,24 @@ Partial Public Class GenerarInforme
                     ' Generamos las filas por tipo de hora
                     f = 2
                     ' The block has one row per hour type, starting at row 2. With 5 types they
-                    ' fill rows 2 to 6, f ends at 7 and calc_temp is 5.
+                    ' fill rows 2 to 6, f ends at 7 and num_tipos_hora is 5.
                     Do While r.Read
                         wkb_xls.Worksheets("Hoja1").Range("b" & f).Value = r("tipo_hora")
                         wkb_xls.Worksheets("Hoja1").Range("c" & f).Value = 0
                         f += 1
                     Loop
-                    Dim calc_temp As Integer = f - 2
+                    Dim num_tipos_hora As Integer = f - 2
 
                     ' The named range spans the title row and all hour-type rows, columns A to P.
                     wkb_xls.Worksheets("Hoja1").Range("a1:p" & (f - 1)).Name = "horas_empleado"
 
                     r.Close()
-                    Dim filtroCentros As String = ""
+                    Dim filtroCuentas As String = ""
                     For i As Integer = 0 To cc_id.Count - 1
                         If i = cc_id.Count - 1 Then
-                            filtroCentros = filtroCentros & cc_id(i)
+                            filtroCuentas = filtroCuentas & cc_id(i)
                         Else
-                            filtroCentros = filtroCentros & cc_id(i) & ","
+                            filtroCuentas = filtroCuentas & cc_id(i) & ","
                         End If
                     Next
                     Dim filtroEmpleados As String = ""
@@ -205,21 +205,21 @@ Partial Public Class GenerarInforme
                             ' The bracket opened here is closed at once when there is no
                             ' cotización filter. Otherwise the cotización condition closes it with
                             ' "))".
-                            filtroWheres = filtroWheres & " WHERE (cct.id_centro_trabajo IN(" & aux_cod_centro & ")" & IIf(filtroCentros = "", ")", "") & " "
+                            filtroWheres = filtroWheres & " WHERE (cct.id_centro_trabajo IN(" & aux_cod_centro & ")" & IIf(filtroCuentas = "", ")", "") & " "
                         Else
-                            filtroWheres = filtroWheres & " AND (cct.id_centro_trabajo IN(" & aux_cod_centro & ") " & IIf(filtroCentros = "", ")", "") & " "
+                            filtroWheres = filtroWheres & " AND (cct.id_centro_trabajo IN(" & aux_cod_centro & ") " & IIf(filtroCuentas = "", ")", "") & " "
                         End If
                         filtroWheres2 = filtroWheres2 & " AND hc.id_centro_trabajo IN(" & aux_cod_centro & ") "
                         filtroWheres3 = filtroWheres3 & " AND cct.id_centro_trabajo IN(" & aux_cod_centro & ") "
                     End If
-                    If filtroCentros <> "" Then
+                    If filtroCuentas <> "" Then
                         If filtroWheres <> "" Then
-                            filtroWheres = filtroWheres & " AND cc.id_cuenta_cotizacion IN(" & filtroCentros & ")) "
+                            filtroWheres = filtroWheres & " AND cc.id_cuenta_cotizacion IN(" & filtroCuentas & ")) "
                         Else
                             If filtroEmpleado = "" Then
-                                filtroWheres = filtroWheres & " WHERE cc.id_cuenta_cotizacion IN(" & filtroCentros & ") "
+                                filtroWheres = filtroWheres & " WHERE cc.id_cuenta_cotizacion IN(" & filtroCuentas & ") "
                             Else
-                                filtroWheres = filtroWheres & " AND cc.id_cuenta_cotizacion IN(" & filtroCentros & ") "
+                                filtroWheres = filtroWheres & " AND cc.id_cuenta_cotizacion IN(" & filtroCuentas & ") "
                             End If
                         End If
                     End If
@@ -257,7 +257,7 @@ Partial Public Class GenerarInforme
                     ' TMP_informe and swapped to "z." for the later steps, so every column named
                     ' here must carry it.
                     Dim order_by_aux As String = ""
-                    If extras Then
+                    If pestaña_por_centro Then
                         If _id_empresa = 1 Then
                             order_by_aux = "w.centro_trabajo ASC, w.centro_cotizacion ASC, w.f_fin_contrato ASC, w.cod_empleado ASC, w.nombre_trabajador ASC, w.fecha ASC, w.fila ASC "
                         Else
@@ -521,14 +521,14 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                     Dim fila As Long = 3
 
 
-                    Dim columna_act As Long = 3
+                    Dim fila_finiquitos As Long = 3
                     Dim centro_act As String = "0"
                     Dim cod_emp_act As String = "0"
 
                     Dim id_contrato As String = "0"
 
                     Dim nombre_hoja_centro As String = ""
-                    Dim nombre_hoja_centro_act As String = ""
+                    Dim nombre_hoja_principal As String = ""
 
 
                     '|||||||||||||||||||
@@ -538,7 +538,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                     ' This is the percent added per row. With 6 rows it is 16.66667, and six steps
                     ' reach 100.00002, hence the cap at 100. With no rows the value is Infinity,
                     ' but it is never used.
-                    Dim countROw As Double = Math.Round(100 / len, 5, MidpointRounding.AwayFromZero)
+                    Dim incremento As Double = Math.Round(100 / len, 5, MidpointRounding.AwayFromZero)
 
 
                     Dim contador_lin As Integer = 0
@@ -579,7 +579,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                                 Else
                                     fin_informe = True
                                 End If
-                                insertar_empleado(wkb_xls, nombre_hoja_centro, fila, columna_act, datos.Rows(contador_lin - 1), calc_temp, ceros_convencionales, finiquitos, fin_informe, extras)
+                                insertar_empleado(wkb_xls, nombre_hoja_centro, fila, fila_finiquitos, datos.Rows(contador_lin - 1), num_tipos_hora, detalle_teoricas, finiquitos, fin_informe, pestaña_por_centro)
 
                                 insertar_hora(wkb_xls, x)
 
@@ -591,7 +591,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                             ' A centre sheet is created for the first centre and, only with option
                             ' F, for every later centre. Otherwise all centres go to the first
-                            ' sheet, whose name nombre_hoja_centro_act keeps so it can be made the
+                            ' sheet, whose name nombre_hoja_principal keeps so it can be made the
                             ' active sheet before saving.
                             If x.Item("id_centro_trabajo") <> centro_act Then
                                 If centro_act <> "0" Then
@@ -600,10 +600,10 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                                     wkb_xls.Worksheets(nombre_hoja_centro).Select
                                     wkb_xls.Worksheets(nombre_hoja_centro).Range("a1").Select
 
-                                    If finiquitos And extras Then
+                                    If finiquitos And pestaña_por_centro Then
                                         wkb_xls.Worksheets("Fiq " & nombre_hoja_centro).Select
                                         wkb_xls.Worksheets("Fiq " & nombre_hoja_centro).Range("a1").Select
-                                    ElseIf (finiquitos And Not extras) Then
+                                    ElseIf (finiquitos And Not pestaña_por_centro) Then
                                         wkb_xls.Worksheets("Finiquitos").Select
                                         wkb_xls.Worksheets("Finiquitos").Range("a1").Select
 
@@ -611,11 +611,11 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                                 End If
                                 If centro_act = "0" Then
-                                    nombre_hoja_centro = insertar_centro(wkb_xls, x, finiquitos, extras, fila, columna_act, cambiar_sentido_fecha)
-                                    nombre_hoja_centro_act = nombre_hoja_centro
+                                    nombre_hoja_centro = insertar_centro(wkb_xls, x, finiquitos, pestaña_por_centro, fila, fila_finiquitos, solo_bajas)
+                                    nombre_hoja_principal = nombre_hoja_centro
                                 Else
-                                    If extras Then
-                                        nombre_hoja_centro = insertar_centro(wkb_xls, x, finiquitos, extras, fila, columna_act, cambiar_sentido_fecha)
+                                    If pestaña_por_centro Then
+                                        nombre_hoja_centro = insertar_centro(wkb_xls, x, finiquitos, pestaña_por_centro, fila, fila_finiquitos, solo_bajas)
 
                                     End If
                                 End If
@@ -627,7 +627,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                             centro_act = x.Item("id_centro_trabajo")
                             id_contrato = x.Item("id_historico_contrato")
                             cod_emp_act = IIf(IsDBNull(x.Item("cod_RRHH")), "-1", x.Item("cod_RRHH"))
-                            progreso = progreso + countROw
+                            progreso = progreso + incremento
                             If progreso > 100 Then
                                 loader.loader.Value = 100
                             Else
@@ -646,7 +646,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         End If
 
-                        insertar_empleado(wkb_xls, nombre_hoja_centro, fila, columna_act, datos.Rows(contador_lin - 1), calc_temp, ceros_convencionales, finiquitos, fin_informe, extras)
+                        insertar_empleado(wkb_xls, nombre_hoja_centro, fila, fila_finiquitos, datos.Rows(contador_lin - 1), num_tipos_hora, detalle_teoricas, finiquitos, fin_informe, pestaña_por_centro)
 
                         ' A sheet set to xlSheetVeryHidden cannot be unhidden from Excel's own
                         ' menus. The sheet stays in the saved file.
@@ -655,17 +655,17 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         wkb_xls.Worksheets(nombre_hoja_centro).Select
                         wkb_xls.Worksheets(nombre_hoja_centro).Range("a1").Select
 
-                        If finiquitos And extras Then
+                        If finiquitos And pestaña_por_centro Then
                             wkb_xls.Worksheets("Fiq " & nombre_hoja_centro).Select
                             wkb_xls.Worksheets("Fiq " & nombre_hoja_centro).Range("a1").Select
 
-                        ElseIf (finiquitos And Not extras) Then
+                        ElseIf (finiquitos And Not pestaña_por_centro) Then
                             wkb_xls.Worksheets("Finiquitos").Select
                             wkb_xls.Worksheets("Finiquitos").Range("a1").Select
 
                         End If
-                        wkb_xls.Worksheets(nombre_hoja_centro_act).select
-                        wkb_xls.Worksheets(nombre_hoja_centro_act).Range("a1").Select
+                        wkb_xls.Worksheets(nombre_hoja_principal).select
+                        wkb_xls.Worksheets(nombre_hoja_principal).Range("a1").Select
 
                         wkb_xls.SaveAs(folder & "\" & nombre_fichero & ".xlsx")
                         abrirCarpeta(folder)
@@ -689,10 +689,10 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         ' CERRAMOS PROCESOS DE APLICACIÓN
 
-                        Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
-                        For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
-                                Estudio.Kill()
+                        Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
+                        For Each proceso As Process In procesos
+                            If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
+                                proceso.Kill()
                             End If
                         Next
 
@@ -707,10 +707,10 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         ReleaseComObject(apl_xls)
                         apl_xls = Nothing
 
-                        Dim Redning As Process() = Process.GetProcessesByName("EXCEL")
-                        For Each Estudio As Process In Redning
-                            If Estudio.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Estudio.Id) Then
-                                Estudio.Kill()
+                        Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
+                        For Each proceso As Process In procesos
+                            If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
+                                proceso.Kill()
                             End If
                         Next
                         MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
@@ -721,7 +721,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                     loader.Close()
                     final = "0"
                 Else
-                    MsgBox("No se puede generar informe porque estos centros estan sin horario: " & aux_consulta_centros, MsgBoxStyle.Critical)
+                    MsgBox("No se puede generar informe porque estos centros estan sin horario: " & centro_sin_horario, MsgBoxStyle.Critical)
                     loader.Close()
                     conexion.cerrarConexion()
 
@@ -748,13 +748,13 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                 If conexion IsNot Nothing Then conexion.cerrarConexion()
             End Try
         Else
-            Dim mensaje_node As String = ""
+            Dim mensaje As String = ""
             If nombre_fichero = "-1" Then
-                mensaje_node = ""
+                mensaje = ""
             Else
-                mensaje_node = "No se ha generado el informe nombre incorrecto"
+                mensaje = "No se ha generado el informe nombre incorrecto"
             End If
-            final = mensaje_node
+            final = mensaje
         End If
 
         Return final
