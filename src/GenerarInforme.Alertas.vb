@@ -72,19 +72,19 @@ Partial Public Class GenerarInforme
                     End If
                 Next
 
-                Dim and_centos_cuentas_alerta As String = ""
+                Dim and_centros_cuentas_alerta As String = ""
                 Dim and_empleados_alerta As String = ""
 
                 If centros_sql <> "" Then
-                    and_centos_cuentas_alerta = and_centos_cuentas_alerta &
+                    and_centros_cuentas_alerta = and_centros_cuentas_alerta &
                     " AND ct.id_centro_trabajo IN(" & centros_sql & ")"
                 End If
                 If cc_sql <> "" Then
-                    If and_centos_cuentas_alerta <> "" Then
-                        and_centos_cuentas_alerta = and_centos_cuentas_alerta &
+                    If and_centros_cuentas_alerta <> "" Then
+                        and_centros_cuentas_alerta = and_centros_cuentas_alerta &
                         " AND cc.id_cuenta_cotizacion IN(" & cc_sql & ")"
                     Else
-                        and_centos_cuentas_alerta = and_centos_cuentas_alerta &
+                        and_centros_cuentas_alerta = and_centros_cuentas_alerta &
                         " AND cc.id_cuenta_cotizacion IN(" & cc_sql & ")"
                     End If
                 End If
@@ -253,7 +253,7 @@ Partial Public Class GenerarInforme
                                             LEFT JOIN cuentas_cotizacion AS ccc ON ccc.id_cuenta_cotizacion = cc.id_cuenta_cotizacion
                                             LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                                             LEFT JOIN empresas As empre ON empre.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
-			                                WHERE empre.id_empresa = " & _id_empresa & " AND (f.fecha >= '" & fecha_inicio & "' AND f.fecha <= '" & fecha_fin & "') " & and_centos_cuentas_alerta & " " & and_empleados_alerta & " GROUP BY f.fecha , hc.cod_empleado, h.tipo_agrupacion, hc.id_historico_contrato
+			                                WHERE empre.id_empresa = " & _id_empresa & " AND (f.fecha >= '" & fecha_inicio & "' AND f.fecha <= '" & fecha_fin & "') " & and_centros_cuentas_alerta & " " & and_empleados_alerta & " GROUP BY f.fecha , hc.cod_empleado, h.tipo_agrupacion, hc.id_historico_contrato
 		                                ) as r
                                 ) AS t
                                 LEFT JOIN alertas_picajes AS al On al.cod_alerta = t.cod_alerta

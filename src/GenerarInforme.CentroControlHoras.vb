@@ -7,7 +7,7 @@ Imports MySqlConnector
 Partial Public Class GenerarInforme
 
 
-    Public Function insertar_centro_control_horas(olibro As Excel.Workbook, lect As DataRow, centroPestaña As Boolean, ByRef filaN As Long, d As DataTable, ByRef rawdata As Object(,), colIndexR As Integer, ByRef variable As Integer, rf As Integer, newArray As Object(,), nombreAnt As String) As String
+    Public Function insertar_centro_control_horas(olibro As Excel.Workbook, lect As DataRow, centroPestaña As Boolean, ByRef filaN As Long, d As DataTable, ByRef rawdata As Object(,), colIndexR As Integer, ByRef filaBloque As Integer, filasBloque As Integer, bloque As Object(,), nombreAnt As String) As String
 
         Dim oHoja As Excel.Worksheet
         Dim nombreHoja = ""
@@ -53,23 +53,23 @@ Partial Public Class GenerarInforme
 
         End If
 
-        If newArray(0, 0) <> Nothing Then
+        If bloque(0, 0) <> Nothing Then
             Dim column As String = String.Empty
             column = ExcelColName(colIndexR)
             Dim columnRange As String = ""
             If centroPestaña Then
-                ' Per-centre sheets take data from row 5, so rf rows end at row rf + 4; rf = 10
-                ' gives A5:X14 when colIndexR maps to X.
-                columnRange = String.Format("A5:{0}{1}", column, rf + 4)
+                ' Per-centre sheets take data from row 5, so filasBloque rows end at row
+                ' filasBloque + 4; filasBloque = 10 gives A5:X14 when colIndexR maps to X.
+                columnRange = String.Format("A5:{0}{1}", column, filasBloque + 4)
             Else
-                ' The summary sheet stacks blocks: variable = 5, rf = 10 writes rows 5–14 and
-                ' leaves variable at 15 for the next block.
-                columnRange = String.Format("A" & variable & ":{0}{1}", column, rf + (variable - 1))
-                variable = variable + rf
+                ' The summary sheet stacks blocks: filaBloque = 5, filasBloque = 10 writes rows
+                ' 5–14 and leaves filaBloque at 15 for the next block.
+                columnRange = String.Format("A" & filaBloque & ":{0}{1}", column, filasBloque + (filaBloque - 1))
+                filaBloque = filaBloque + filasBloque
             End If
 
             ' The block goes to the sheet named nombreAnt, not nombreHoja.
-            olibro.Worksheets(nombreAnt).Range(columnRange).Value2 = newArray
+            olibro.Worksheets(nombreAnt).Range(columnRange).Value2 = bloque
 
             olibro.Worksheets(nombreAnt).Range("C:C").NumberFormat = "YYYY-MM-DD"
             olibro.Worksheets(nombreAnt).Range("AE:AE").NumberFormat = "YYYY-MM-DD"

@@ -72,13 +72,13 @@ Partial Public Class GenerarInforme
 
         'Si al final de cada pestaña queremos poner de salida los finiquitos
         If finiquitosPestaña And centroPestaña Then
-            Dim hojaF_es_hojaN As Microsoft.Office.Interop.Excel.Worksheet
+            Dim hojaF As Microsoft.Office.Interop.Excel.Worksheet
 
-            hojaF_es_hojaN = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
-            hojaF_es_hojaN.Name = Strings.Left("Fiq " & lect("centro_trabajo"), 30)
-            formato_hoja(olibro, hojaF_es_hojaN.Name.ToString)
-            olibro.Worksheets(hojaF_es_hojaN.Name).Range("b3").Value = lect("centro_trabajo")
-            olibro.Worksheets(hojaF_es_hojaN.Name).Range("b1").Value = "Finiquitos por centro"
+            hojaF = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
+            hojaF.Name = Strings.Left("Fiq " & lect("centro_trabajo"), 30)
+            formato_hoja(olibro, hojaF.Name.ToString)
+            olibro.Worksheets(hojaF.Name).Range("b3").Value = lect("centro_trabajo")
+            olibro.Worksheets(hojaF.Name).Range("b1").Value = "Finiquitos por centro"
 
             ' Per-centre settlements sheet: data starts at row 4, under the B3 heading.
             filaF = 4

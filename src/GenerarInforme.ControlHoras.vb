@@ -11,8 +11,8 @@ Partial Public Class GenerarInforme
     Public Function Generar_control_horas() As String
 
         Dim respuesta As String
-        Dim totales As Boolean = False
-        Dim cambioEmpresa As String = "0"
+        Dim pestaña_por_centro As Boolean = False
+        Dim clave_centro As String = "0"
 
         ' Se crea la carpeta Informes en Documentos
         Dim ruta As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Cybenor\Informes"
@@ -37,7 +37,7 @@ Partial Public Class GenerarInforme
                 loader.Show()
 
                 If opciones.Contains("F") Then
-                    totales = True
+                    pestaña_por_centro = True
                 End If
 
                 Dim centros As String = ""
@@ -153,11 +153,11 @@ Partial Public Class GenerarInforme
                 tabla.Load(rs)
 
                 Dim filasDatareader As Integer = tabla.Rows.Count()
-                Dim numero_iteraciones As Double = 0
+                Dim progreso As Double = 0
                 ' This is the progress step per row, rounded to 5 decimals. With 6 rows the step
                 ' is 16.66667, and six steps add up to 100.00002. With 0 rows the step is
                 ' infinity, but the loop is then skipped.
-                Dim alert_calc_iteraciones As Double = Math.Round((100 / filasDatareader), 5, MidpointRounding.AwayFromZero)
+                Dim incremento As Double = Math.Round((100 / filasDatareader), 5, MidpointRounding.AwayFromZero)
                 loader.loader.Text = "Generando..."
 
 
@@ -173,7 +173,7 @@ Partial Public Class GenerarInforme
                     Dim cont_filas As Integer = 0
 
                     Dim array_principal_centro(,) As Object = Nothing
-                    Dim cont_Array As Integer = 5
+                    Dim filaBloque As Integer = 5
 
                     ' The buffer holds 500001 rows of a single group and is reused from index 0
                     ' for each group. A group with more rows than that would run past its bounds.
@@ -184,14 +184,14 @@ Partial Public Class GenerarInforme
                         ' been written yet, and it can never equal a real key because real keys
                         ' are either empty or contain "#". A new sheet starts only when this key
                         ' changes, so it relies on the outer ORDER BY.
-                        If IIf(IsDBNull(data("centro_cotizacion")), "", data("centro_cotizacion") & "#" & data("centro_trabajo")) <> cambioEmpresa Then
-                            If cambioEmpresa <> "0" Then
+                        If IIf(IsDBNull(data("centro_cotizacion")), "", data("centro_cotizacion") & "#" & data("centro_trabajo")) <> clave_centro Then
+                            If clave_centro <> "0" Then
 
                                 wb.Worksheets(hoja).Select()
                                 wb.Worksheets(hoja).Range("a1").Select()
-                                ' The row counter goes back to 3 on a new sheet only when totals
-                                ' are requested. Otherwise it keeps growing across sheets.
-                                If totales Then
+                                ' The row counter goes back to 3 on a new sheet only with one sheet per
+                                ' centre. Otherwise it keeps growing across sheets.
+                                If pestaña_por_centro Then
                                     cont = 3
                                 End If
                             End If
@@ -208,16 +208,16 @@ Partial Public Class GenerarInforme
                             ' therefore holds only the previous group, and data is the first row
                             ' of the new group. On the first row cont_filas is 0, so the array has
                             ' a single empty row.
-                            hoja = insertar_centro_control_horas(wb, data, totales, cont, tabla, array_principal_centro, col, cont_Array, cont_filas, array_centro, hoja)
+                            hoja = insertar_centro_control_horas(wb, data, pestaña_por_centro, cont, tabla, array_principal_centro, col, filaBloque, cont_filas, array_centro, hoja)
                             ' ultima_hoja keeps the sheet returned by the first call. That sheet
                             ' is the one selected before saving.
-                            If cambioEmpresa = "0" Then
+                            If clave_centro = "0" Then
                                 ultima_hoja = hoja
                             End If
                             cont_filas = 0
                         End If
 
-                        cambioEmpresa = IIf(IsDBNull(data("centro_cotizacion")), "", data("centro_cotizacion") & "#" & data("centro_trabajo"))
+                        clave_centro = IIf(IsDBNull(data("centro_cotizacion")), "", data("centro_cotizacion") & "#" & data("centro_trabajo"))
                         col = 0
                         cont = cont + 1
 
@@ -229,14 +229,14 @@ Partial Public Class GenerarInforme
                             col = col + 1
                         Next
 
-                        numero_iteraciones = numero_iteraciones + alert_calc_iteraciones
+                        progreso = progreso + incremento
                         ' Rounding can push the running total just past 100, and ProgressBar.Value
                         ' must not go above its maximum.
-                        If numero_iteraciones > 100 Then
+                        If progreso > 100 Then
                             loader.loader.Value = 100
 
                         Else
-                            loader.loader.Value = numero_iteraciones
+                            loader.loader.Value = progreso
                         End If
 
 
@@ -247,7 +247,7 @@ Partial Public Class GenerarInforme
                     ' Nothing in place of a next row.
                     Dim array_ultimo_centro(cont_filas, tabla.Columns.Count - 1) As Object
                     Array.Copy(array_principal_centro, array_ultimo_centro, cont_filas * tabla.Columns.Count)
-                    hoja = insertar_centro_control_horas(wb, Nothing, totales, cont, tabla, array_principal_centro, col, cont_Array, cont_filas, array_ultimo_centro, hoja)
+                    hoja = insertar_centro_control_horas(wb, Nothing, pestaña_por_centro, cont, tabla, array_principal_centro, col, filaBloque, cont_filas, array_ultimo_centro, hoja)
 
 
                     ' This deletes the sheet named Hoja1, expected to be the blank sheet

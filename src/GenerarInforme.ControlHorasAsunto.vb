@@ -139,10 +139,10 @@ Partial Public Class GenerarInforme
                                         "                                    ) AS emp ON emp.id_empresa_padre = " & _id_empresa &
                                         " " & where &
                                         " GROUP BY hp.id_hist_picaje ) AS s ORDER BY s.asunto ASC, s.empleado ASC, s.f_picaje ASC"
-                Dim Command As MySqlConnector.MySqlDataReader = db.consulta(Query)
+                Dim lector As MySqlConnector.MySqlDataReader = db.consulta(Query)
 
                 Dim dt As DataTable = New DataTable()
-                dt.Load(Command)
+                dt.Load(lector)
                 Dim totalRows As Integer = dt.Rows.Count
 
                 Dim totalProgress = 0.0
@@ -210,10 +210,10 @@ Partial Public Class GenerarInforme
                     xlsApp.Quit()
                     ReleaseComObject(xlsApp)
                     xlsApp = Nothing
-                    Command.Close()
-                    For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
-                            tnt.Kill()
+                    lector.Close()
+                    For Each proceso In Process.GetProcessesByName("EXCEL")
+                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
+                            proceso.Kill()
                         End If
                     Next
                 Else
@@ -224,10 +224,10 @@ Partial Public Class GenerarInforme
                     xlsApp.Quit()
                     ReleaseComObject(xlsApp)
                     xlsApp = Nothing
-                    Command.Close()
-                    For Each tnt In Process.GetProcessesByName("EXCEL")
-                        If tnt.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(tnt.Id) Then
-                            tnt.Kill()
+                    lector.Close()
+                    For Each proceso In Process.GetProcessesByName("EXCEL")
+                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
+                            proceso.Kill()
                         End If
                     Next
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)

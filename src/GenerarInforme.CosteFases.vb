@@ -19,13 +19,13 @@ Partial Public Class GenerarInforme
         If Not Directory.Exists(ruta_directorio_documentos) Then 'Compruebo si existe el directorio donde guardare los informes generados
             Directory.CreateDirectory(ruta_directorio_documentos) 'Si no existe lo creo
         End If
-        Dim res = comprobarNombre(ruta_directorio_documentos, nombreFichero, "Nombre del fichero") 'Si el fichero ya existe pregunto si quiere sobreescribir
-        ' The name is asked for again while comprobarNombre returns "", so after this loop res is
+        Dim nombre = comprobarNombre(ruta_directorio_documentos, nombreFichero, "Nombre del fichero") 'Si el fichero ya existe pregunto si quiere sobreescribir
+        ' The name is asked for again while comprobarNombre returns "", so after this loop nombre is
         ' never "" and the Else branch below runs only for "-1".
-        While (res = "")
-            res = comprobarNombre(ruta_directorio_documentos, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
+        While (nombre = "")
+            nombre = comprobarNombre(ruta_directorio_documentos, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
-        If res <> "" And res <> "-1" Then
+        If nombre <> "" And nombre <> "-1" Then
             Try
                 ' Blocks style is needed for the percentages set below to be drawn; a marquee bar
                 ' ignores Value.
@@ -41,7 +41,7 @@ Partial Public Class GenerarInforme
                 Dim oLibro As Excel.Workbook
                 Dim separar_horas As String = ""
                 Dim separar_horas_select As String = ""
-                Dim ver_festivos As Boolean = False
+                Dim pestaña_por_centro As Boolean = False
                 Dim ver_internas As Boolean = False
                 ' Both fragments end with ", " so they slot in before SUM(...) and before
                 ' s.asunto_completo. With H the totals are split per price group and one more
@@ -51,7 +51,7 @@ Partial Public Class GenerarInforme
                     separar_horas_select = " s.agrupacion_precio AS tipo_hora, "
                 End If
                 ' F is not used in the query; it only affects how sheets are selected and built.
-                If opciones.Contains("F") Then ver_festivos = True
+                If opciones.Contains("F") Then pestaña_por_centro = True
                 If opciones.Contains("I") Then ver_internas = True
 
                 oLibro = oExcel.Workbooks.Add() 'Grado creación nuevo libro Excel a partir de este momento
@@ -161,40 +161,40 @@ Partial Public Class GenerarInforme
                 dt.Load(consultBD)
                 Dim nFilas As Integer = dt.Rows.Count
                 Dim fila As Long = 0
-                Dim auxCC As String = "0"
+                Dim clave_cc_ant As String = "0"
                 Dim auxNombreSheet As String = ""
                 Dim sheetPrincipal As String = ""
-                Dim increment As Double = 0
+                Dim progreso As Double = 0
                 ' With no rows this Double division yields Infinity rather than an error, and the
                 ' value is never used because of the check below.
-                Dim increment_count As Double = Math.Round((100 / nFilas), 5, MidpointRounding.AwayFromZero)
+                Dim incremento As Double = Math.Round((100 / nFilas), 5, MidpointRounding.AwayFromZero)
                 loader.loader.Text = "Generando..."
                 If nFilas > 0 Then
                     For Each lect As DataRow In dt.Rows 'Recorro los registros obtenidos en la BBDD
-                        Dim aux_cc As String = ""
+                        Dim clave_cc As String = ""
                         ' The key is "account#centre", just the centre when the account is NULL,
                         ' and "" when both are NULL.
                         If Not IsDBNull(lect("centro_trabajo")) Then 'Si el centro de trabajo está informado
-                            aux_cc = lect("centro_trabajo")
+                            clave_cc = lect("centro_trabajo")
                         End If
                         If Not IsDBNull(lect("cuenta_cotizacion")) Then 'Si la CC está informada
-                            aux_cc = lect("cuenta_cotizacion") & "#" & aux_cc
+                            clave_cc = lect("cuenta_cotizacion") & "#" & clave_cc
                         End If
                         ' The sort by account and then centre keeps rows with the same key
                         ' together, and a new sheet is opened whenever the key differs from the
                         ' previous row's. The "0" start value cannot match a real key, because
                         ' both parts are concatenated with a space and a NULL part leaves "", so
                         ' the first row always opens a sheet.
-                        If aux_cc <> auxCC Then
-                            If ver_festivos Then 'Si no es la primera inserccion y poseo inserción de festivos selecciono la hoja anterior
-                                If auxCC <> "0" Then
+                        If clave_cc <> clave_cc_ant Then
+                            If pestaña_por_centro Then 'Si no es la primera inserccion y hay una pestaña por centro selecciono la hoja anterior
+                                If clave_cc_ant <> "0" Then
                                     oLibro.Worksheets(auxNombreSheet).select()
                                     oLibro.Worksheets(auxNombreSheet).Range("a1").Select()
                                 End If
                             End If
 
-                            auxNombreSheet = insertar_centro_costes(oLibro, dt, aux_cc, fila, ver_festivos) 'Creo nueva hoja si se lo especifico (estrucutra de la hoja)
-                            If auxCC = "0" Then
+                            auxNombreSheet = insertar_centro_costes(oLibro, dt, clave_cc, fila, pestaña_por_centro) 'Creo nueva hoja si se lo especifico (estrucutra de la hoja)
+                            If clave_cc_ant = "0" Then
                                 ' The first sheet created is the one selected when the file is
                                 ' opened.
                                 sheetPrincipal = auxNombreSheet
@@ -204,14 +204,14 @@ Partial Public Class GenerarInforme
                         insertar_asuntoCentro(oLibro, lect, fila, auxNombreSheet) 'Relleno los campos de asunto y horas
 
                         fila = fila + 1
-                        auxCC = aux_cc
-                        increment += increment_count
+                        clave_cc_ant = clave_cc
+                        progreso += incremento
                         ' Rounding each share can overshoot, for example 6 rows give 16.66667
                         ' each, summing to 100.00002, so the bar is capped at 100.
-                        If increment > 100 Then
+                        If progreso > 100 Then
                             DirectCast(loader.loader, ProgressBar).Value = 100
                         Else
-                            DirectCast(loader.loader, ProgressBar).Value = CInt(increment)
+                            DirectCast(loader.loader, ProgressBar).Value = CInt(progreso)
                         End If
                         loader.loader.Text = DirectCast(loader.loader, ProgressBar).Value & "%"
                     Next
@@ -221,10 +221,10 @@ Partial Public Class GenerarInforme
                     oLibro.Worksheets("Hoja1").Delete()
                     oLibro.Worksheets(sheetPrincipal).select()
                     oLibro.Worksheets(sheetPrincipal).Range("a1").Select()
-                    oLibro.SaveAs(ruta_directorio_documentos & "\" & res & ".xlsx")
+                    oLibro.SaveAs(ruta_directorio_documentos & "\" & nombre & ".xlsx")
                     abrirCarpeta(ruta_directorio_documentos)
 
-                    tool.log(_auth_id, "", "Info", "El informe " & res & " se ha generado correctamente", "", True)
+                    tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
                     ' Alerts are off so Close does not ask to save the workbook.
                     oExcel.DisplayAlerts = False
                     oLibro.Close()
@@ -274,7 +274,7 @@ Partial Public Class GenerarInforme
             End Try
         Else
             Dim mensaje As String = ""
-            If res = "-1" Then
+            If nombre = "-1" Then
                 mensaje = ""
             Else
                 mensaje = "No se ha generado el informe nombre incorrecto"

@@ -134,8 +134,8 @@ Partial Public Class GenerarInforme
                     Dim row As Integer = 3
                     Dim row_informe As Integer = 0
 
-                    Dim exampleData(,) As Object = Nothing
-                    ReDim Preserve exampleData(total - 1, table.Columns.Count - 1)
+                    Dim datos(,) As Object = Nothing
+                    ReDim Preserve datos(total - 1, table.Columns.Count - 1)
 
                     For Each dc As DataColumn In table.Columns
                         col = col + 1
@@ -148,7 +148,7 @@ Partial Public Class GenerarInforme
                         col = 0
 
                         For Each dc As Data.DataColumn In table.Columns
-                            exampleData(row_informe, col) = dr(dc.ColumnName)
+                            datos(row_informe, col) = dr(dc.ColumnName)
                             col = col + 1
                         Next
 
@@ -164,13 +164,13 @@ Partial Public Class GenerarInforme
                         row_informe += 1
                     Next
 
-                    Dim rango As String = String.Empty
-                    rango = ExcelColName(col)
+                    Dim letraColumna As String = String.Empty
+                    letraColumna = ExcelColName(col)
 
-                    Dim range = String.Format("A5:{0}{1}", rango, row_informe + 4)
+                    Dim range = String.Format("A5:{0}{1}", letraColumna, row_informe + 4)
 
                     With libro.Worksheets().Item("Hoja1").Range(range, Type.Missing)
-                        .Value2 = exampleData
+                        .Value2 = datos
                     End With
 
                     libro.Worksheets().Item("Hoja1").Range("C:C", Type.Missing).NumberFormat = "YYYY-MM-DD"

@@ -11,9 +11,9 @@ Partial Public Class GenerarInforme
     Private tool As Tools
     Private _auth_id As String
     Private _id_empresa As String
-    Public Sub insertar_total(ByVal oLibro As Microsoft.Office.Interop.Excel.Workbook, ByVal totalFilas As Integer, ByVal fila As Long, ByVal cIni As Long, ByVal FIni As Long, ByVal nombreHoja As String)
+    Public Sub insertar_total(ByVal oLibro As Microsoft.Office.Interop.Excel.Workbook, ByVal totalColumnas As Integer, ByVal fila As Long, ByVal cIni As Long, ByVal FIni As Long, ByVal nombreHoja As String)
         ' Columna empresa (dejamos blanco
-        For c As Integer = cIni To totalFilas - 1
+        For c As Integer = cIni To totalColumnas - 1
             If c = cIni Then
                 oLibro.Worksheets(nombreHoja).Cells(fila, c).Value = "Total"
             Else
@@ -28,11 +28,11 @@ Partial Public Class GenerarInforme
     Public Function Generar_fichaDias() As String
         Dim res As String = ""
         Dim nombreInforme As String = ""
-        Dim rutaDesktop As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Cybenor\Informes"
-        If Not IO.Directory.Exists(rutaDesktop) Then IO.Directory.CreateDirectory(rutaDesktop)
-        Dim nombreAux As String = Me.comprobarNombre(rutaDesktop, nombreFichero, "Nombre del fichero")
+        Dim carpeta As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Cybenor\Informes"
+        If Not IO.Directory.Exists(carpeta) Then IO.Directory.CreateDirectory(carpeta)
+        Dim nombreAux As String = Me.comprobarNombre(carpeta, nombreFichero, "Nombre del fichero")
         While nombreAux = ""
-            nombreAux = Me.comprobarNombre(rutaDesktop, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
+            nombreAux = Me.comprobarNombre(carpeta, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
         If nombreAux <> "" And nombreAux <> "-1" Then
             Try
@@ -137,7 +137,7 @@ Partial Public Class GenerarInforme
                 dt.Load(dr)
                 Dim total As Integer = dt.Rows.Count
                 Dim fila As Long = 2
-                Dim colGrupo As Long = 0
+                Dim filaGrupo As Long = 0
 
                 Dim empleado As String = "0"
                 Dim porcentaje As Double = 0.0
@@ -150,13 +150,13 @@ Partial Public Class GenerarInforme
                             ' si el empleado cambia insertamos una fila de totales
                             If row("Empleado") <> empleado Then
                                 If empleado <> "0" Then
-                                    Me.insertar_total(oLibro, dt.Columns.Count, fila + 1, 2, colGrupo, "Hoja1")
+                                    Me.insertar_total(oLibro, dt.Columns.Count, fila + 1, 2, filaGrupo, "Hoja1")
                                     fila = fila + 3
                                 End If
 
                                 Me.insertar_Emp(oLibro, dt, row("Empleado"), fila)
                                 fila = fila + 4
-                                colGrupo = fila
+                                filaGrupo = fila
                             End If
 
 
@@ -173,17 +173,17 @@ Partial Public Class GenerarInforme
 
                             loader.loader.Text = loader.loader.Value & "%"
                         Next
-                        Me.insertar_total(oLibro, dt.Columns.Count, fila + 1, 2, colGrupo, "Hoja1")
+                        Me.insertar_total(oLibro, dt.Columns.Count, fila + 1, 2, filaGrupo, "Hoja1")
                     Else
-                        Me.insertarTodo(oLibro, dt, fila, colGrupo)
-                        Me.insertar_total(oLibro, dt.Columns.Count + 1, fila + 1, 3, colGrupo, "Hoja1")
+                        Me.insertarTodo(oLibro, dt, fila, filaGrupo)
+                        Me.insertar_total(oLibro, dt.Columns.Count + 1, fila + 1, 3, filaGrupo, "Hoja1")
                     End If
 
                     oLibro.Worksheets("Hoja1").select()
                     oLibro.Worksheets("Hoja1").Range("a1").Select()
-                    oLibro.SaveAs(rutaDesktop & "\" & nombreAux & ".xlsx")
+                    oLibro.SaveAs(carpeta & "\" & nombreAux & ".xlsx")
 
-                    abrirCarpeta(rutaDesktop)
+                    abrirCarpeta(carpeta)
                     tool.log(_auth_id, "", "Info", "El informe " & nombreAux & " se ha generado correctamente", "", True)
 
                     oExcel.DisplayAlerts = False

@@ -87,21 +87,21 @@ Partial Public Class GenerarInforme
                 Dim dt As New DataTable
                 dt.Load(lector)
 
-                Dim reigistros As Integer = dt.Rows.Count
+                Dim registros As Integer = dt.Rows.Count
                 Dim row As Long = 3
                 Dim rowTotales As Long = 0
-                Dim idEmpleado As String = "0"
+                Dim empleadoAnt As String = "0"
                 Dim progress As Double = 0
                 ' Each row's share of the progress bar, e.g. 8 rows gives 12.5. Rounding to 5
                 ' decimals can make the sum pass 100, hence the clamp below.
-                Dim per As Double = Math.Round(100 / reigistros, 5, MidpointRounding.AwayFromZero)
+                Dim per As Double = Math.Round(100 / registros, 5, MidpointRounding.AwayFromZero)
                 loader.loader.Text = "Generando..."
-                If reigistros > 0 Then
+                If registros > 0 Then
                     For Each reg As DataRow In dt.Rows
                         ' A new block starts whenever the employee name changes. Grouping relies
                         ' on the ORDER BY, and "0" marks that no block has started yet.
-                        If reg.Item("Empleado") <> idEmpleado Then
-                            If idEmpleado <> "0" Then
+                        If reg.Item("Empleado") <> empleadoAnt Then
+                            If empleadoAnt <> "0" Then
                                 ' Leaves two empty rows between employee blocks.
                                 row += 2
                             End If
@@ -135,7 +135,7 @@ Partial Public Class GenerarInforme
 
                         row += 1
 
-                        idEmpleado = reg.Item("Empleado")
+                        empleadoAnt = reg.Item("Empleado")
                         progress += per
                         If progress > 100 Then
                             loader.loader.Value = 100

@@ -146,11 +146,11 @@ Partial Public Class GenerarInforme
                 resultados.Load(reader)
 
                 Dim nRows As Integer = resultados.Rows.Count
-                Dim num As Double = 0.0
+                Dim progreso As Double = 0.0
                 ' With 6 rows the step is 16.66667, and six steps reach 100.00002, which the clamp
                 ' in the loop brings back to 100. With zero rows the division gives Infinity, but
                 ' the step is only used inside the row loop.
-                Dim increer As Double = Math.Round(100 / nRows, 5, MidpointRounding.AwayFromZero)
+                Dim incremento As Double = Math.Round(100 / nRows, 5, MidpointRounding.AwayFromZero)
 
                 loader.loader.Text = "Generando..."
 
@@ -158,10 +158,10 @@ Partial Public Class GenerarInforme
                     Dim nCols As Integer = 0
                     Dim ini As Integer = 3
                     Dim rec As Integer = 0
-                    Dim columnas As Object(,) = Nothing
+                    Dim valores As Object(,) = Nothing
                     ' The array is sized rows by columns, zero-based, so it matches the target
                     ' range exactly.
-                    ReDim Preserve columnas(nRows - 1, resultados.Columns.Count - 1)
+                    ReDim Preserve valores(nRows - 1, resultados.Columns.Count - 1)
 
                     For Each col In resultados.Columns
                         nCols = nCols + 1
@@ -174,14 +174,14 @@ Partial Public Class GenerarInforme
                         nCols = 0
 
                         For Each col In resultados.Columns
-                            columnas(rec, nCols) = fila(col.ColumnName)
+                            valores(rec, nCols) = fila(col.ColumnName)
                             nCols = nCols + 1
                         Next
-                        num = num + increer
-                        If num > 100 Then
+                        progreso = progreso + incremento
+                        If progreso > 100 Then
                             CType(loader.loader, ProgressBar).Value = 100
                         Else
-                            CType(loader.loader, ProgressBar).Value = num
+                            CType(loader.loader, ProgressBar).Value = progreso
                         End If
                         loader.loader.Text = CType(loader.loader, ProgressBar).Value & "%"
                         rec = rec + 1
@@ -197,7 +197,7 @@ Partial Public Class GenerarInforme
 
                     ' The whole block is written in one assignment from the array instead of cell
                     ' by cell.
-                    obook.Worksheets("Hoja1").Range(rango).Value2 = columnas
+                    obook.Worksheets("Hoja1").Range(rango).Value2 = valores
                     obook.Worksheets("Hoja1").Range("B:B").NumberFormat = "YYYY-MM-DD"
                     obook.Worksheets("Hoja1").Range("G:G").NumberFormat = "YYYY-MM-DD"
                     obook.Worksheets("Hoja1").Range("I:I").NumberFormat = "YYYY-MM-DD"

@@ -149,22 +149,22 @@ Partial Public Class GenerarInforme
     End Function
 
     ''' <summary>
-    ''' Writes the sheet title block and the column header row for one contract, and returns the
+    ''' Writes the sheet title block and the column header row for one centre, and returns the
     ''' sheet name. On return, fila is the first row for employee data.
     ''' </summary>
-    Public Function insertar_centro_operariosCentro(oLibro As Microsoft.Office.Interop.Excel.Workbook, lect As DataTable, fases As String, cc As String, centrosPestaña As Boolean, ByRef fila As Long) As String
+    Public Function insertar_centro_operariosCentro(oLibro As Microsoft.Office.Interop.Excel.Workbook, lect As DataTable, fases As String, centro As String, centrosPestaña As Boolean, ByRef fila As Long) As String
         Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim columna As Integer
         Dim nombreHoja As String
 
         If centrosPestaña Then
-            'Pestañas por contratos
-            nombreHoja = Microsoft.VisualBasic.Left(IIf(cc.Equals(""), "Sin contrato", cc), 30)
-            ' The new sheet is added after the current last sheet, so contract sheets keep the
+            'Pestañas por centros
+            nombreHoja = Microsoft.VisualBasic.Left(IIf(centro.Equals(""), "Sin contrato", centro), 30)
+            ' The new sheet is added after the current last sheet, so centre sheets keep the
             ' order in which this method is called.
             oSheet = oLibro.Worksheets.Add(System.Reflection.Missing.Value, oLibro.Worksheets.Item(oLibro.Worksheets.Count), System.Reflection.Missing.Value, System.Reflection.Missing.Value)
             ' The name is cut to 30 characters because Excel rejects sheet names longer than 31.
-            ' Two contracts with the same first 30 characters would clash here.
+            ' Two centres with the same first 30 characters would clash here.
             oSheet.Name = nombreHoja
 
             'Creamos la cabecera
@@ -193,15 +193,15 @@ Partial Public Class GenerarInforme
         Else
             'Pestañas generales
             nombreHoja = Microsoft.VisualBasic.Left("Horas operarios por centro", 30)
-            ' The shared sheet is reused for every later contract. The incoming fila is where this
-            ' contract's block starts.
+            ' The shared sheet is reused for every later centre. The incoming fila is where this
+            ' centre's block starts.
             If BuscarHoja(oLibro, nombreHoja) Then
                 oSheet = oLibro.Worksheets(nombreHoja)
-                ' The contract title goes three rows below fila and the headers five rows below.
+                ' The centre title goes three rows below fila and the headers five rows below.
                 ' For example, fila 20 puts the title in row 23, the headers in row 25 and the
                 ' first employee in row 26.
                 oLibro.Worksheets(oSheet.Name).Range("a" & fila + 3 & ":d" & fila + 3).Merge()
-                oLibro.Worksheets(oSheet.Name).Range("a" & fila + 3).Value = IIf(cc.Equals(""), "Sin contrato", cc)
+                oLibro.Worksheets(oSheet.Name).Range("a" & fila + 3).Value = IIf(centro.Equals(""), "Sin contrato", centro)
                 oLibro.Worksheets(oSheet.Name).Range("a" & fila + 3).font.bold = True
                 oLibro.Worksheets(oSheet.Name).Range("a" & fila + 3).font.size = 13
 
@@ -227,7 +227,7 @@ Partial Public Class GenerarInforme
                 oLibro.Worksheets(oSheet.Name).Range("a3").font.size = 12
 
                 oLibro.Worksheets(oSheet.Name).Range("a4:d4").Merge()
-                oLibro.Worksheets(oSheet.Name).Range("a4").Value = IIf(cc.Equals(""), "Sin contrato", cc)
+                oLibro.Worksheets(oSheet.Name).Range("a4").Value = IIf(centro.Equals(""), "Sin contrato", centro)
                 oLibro.Worksheets(oSheet.Name).Range("a4").font.bold = True
                 oLibro.Worksheets(oSheet.Name).Range("a4").font.size = 13
 
