@@ -293,15 +293,12 @@ Partial Public Class GenerarInforme
                         Else
                             loader.loader.Value = posicion
                         End If
-                        loader.loader.Text = CStr(loader.loader.Value) & "%"
+                        loader.loader.Text = loader.loader.Value & "%"
                         count += 1
                     Next
 
-                    Dim ExcelLastColumnName As String = String.Empty
-                    Dim ExcelRangeToCopy As String = String.Empty
-
-                    ExcelLastColumnName = ExcelColName(colIndex)
-                    ExcelRangeToCopy = String.Format("A5:{0}{1}", ExcelLastColumnName, count + 4)
+                    Dim ExcelLastColumnName As String = ExcelColName(colIndex)
+                    Dim ExcelRangeToCopy As String = String.Format("A5:{0}{1}", ExcelLastColumnName, count + 4)
                     libros_trabajo.Worksheets("Hoja1").Range(ExcelRangeToCopy, Type.Missing).Value2 = values
                     libros_trabajo.Worksheets("Hoja1").Range("C:C", Type.Missing).NumberFormat = "YYYY-MM-DD"
                     libros_trabajo.Worksheets("Hoja1").Range("AH:AH", Type.Missing).NumberFormat = "YYYY-MM-DD"

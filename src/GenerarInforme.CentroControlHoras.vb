@@ -28,7 +28,7 @@ Partial Public Class GenerarInforme
 
                 ' formato_hoja gets the sheet's generated name, so it must run before the rename
                 ' below.
-                formato_hoja(olibro, oHoja.Name.ToString)
+                formato_hoja(olibro, oHoja.Name)
                 oHoja.Name = nombreHoja
 
                 oHoja.Select()
@@ -54,8 +54,7 @@ Partial Public Class GenerarInforme
         End If
 
         If bloque(0, 0) <> Nothing Then
-            Dim column As String = String.Empty
-            column = ExcelColName(colIndexR)
+            Dim column As String = ExcelColName(colIndexR)
             Dim columnRange As String = ""
             If centroPestaña Then
                 ' Per-centre sheets take data from row 5, so filasBloque rows end at row

@@ -19,7 +19,7 @@ Partial Public Class GenerarInforme
         If centroPestaña Then
             ' Adding after the last sheet keeps sheets in centre order.
             hojaN = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
-            formato_hoja(olibro, hojaN.Name.ToString)
+            formato_hoja(olibro, hojaN.Name)
             If soloFiniquitos Then
                 ' Excel caps sheet names at 31 characters, so the name is cut to 30.
                 hojaN.Name = Strings.Left("Fiq " & lect("centro_trabajo"), 30)
@@ -53,7 +53,7 @@ Partial Public Class GenerarInforme
             Else
                 hojaN = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
 
-                formato_hoja(olibro, hojaN.Name.ToString)
+                formato_hoja(olibro, hojaN.Name)
 
                 If soloFiniquitos Then
                     'Primera pestaña de finiquitos
@@ -76,7 +76,7 @@ Partial Public Class GenerarInforme
 
             hojaF = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
             hojaF.Name = Strings.Left("Fiq " & lect("centro_trabajo"), 30)
-            formato_hoja(olibro, hojaF.Name.ToString)
+            formato_hoja(olibro, hojaF.Name)
             olibro.Worksheets(hojaF.Name).Range("b3").Value = lect("centro_trabajo")
             olibro.Worksheets(hojaF.Name).Range("b1").Value = "Finiquitos por centro"
 
@@ -99,7 +99,7 @@ Partial Public Class GenerarInforme
                 hojaF = olibro.Worksheets.Add(Type.Missing, olibro.Worksheets(olibro.Worksheets.Count), Type.Missing, Type.Missing)
                 hojaF.Name = "Finiquitos"
 
-                formato_hoja(olibro, hojaF.Name.ToString)
+                formato_hoja(olibro, hojaF.Name)
                 olibro.Worksheets(hojaF.Name).Range("b3").Value = lect("centro_trabajo")
                 olibro.Worksheets(hojaF.Name).Range("b1").Value = "Finiquitos por centro"
 

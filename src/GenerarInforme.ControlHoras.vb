@@ -274,8 +274,7 @@ Partial Public Class GenerarInforme
                     ' Any Excel process without a window title that started during the report is
                     ' ended, which catches the hidden instance started here. Excel windows that
                     ' show a title, and those running before the report, are left running.
-                    Dim excelProcess() As Process = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                    For Each p As Process In excelProcess
+                    For Each p As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
                         If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
@@ -291,8 +290,7 @@ Partial Public Class GenerarInforme
                     rs.Close()
 
 
-                    Dim excelProcess() As Process = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                    For Each p As Process In excelProcess
+                    For Each p As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
                         If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If

@@ -183,9 +183,7 @@ Partial Public Class GenerarInforme
                         currentReg = currentReg + 1
                     Next
 
-                    Dim letter As String = String.Empty
-
-                    letter = ExcelColName(totalCols)
+                    Dim letter As String = ExcelColName(totalCols)
                     Dim range As String = String.Format("A5:{0}{1}", letter, currentReg + 4)
 
                     xlsWorkBook.Worksheets("Hoja1").Range(range).Value2 = datos

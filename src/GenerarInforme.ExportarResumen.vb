@@ -164,8 +164,7 @@ Partial Public Class GenerarInforme
                         row_informe += 1
                     Next
 
-                    Dim letraColumna As String = String.Empty
-                    letraColumna = ExcelColName(col)
+                    Dim letraColumna As String = ExcelColName(col)
 
                     Dim range = String.Format("A5:{0}{1}", letraColumna, row_informe + 4)
 

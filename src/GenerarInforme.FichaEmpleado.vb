@@ -159,8 +159,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(APP)
                     APP = Nothing
                     lector.Close()
-                    Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                    For Each P As Process In ProcessCollection
+                    For Each P As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
                         If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
                             P.Kill()
                         End If
@@ -175,8 +174,7 @@ Partial Public Class GenerarInforme
                     APP = Nothing
                     lector.Close()
 
-                    Dim ProcessCollection() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                    For Each P As Process In ProcessCollection
+                    For Each P As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
                         If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
                             P.Kill()
                         End If

@@ -187,8 +187,7 @@ Partial Public Class GenerarInforme
                         rec = rec + 1
                     Next
 
-                    Dim excelCol As String = String.Empty
-                    excelCol = ExcelColName(nCols)
+                    Dim excelCol As String = ExcelColName(nCols)
 
                     ' After the loops nCols equals the column count and rec the row count. With 26
                     ' columns and 10 rows the range ends in row 14 at the column ExcelColName
@@ -222,8 +221,7 @@ Partial Public Class GenerarInforme
 
                     ' Every Excel process without a main window title that started during this
                     ' method is ended; those running before it are left.
-                    Dim exc As Process() = Process.GetProcessesByName("EXCEL")
-                    For Each p In exc
+                    For Each p In Process.GetProcessesByName("EXCEL")
                         If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
@@ -241,8 +239,7 @@ Partial Public Class GenerarInforme
 
                     reader.Close()
 
-                    Dim exc As Process() = Process.GetProcessesByName("EXCEL")
-                    For Each p In exc
+                    For Each p In Process.GetProcessesByName("EXCEL")
                         If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If

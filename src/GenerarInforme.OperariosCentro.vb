@@ -261,11 +261,8 @@ Partial Public Class GenerarInforme
     ''' fila is taken by value, so the caller must advance it for each employee.
     ''' </summary>
     Public Sub insertar_empleado_operariosCentro(oLibro As Microsoft.Office.Interop.Excel.Workbook, lect As DataRow, ByVal fila As Long, ByVal nombreHoja As String)
-        Dim limite As Integer
-
-        limite = lect.ItemArray.Length() - 1
         ' Item 0 is skipped to match the header layout: item j goes to sheet column j.
-        For j As Integer = 1 To limite
+        For j As Integer = 1 To lect.ItemArray.Length - 1
             oLibro.Worksheets(nombreHoja).Cells(fila, j).Value = lect.ItemArray(j)
             ' Only the first column is refitted per row, since the other columns were fitted to
             ' their headers.
