@@ -5,7 +5,6 @@ Imports MySqlConnector
 
 Partial Public Class GenerarInforme
     Public Function Generar_observaciones() As String
-        'APARTADO 1
         Dim path As String
         path = ""
 
@@ -26,7 +25,6 @@ Partial Public Class GenerarInforme
             fichero = comprobarNombre(carpetaInformes, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
 
-        'APARTADO D
         If (fichero <> "" And fichero <> "-1") Then
             Try
                 CType(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
