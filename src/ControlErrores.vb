@@ -70,16 +70,8 @@ Public Class ControlErrores
                 If tipoExcepcion = "MySqlException" Then
 
                     If Not accion = Nothing Then
-                        ' Under the same lock as the replay timer, which copies and clears the queue.
-                        SyncLock ControlDeHoras.Tools.arrayErrores
-                            If ControlDeHoras.Tools.arrayErrores.ContainsKey(accion) Then
-                                ' Each accion keeps its own list of data payloads.
-                                ControlDeHoras.Tools.arrayErrores(accion).Add(data)
-                            Else
-                                ControlDeHoras.Tools.arrayErrores.Add(accion, New ArrayList())
-                                ControlDeHoras.Tools.arrayErrores(accion).Add(data)
-                            End If
-                        End SyncLock
+                        ' Each accion keeps its own list of data payloads.
+                        ControlDeHoras.Tools.encolar(accion, data)
                         ControlDeHoras.Tools.totalCola = Me.tool.getTotalCola + 1
                     End If
 

@@ -161,6 +161,17 @@ Public Class Tools
         Return total
     End Function
 
+    ''' <summary>
+    ''' Adds valor to the queue list under clave, under the lock that the replay takes to copy and
+    ''' clear the queue.
+    ''' </summary>
+    Public Shared Sub encolar(clave As String, valor As Object)
+        SyncLock arrayErrores
+            If Not arrayErrores.ContainsKey(clave) Then arrayErrores.Add(clave, New ArrayList())
+            arrayErrores(clave).Add(valor)
+        End SyncLock
+    End Sub
+
     Public Function getTotalCola() As Integer
         Return totalCola
     End Function
@@ -373,14 +384,7 @@ Public Class Tools
                         MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                     End Try
                 Else
-                    SyncLock arrayErrores
-                        If arrayErrores.ContainsKey("logs") Then
-                            arrayErrores("logs").Add(consultaLog)
-                        Else
-                            arrayErrores.Add("logs", New ArrayList())
-                            arrayErrores("logs").Add(consultaLog)
-                        End If
-                    End SyncLock
+                    encolar("logs", consultaLog)
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                 End If
 
@@ -407,28 +411,14 @@ Public Class Tools
                         MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                     End Try
                 Else
-                    SyncLock arrayErrores
-                        If arrayErrores.ContainsKey("logs") Then
-                            arrayErrores("logs").Add(consultaLog)
-                        Else
-                            arrayErrores.Add("logs", New ArrayList())
-                            arrayErrores("logs").Add(consultaLog)
-                        End If
-                    End SyncLock
+                    encolar("logs", consultaLog)
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, MsgBoxStyle.Critical)
                 End If
 
                 conexion.Close()
             End Try
         Else
-            SyncLock arrayErrores
-                If arrayErrores.ContainsKey("logs") Then
-                    arrayErrores("logs").Add(consultaLog)
-                Else
-                    arrayErrores.Add("logs", New ArrayList())
-                    arrayErrores("logs").Add(consultaLog)
-                End If
-            End SyncLock
+            encolar("logs", consultaLog)
         End If
 
     End Sub
