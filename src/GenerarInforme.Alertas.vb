@@ -320,11 +320,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(excell)
                     excell = Nothing
                     objeto_reader_partes.Close()
-                    For Each ProcessKill As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
-                            ProcessKill.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     excell.DisplayAlerts = False
                     libros_trabajo.Close()
@@ -334,11 +330,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(excell)
                     excell = Nothing
                     objeto_reader_partes.Close()
-                    For Each ProcessKill As Process In Process.GetProcessesByName("EXCEL")
-                        If ProcessKill.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(ProcessKill.Id) Then
-                            ProcessKill.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
 

@@ -170,4 +170,15 @@ Partial Public Class GenerarInforme
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Ends every Excel process without a window title that is not in excelPrevios, the ids taken
+    ''' before the report started Excel: that ends the hidden instance the report started and leaves
+    ''' Excel windows and instances that were already running.
+    ''' </summary>
+    Private Sub cerrarExcelOcultos(excelPrevios As List(Of Integer))
+        For Each proceso As Process In Process.GetProcessesByName("EXCEL")
+            If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
+        Next
+    End Sub
+
 End Class

@@ -274,11 +274,7 @@ Partial Public Class GenerarInforme
                     ' Any Excel process without a window title that started during the report is
                     ' ended, which catches the hidden instance started here. Excel windows that
                     ' show a title, and those running before the report, are left running.
-                    For Each p As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
-                            p.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     app.DisplayAlerts = False
                     wb.Close()
@@ -290,11 +286,7 @@ Partial Public Class GenerarInforme
                     rs.Close()
 
 
-                    For Each p As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If p.MainWindowTitle.Trim = String.Empty AndAlso Not excelPrevios.Contains(p.Id) Then
-                            p.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
                 loader.loader.Text = "Completado."

@@ -209,11 +209,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(xlsApp)
                     xlsApp = Nothing
                     lector.Close()
-                    For Each proceso In Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
-                            proceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     xlsApp.DisplayAlerts = False
                     xlsWorkBook.Close()
@@ -223,11 +219,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(xlsApp)
                     xlsApp = Nothing
                     lector.Close()
-                    For Each proceso In Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
-                            proceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
 

@@ -236,12 +236,7 @@ Partial Public Class GenerarInforme
 
                     consultBD.Close()
 
-                    Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
-                    For Each oproceso As Process In procesos
-                        If oproceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(oproceso.Id) Then
-                            oproceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     ' The workbook was never saved, so with alerts off it is discarded without a
                     ' prompt.
@@ -253,12 +248,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(oExcel)
                     oExcel = Nothing
                     consultBD.Close()
-                    Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
-                    For Each oproceso As Process In procesos
-                        If oproceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(oproceso.Id) Then
-                            oproceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
                 loader.loader.Text = "Completado."

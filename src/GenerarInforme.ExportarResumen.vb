@@ -198,11 +198,7 @@ Partial Public Class GenerarInforme
 
                     Reader.Close()
 
-                    For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
-                            Proceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
 
                     appxls.DisplayAlerts = False
@@ -217,11 +213,7 @@ Partial Public Class GenerarInforme
 
                     Reader.Close()
 
-                    For Each Proceso In Process.GetProcessesByName("EXCEL")
-                        If Proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Proceso.Id) Then
-                            Proceso.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
 
                     MsgBox("No hay datos que mostrar", vbInformation)
                 End If

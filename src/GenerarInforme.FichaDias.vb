@@ -195,11 +195,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(oExcel)
                     oExcel = Nothing
                     dr.Close()
-                    Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
-
-                    For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
 
                 Else
                     oExcel.DisplayAlerts = False
@@ -211,11 +207,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(oExcel)
                     oExcel = Nothing
                     dr.Close()
-                    Dim procesos() As Process = Process.GetProcessesByName("EXCEL")
-
-                    For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
                 loader.loader.Text = "Completado."

@@ -159,11 +159,7 @@ Partial Public Class GenerarInforme
                     ReleaseComObject(APP)
                     APP = Nothing
                     lector.Close()
-                    For Each P As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
-                            P.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     APP.DisplayAlerts = False
                     oLibro.Close()
@@ -174,11 +170,7 @@ Partial Public Class GenerarInforme
                     APP = Nothing
                     lector.Close()
 
-                    For Each P As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If P.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(P.Id) Then
-                            P.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
                 loader.loader.Text = "Completado."

@@ -219,11 +219,7 @@ Partial Public Class GenerarInforme
 
                     ' Every Excel process without a main window title that started during this
                     ' method is ended; those running before it are left.
-                    For Each p In Process.GetProcessesByName("EXCEL")
-                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
-                            p.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                 Else
                     ' Alerts are turned off here too, because this workbook was never saved and
                     ' closing would otherwise ask about it.
@@ -237,11 +233,7 @@ Partial Public Class GenerarInforme
 
                     reader.Close()
 
-                    For Each p In Process.GetProcessesByName("EXCEL")
-                        If p.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(p.Id) Then
-                            p.Kill()
-                        End If
-                    Next
+                    cerrarExcelOcultos(excelPrevios)
                     MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
                 End If
 

@@ -689,12 +689,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
 
                         ' CERRAMOS PROCESOS DE APLICACIÓN
 
-                        Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
-                        For Each proceso As Process In procesos
-                            If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
-                                proceso.Kill()
-                            End If
-                        Next
+                        cerrarExcelOcultos(excelPrevios)
 
                     Else
                         apl_xls.DisplayAlerts = False
@@ -707,12 +702,7 @@ ORDER BY " & order_by_aux.Replace("w.", "z.") & ";"
                         ReleaseComObject(apl_xls)
                         apl_xls = Nothing
 
-                        Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
-                        For Each proceso As Process In procesos
-                            If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
-                                proceso.Kill()
-                            End If
-                        Next
+                        cerrarExcelOcultos(excelPrevios)
                         MsgBox("No hay datos que mostrar", MsgBoxStyle.Information)
 
                     End If
