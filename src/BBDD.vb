@@ -17,6 +17,7 @@ Public Class BBDD
                                            "password=" & My.Settings.PasswordBD & ";" &
                                            "database=intranet;" &
                                            "SslMode=Required;" &
+                                           "Pooling=false;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"
             db = "intranet"
@@ -27,6 +28,7 @@ Public Class BBDD
                                            "password=" & My.Settings.PasswordBD & ";" &
                                            "database=Preproduccion;" &
                                            "SslMode=Required;" &
+                                           "Pooling=false;" &
                                            "Allow User Variables=True;" &
                                            "UseCompression=True;"
             db = "Preproduccion"

@@ -160,9 +160,9 @@ Partial Public Class NuevoParte_form
                 If ano.Text <> "" And mes.Text <> "" And dia.Text <> "" Then
                     Dim connectionString As String
                     If Entorno_form.entorno = Global.ControlDeHoras.Entorno.Produccion Then
-                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=intranet;SslMode=Required;Pooling=false"
                     Else
-                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required"
+                        connectionString = "server=" & My.Settings.ServidorBD & ";port=" & My.Settings.PuertoBD & ";user id=" & My.Settings.UsuarioBD & ";password=" & My.Settings.PasswordBD & ";database=Preproduccion;SslMode=Required;Pooling=false"
                     End If
 
                     Dim dbConnection As New MySqlConnection(connectionString)

@@ -219,39 +219,46 @@ Public Class NuevoParteTests
     Public Sub PicajeEnColaSinConexionSeGuardaAlVolverLaConexion()
         Dim ajustes = Global.ControlDeHoras.My.MySettings.Default
         Dim puerto = ajustes("PuertoBD"), servidor = ajustes("PingServidor")
-        Using d As New Dialogos
-            Dim form = Abrir()
-            Rellenar(form, New Date(2026, 3, 5), "r9602", "pt9601-1")
-            form.h_normales.Value = 6
-            Try
-                ' Sin red: el servidor no se encuentra y la base de datos no acepta conexiones.
+        ' La ventana trabaja a través del enlace antes de que se corte, como la del usuario.
+        Dim enlace As New Relevo
+        enlace.Arrancar()
+        ajustes("PuertoBD") = enlace.Puerto.ToString
+        Try
+            Using d As New Dialogos
+                Dim form = Abrir()
+                Rellenar(form, New Date(2026, 3, 5), "r9602", "pt9601-1")
+                form.h_normales.Value = 6
+                ' Sin red: el enlace se corta y el servidor no se encuentra.
+                enlace.Parar()
                 ajustes("PingServidor") = "servidor.invalid"
-                ajustes("PuertoBD") = "1"
                 Pulsar(form, Keys.F12)
                 Esperar(form)
                 Assert.Equal(1, CType(Tools.arrayErrores("insertar"), ArrayList).Count)
-            Finally
-                ajustes("PingServidor") = servidor
-                ajustes("PuertoBD") = puerto
-            End Try
-            form.Close()
-            ' Se avisa de que no se ha podido guardar por falta de conexión.
-            Assert.Equal({"Sin internet, compruebe su conexión (Insertar Partes)"}, d.Textos.Select(Function(t) t.Split(":"c)(0)))
-        End Using
-        Assert.Equal(0, Picajes(9602, "2026-03-05").Rows.Count)
+                form.Close()
+                ' Se avisa de que no se ha podido guardar por falta de conexión.
+                Assert.Equal({"Sin internet, compruebe su conexión (Insertar Partes)"}, d.Textos.Select(Function(t) t.Split(":"c)(0)))
+            End Using
+            Assert.Equal(0, Picajes(9602, "2026-03-05").Rows.Count)
 
-        ' La cola se vacía cada 2 s cuando vuelve la conexión.
-        Call New Tools().cargarTempo()
-        Dim guardado = Picajes(9602, "2026-03-05")
-        For i As Integer = 1 To 100
-            If guardado.Rows.Count > 0 Then Exit For
-            Threading.Thread.Sleep(200)
-            guardado = Picajes(9602, "2026-03-05")
-        Next
-        Assert.Equal(1, guardado.Rows.Count)
-        Assert.Equal(6D, CDec(guardado.Rows(0)("horas")))
-        Assert.Equal(9603, CInt(guardado.Rows(0)("id_empleado_parte")))
-        Assert.False(Tools.arrayErrores.ContainsKey("insertar"))
+            ' La cola se vacía cada 2 s cuando vuelve la conexión.
+            ajustes("PingServidor") = servidor
+            enlace.Arrancar()
+            Call New Tools().cargarTempo()
+            Dim guardado = Picajes(9602, "2026-03-05")
+            For i As Integer = 1 To 100
+                If guardado.Rows.Count > 0 Then Exit For
+                Threading.Thread.Sleep(200)
+                guardado = Picajes(9602, "2026-03-05")
+            Next
+            Assert.Equal(1, guardado.Rows.Count)
+            Assert.Equal(6D, CDec(guardado.Rows(0)("horas")))
+            Assert.Equal(9603, CInt(guardado.Rows(0)("id_empleado_parte")))
+            Assert.False(Tools.arrayErrores.ContainsKey("insertar"))
+        Finally
+            ajustes("PingServidor") = servidor
+            ajustes("PuertoBD") = puerto
+            enlace.Parar()
+        End Try
     End Sub
 
     ''' <summary>Un picaje de Ana (contrato 9601) con 8 horas normales, sin pasar por la ventana.</summary>
